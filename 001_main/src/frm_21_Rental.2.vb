@@ -31,13 +31,13 @@ Partial Public Class frm_21_Rental
     Private m_oCommand As SqlCommand = New SqlCommand
     Private ERR_F As Integer = 0                            '041128
 
-    Public m_tblRental As DataTable = New DataTable         '040906
-    Public m_tblRental_WK1 As DataTable = New DataTable     '041029
-    Public m_tblRental_WK2 As DataTable = New DataTable     '041029
-    Public m_tblRental_WK3 As DataTable = New DataTable     '041029
-    Public m_tblRental_WK4 As DataTable = New DataTable     '041029
-    Public m_tblRental_Kanendo As DataTable = New DataTable '041124
-    Public DataTable_WK As DataTable = New DataTable        'N2内ユーザID表示で追加
+    Public WithEvents m_tblRental As DataTable = New DataTable         '040906
+    Public WithEvents m_tblRental_WK1 As DataTable = New DataTable     '041029
+    Public WithEvents m_tblRental_WK2 As DataTable = New DataTable     '041029
+    Public WithEvents m_tblRental_WK3 As DataTable = New DataTable     '041029
+    Public WithEvents m_tblRental_WK4 As DataTable = New DataTable     '041029
+    Public WithEvents m_tblRental_Kanendo As DataTable = New DataTable '041124
+    Public WithEvents DataTable_WK As DataTable = New DataTable        'N2内ユーザID表示で追加
 
     ''' <summary>
     ''' Built from the executable's folder, so the config path does not depend on the current

@@ -9,45 +9,6 @@ Imports VBReport7.Xls.Report
 Partial Public Class frm_21_Rental
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form デザイナで生成されたコード "
-
-    Friend WithEvents txt_Torioki As System.Windows.Forms.Label
-    Friend WithEvents Group_Code As System.Windows.Forms.GroupBox
-    Friend WithEvents dgHistory As System.Windows.Forms.DataGrid
-    Friend WithEvents txt_KojinMihenkyaku As System.Windows.Forms.Label
-    Friend WithEvents txt_KojinKasidasi As System.Windows.Forms.Label
-    Friend WithEvents txt_KojinYoyaku As System.Windows.Forms.Label
-    Friend WithEvents txt_KojinEntai As System.Windows.Forms.Label
-    Friend WithEvents btu_Close As M_Button.M_Button
-    Friend WithEvents no2 As M_Button.M_Button
-    Friend WithEvents btn_Rireki As M_Button.M_Button
-    Friend WithEvents btu_Clear As M_Button.M_Button
-    Friend WithEvents btu_Class As M_Button.M_Button
-    Friend WithEvents btu_Henkou As M_Button.M_Button
-    Friend WithEvents btu_Torikesi As M_Button.M_Button
-    Friend WithEvents btu_Yoyaku As M_Button.M_Button
-    Friend WithEvents btu_Henkyaku As M_Button.M_Button
-    Friend WithEvents btu_Kasidasi As M_Button.M_Button
-    Friend WithEvents txt_GuestCode As System.Windows.Forms.TextBox
-
-#End Region
-    Private Cn As System.Data.SqlClient.SqlConnection
-    Dim m_gBaseInfo As BaseInfo
-    Dim m_LOCAL_MSG() As String
-    Dim Flg_Cancel As Integer
-
-    Dim m_clsResql As clsReSql
-    Dim m_Connection As String
-
-    Dim m_iKojinKasidasi As Integer                                         '//個人貸し出し
-    Dim m_iKojinMihenkyaku As Integer                                       '//個人返却
-    Dim m_iEntai As Integer                                                 '//個人延滞
-
-    Friend WithEvents m_tblRental As System.Data.DataTable
-    Friend WithEvents m_tblRental_WK1 As System.Data.DataTable
-    Friend WithEvents m_tblRental_Kanendo As System.Data.DataTable
-    Friend WithEvents DataTable_WK As System.Data.DataTable
-    Dim INSTUDENTNO As Double
 
     Private Function CreateSyukujitu(ByVal Kyukan As Date) As Boolean
 

@@ -153,28 +153,6 @@ Partial Public Class frm_21_Rental
     Private Flg_Yayakumei As String         '資料内容の表示日付置換、Ｙ、Ｎ処理 2011/03/22
 
 
-    ''' <summary>
-    ''' Assigning a new table to a WithEvents field detaches Handles-clause handlers from the old
-    ''' table and attaches them to the new one. Setting it to Nothing leaves them attached to no
-    ''' table.
-    ''' </summary>
-    Friend WithEvents m_tblRental As DataTable
-
-
-    ''' <summary>
-    ''' The same WithEvents rewiring applies to each work table whenever it is reassigned.
-    ''' </summary>
-    Friend WithEvents m_tblRental_WK1 As DataTable
-    Friend WithEvents m_tblRental_WK2 As DataTable
-    Friend WithEvents m_tblRental_WK3 As DataTable
-    Friend WithEvents m_tblRental_WK4 As DataTable
-
-    ''' <summary>
-    ''' Handles-clause handlers follow whatever table is assigned here, as with m_tblRental.
-    ''' </summary>
-    Friend WithEvents m_tblRental_Kanendo As DataTable
-
-    Friend WithEvents DataTable_WK As DataTable
     Private m_Connection_Kanendo As String
 
     '*** ImagePath

@@ -1,0 +1,6 @@
+#!/usr/bin/env bash
+# Builds every project of SchoolLibrary.slnx and runs the tests under Mono and Xvfb.
+set -euo pipefail
+cd "$(dirname "$0")"
+export LANG=ja_JP.UTF-8 MONO_IOMAP=all
+xvfb-run -a dotnet test SchoolLibrary.slnx
