@@ -351,7 +351,7 @@ Partial Public Class frm_21_Rental
                                 If txt_BooksCode.Text = "" Then Exit Sub
                                 ' With the per-medium setting on, the limit is checked here at
                                 ' lending time rather than when the borrower is scanned.
-                                If m_gBaseInfo.Mediumcheck Then Return_bai(CInt(m_strGuestType))
+                                If m_gBaseInfo.Mediumcheck Then Return_Rental(CInt(m_strGuestType))
                                 Call DataSetKasidasi() 'ADD 2008/10/22
                                 If txt_GuestCode.Text <> "" Then Call CreateRentalHistory(CDbl(txt_GuestCode.Text))
                             End If

@@ -34,23 +34,7 @@ Partial Public Class frm_21_Rental
             cmdKanendo.CommandText = SqlKanendo_Delete
             cmdKanendo.ExecuteNonQuery()
 
-            'm_gBaseInfo.Information_Protect=false:プロテクト機能は無効
-            '                               =true :プロテクト機能は有効
-            '2008.06.19
-            If m_gBaseInfo.Information_Protect = False Then
-                ' With Information_Protect True the name and title are masked with asterisks, and
-                ' Label3 is masked only in that case.
-                lbl_Simei2.Text = txt_Simei.Text
-                lbl_siryoumei.Text = lbl_BookName.Text
-            Else
-                lbl_Simei2.Text = "**************"
-                lbl_siryoumei.Text = "**************"
-                Label3.Text = "**********"
-            End If
-
-            Label2.Text = "さんが"
-
-            lbl_action.Text = m_LOCAL_MSG(12)
+            Call ShowHenkyaku()
 
             ' In return mode, when lbl_Proc holds m_LOCAL_MSG(11), the book code is cleared as
             ' well. In other modes lbl_BookName and lbl_Seikyu are kept only when NextKasidasi_FLG
@@ -87,6 +71,27 @@ Partial Public Class frm_21_Rental
         End Try
         If cnKanendo.State = ConnectionState.Open Then cnKanendo.Close()
     End Function
+
+    ''' <summary>Shows 「○○さんが ×× を返しました。」 after a return.</summary>
+    Private Sub ShowHenkyaku()
+        'm_gBaseInfo.Information_Protect=false:プロテクト機能は無効
+        '                               =true :プロテクト機能は有効
+        '2008.06.19
+        If m_gBaseInfo.Information_Protect = False Then
+            ' With Information_Protect True the name and title are masked with asterisks, and
+            ' Label3 is masked only in that case.
+            lbl_Simei2.Text = txt_Simei.Text
+            lbl_siryoumei.Text = lbl_BookName.Text
+        Else
+            lbl_Simei2.Text = "**************"
+            lbl_siryoumei.Text = "**************"
+            Label3.Text = "**********"
+        End If
+
+        Label2.Text = "さんが"
+
+        lbl_action.Text = m_LOCAL_MSG(12)
+    End Sub
 
     '2006.03.02
     Private Sub M_H(ByVal IN_BookNo As Double, ByVal IN_Connection As String)

@@ -174,28 +174,7 @@ Partial Public Class frm_21_Rental
     ''' Returns True for Nothing, an empty string or a string of only white space.
     ''' </summary>
     Public Function IsNull(ByVal str As String) As Boolean
-
-        '       nullかどうか
-
-        '  Return : True   : 空
-        'Nullのチェック
-        If IsNothing(str) = True Then
-            Return True
-        End If
-
-        '空かどうかのチェック
-        If str Is String.Empty Then
-            Return True
-        End If
-
-        ' The Trim check also catches empty strings that the reference comparison above does not
-        ' match.
-        If str.Trim = "" Then
-            Return True
-        End If
-
-        Return False
-
+        Return MC.Str.IsNull(str)
     End Function
 
 

@@ -514,10 +514,10 @@ Partial Public Class frm_21_Rental
                     End If
                 End If
 
-                ' When Mediumcheck is on, Return_bai runs with the borrower type before the loan
+                ' When Mediumcheck is on, Return_Rental runs with the borrower type before the loan
                 ' is written.
                 If m_gBaseInfo.Mediumcheck = True Then
-                    Call Return_bai(CInt(m_strGuestType))
+                    Call Return_Rental(CInt(m_strGuestType))
                 End If
 
                 Star_Time1 = Environment.TickCount

@@ -1,0 +1,95 @@
+Imports System.Drawing.Printing
+
+''' <summary>
+''' 検索結果一覧の印刷プレビュー: previews and prints the list that frm_14_Search writes to
+''' Database\Kensaku2.xml (件数, then for each book 書名, 著者名, 登録番号, 請求番号, 別置記号, 保管場所,
+''' 貸出状況 and 返却予定日).
+''' </summary>
+Public Class frm_14_SearchPre2
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PrintPreviewControl1 As New PrintPreviewControl
+    Friend WithEvents PrintDocument1 As New PrintDocument
+    Friend WithEvents btn_Print As New Button
+    Friend WithEvents btn_Close As New Button
+
+    Private ReadOnly m_Columns() As String = {"書名", "著者名", "登録番号", "請求番号", "別置記号", "保管場所", "貸出状況", "返却予定日"}
+    Private ReadOnly m_Widths() As Single = {0.26F, 0.16F, 0.1F, 0.1F, 0.07F, 0.1F, 0.09F, 0.12F}
+    Friend m_Count As String = ""
+    Friend m_Rows As New List(Of String())
+    Private m_NextRow As Integer
+
+    Public Sub New()
+        Text = "検索結果一覧"
+        WindowState = FormWindowState.Maximized
+        btn_Print.Text = "印刷"
+        btn_Close.Text = "閉じる"
+        btn_Print.Dock = DockStyle.Top
+        btn_Close.Dock = DockStyle.Top
+        PrintPreviewControl1.Dock = DockStyle.Fill
+        PrintDocument1.DefaultPageSettings.Landscape = True
+        Controls.Add(PrintPreviewControl1)
+        Controls.Add(btn_Close)
+        Controls.Add(btn_Print)
+    End Sub
+
+    Private Sub frm_14_SearchPre2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim xml As New System.Xml.XmlDocument
+        xml.Load(Application.StartupPath & "\Database\Kensaku2.xml ")
+        m_Count = xml.DocumentElement("件数").InnerText
+        For Each book As System.Xml.XmlNode In xml.DocumentElement.SelectNodes("Kensaku")
+            Dim row(m_Columns.Length - 1) As String
+            For i As Integer = 0 To m_Columns.Length - 1
+                row(i) = book(m_Columns(i)).InnerText
+            Next
+            m_Rows.Add(row)
+        Next
+        PrintPreviewControl1.Document = PrintDocument1
+    End Sub
+
+    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs) Handles PrintDocument1.BeginPrint
+        m_NextRow = 0
+    End Sub
+
+    ''' <summary>Draws the count and a header line, then as many rows as fit on the page.</summary>
+    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
+        Dim font As New Font("ＭＳ ゴシック", 9)
+        Dim area As Rectangle = e.MarginBounds
+        Dim lineHeight As Single = font.GetHeight(e.Graphics) + 4
+        Dim y As Single = area.Top
+        e.Graphics.DrawString("検索結果一覧　" & m_Count, font, Brushes.Black, area.Left, y)
+        y += lineHeight * 2
+        DrawLine(e.Graphics, font, area, y, m_Columns)
+        y += lineHeight
+        e.Graphics.DrawLine(Pens.Black, area.Left, y - 2, area.Right, y - 2)
+        Do While m_NextRow < m_Rows.Count AndAlso y + lineHeight <= area.Bottom
+            DrawLine(e.Graphics, font, area, y, m_Rows(m_NextRow))
+            y += lineHeight
+            m_NextRow += 1
+        Loop
+        e.HasMorePages = m_NextRow < m_Rows.Count
+    End Sub
+
+    Private Sub DrawLine(ByVal g As Graphics, ByVal font As Font, ByVal area As Rectangle, ByVal y As Single, ByVal cells() As String)
+        Dim x As Single = area.Left
+        For i As Integer = 0 To cells.Length - 1
+            Dim width As Single = area.Width * m_Widths(i)
+            g.DrawString(cells(i), font, Brushes.Black, New RectangleF(x, y, width - 4, font.GetHeight(g)))
+            x += width
+        Next
+    End Sub
+
+    Private Sub btn_Print_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Print.Click
+        PrintDocument1.Print()
+    End Sub
+
+    Private Sub btn_Close_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Close.Click
+        Close()
+    End Sub
+
+    ' The form is shown through its default instance; disposing it makes the next 印刷 read the list afresh.
+    Private Sub frm_14_SearchPre2_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+        Dispose()
+    End Sub
+
+End Class
