@@ -110,7 +110,7 @@ Public Class frm_05_Map
         Call Local_Msg_Set()
 
         '世界地図の読み込み
-        Me.PB_Map.Image = Image.FromFile(Application.StartupPath & "\Bitmap\map_1024.bmp")
+        Me.PB_Map.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & "\Bitmap\map_1024.bmp")))
 
         'ポイントデータの読み込み
         Call GetPointData()
@@ -165,7 +165,7 @@ Public Class frm_05_Map
 
         txt_No.Focus()
 
-        ' Image.FromFile keeps the file open and the image in memory until the image is disposed.
+        ' The map image stays in memory until it is disposed.
         ' It is disposed before being reloaded.
         If Not Me.PB_Map.Image Is Nothing Then
             PB_Map.Image.Dispose()
@@ -173,7 +173,7 @@ Public Class frm_05_Map
         End If
 
 
-        Me.PB_Map.Image = Image.FromFile(Application.StartupPath & "\Bitmap\map_1024.bmp")
+        Me.PB_Map.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & "\Bitmap\map_1024.bmp")))
 
     End Sub
 
@@ -526,11 +526,11 @@ Public Class frm_05_Map
         ' The celebration plays on every lookup once a lap is complete, not only when the lap
         ' boundary is crossed.
         If Val((WK_Kaisu)) >= 1 Then
-            PB_1.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr1.jpg")
-            PB_2.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
-            PB_3.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
-            PB_4.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
-            PB_5.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
+            PB_1.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & "\images\Ok_Chr1.jpg")))
+            PB_2.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & "\images\Ok_Chr2.jpg")))
+            PB_3.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & "\images\Ok_Chr2.jpg")))
+            PB_4.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & "\images\Ok_Chr2.jpg")))
+            PB_5.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & "\images\Ok_Chr2.jpg")))
 
             ' Timer1_Tick swaps the pictures every 500 ms until Btn_Clear or Map_clea stops the
             ' timer.
@@ -1396,7 +1396,7 @@ Public Class frm_05_Map
             PB_Map.Image = Nothing
         End If
 
-        Me.PB_Map.Image = Image.FromFile(Application.StartupPath & "\Bitmap\map_1024.bmp")
+        Me.PB_Map.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & "\Bitmap\map_1024.bmp")))
 
     End Sub
 
