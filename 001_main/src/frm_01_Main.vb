@@ -184,7 +184,7 @@ Public Class frm_01_Main
         PictureBox1.BackgroundImage = Nothing
         Me.WindowState = FormWindowState.Maximized
 
-        PictureBox1.ImageLocation = FilePath
+        PictureBox1.ImageLocation = FilePath.Replace("\"c, IO.Path.DirectorySeparatorChar)
 
         PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
 

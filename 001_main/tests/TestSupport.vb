@@ -1,0 +1,194 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Reflection
+Imports System.Xml
+
+<Assembly: AssemblyFixture(GetType(main.Tests.LibraryServer))>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the SQL Server stand-in (stubs/SqlServerStandIn) on a free loopback port with fresh
+''' databases for the whole test run, and points the program's SpJrServer.xml, beside the test
+''' program, at it.
+''' </summary>
+Public NotInheritable Class LibraryServer
+    Implements IDisposable
+
+    Private ReadOnly m_Process As Process
+
+    Public Sub New()
+        Dim root As String = AppContext.BaseDirectory
+        Do Until File.Exists(Path.Combine(root, "SchoolLibrary.slnx"))
+            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Dim configuration As String = New DirectoryInfo(AppContext.BaseDirectory).Parent.Name
+        Dim server As String = Path.Combine(root, "stubs", "SqlServerStandIn", "bin", configuration, "net10.0", "SqlServerStandIn.dll")
+        Dim schema As String = Path.Combine(root, "001_main", "src", "Schema", "SchoolLibrary.sql")
+        Dim data As String = Path.Combine(Path.GetTempPath(), "library-tests-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(data)
+
+        Dim psi As New ProcessStartInfo("dotnet", String.Format("""{0}"" --port 0 --data ""{1}"" --schema ""{2}""", server, data, schema))
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        m_Process = Process.Start(psi)
+        Dim line As String = m_Process.StandardOutput.ReadLine()
+        Dim port As String = line.Substring(line.LastIndexOf(":"c) + 1)
+
+        Dim settings As New XmlDocument
+        Dim settingsFile As String = Path.Combine(Application.StartupPath, "SpJrServer.xml")
+        settings.Load(settingsFile)
+        settings.DocumentElement("DataSource").InnerText = "127.0.0.1," & port
+        settings.Save(settingsFile)
+        Db.TakeSnapshot()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_Process.Kill()
+    End Sub
+
+End Class
+
+''' <summary>The test data: the tests' own SQL on the stand-in, through the program's settings.</summary>
+Public Module Db
+
+    Private m_BaseInfo As DataTable
+
+    Public Function Exec(ByVal sql As String, ParamArray values() As Object) As Integer
+        Return Run(MC.Str.GetServerConnection(), sql, values, Function(cm) cm.ExecuteNonQuery())
+    End Function
+
+    Public Function Scalar(ByVal sql As String, ParamArray values() As Object) As Object
+        Return Run(MC.Str.GetServerConnection(), sql, values, Function(cm) cm.ExecuteScalar())
+    End Function
+
+    Public Function KanendoExec(ByVal sql As String, ParamArray values() As Object) As Integer
+        Return Run(MC.Str.GetKanendoConnection(), sql, values, Function(cm) cm.ExecuteNonQuery())
+    End Function
+
+    Public Function KanendoScalar(ByVal sql As String, ParamArray values() As Object) As Object
+        Return Run(MC.Str.GetKanendoConnection(), sql, values, Function(cm) cm.ExecuteScalar())
+    End Function
+
+    Private Function Run(Of T)(ByVal connection As String, ByVal sql As String, ByVal values() As Object, ByVal action As Func(Of SqlCommand, T)) As T
+        Using cn As New SqlConnection(connection)
+            Dim cm As New SqlCommand(sql, cn)
+            For i As Integer = 0 To values.Length - 1
+                cm.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            cn.Open()
+            Return action(cm)
+        End Using
+    End Function
+
+    Friend Sub TakeSnapshot()
+        m_BaseInfo = New DataTable
+        Using da As New SqlDataAdapter("SELECT * FROM Ｔ＿基本情報 WHERE ID = 1", MC.Str.GetServerConnection())
+            da.Fill(m_BaseInfo)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Empties the loan, reservation, book and borrower tables of both databases, puts back the
+    ''' shipped Ｔ＿基本情報 row, and loads a small library: pupils 1000001 and 1000002 (3-2), staff 2000001;
+    ''' titles 1 ぐりとぐら (copies 101, 102), 2 はらぺこあおむし (201), 3 ちいさなうさこちゃん (301,
+    ''' 帯出禁止), 4 ねないこだれだ (401, 除籍).
+    ''' </summary>
+    Public Sub Reset()
+        For Each table As String In {"Ｔ＿貸出", "Ｔ＿予約", "Ｔ＿予約ランク", "Ｔ＿個人別読書実績", "Ｔ＿図書", "Ｔ＿図書詳細", "Ｔ＿生徒"}
+            Exec("DELETE FROM " & table)
+        Next
+        KanendoExec("DELETE FROM Ｔ＿貸出")
+
+        Dim row As DataRow = m_BaseInfo.Rows(0)
+        Dim sets As New List(Of String)
+        Dim values As New List(Of Object)
+        For Each column As DataColumn In m_BaseInfo.Columns
+            If column.ColumnName <> "ID" Then
+                sets.Add("[" & column.ColumnName & "] = @p" & values.Count)
+                values.Add(row(column))
+            End If
+        Next
+        Exec("UPDATE Ｔ＿基本情報 SET " & String.Join(", ", sets) & " WHERE ID = 1", values.ToArray())
+
+        AddPupil(1000001, 1, 3, "2", "やまだ　たろう", "ﾔﾏﾀﾞ ﾀﾛｳ")
+        AddPupil(1000002, 1, 3, "2", "すずき　はなこ", "ｽｽﾞｷ ﾊﾅｺ")
+        AddPupil(2000001, 2, 0, "", "さとう　先生", "ｻﾄｳ ｾﾝｾｲ")
+        AddTitle(1, "ぐりとぐら", "ｸﾞﾘﾄｸﾞﾗ", "なかがわ　りえこ")
+        AddTitle(2, "はらぺこあおむし", "ﾊﾗﾍﾟｺｱｵﾑｼ", "エリック・カール")
+        AddTitle(3, "ちいさなうさこちゃん", "ﾁｲｻﾅｳｻｺﾁｬﾝ", "ディック・ブルーナ")
+        AddTitle(4, "ねないこだれだ", "ﾈﾅｲｺﾀﾞﾚﾀﾞ", "せな　けいこ")
+        AddCopy(101, 1, 0, 0)
+        AddCopy(102, 1, 0, 0)
+        AddCopy(201, 2, 0, 0)
+        AddCopy(301, 3, 1, 0)
+        AddCopy(401, 4, 0, 1)
+    End Sub
+
+    Private Sub AddPupil(ByVal no As Double, ByVal kind As Integer, ByVal grade As Integer, ByVal klass As String, ByVal name As String, ByVal kana As String)
+        Exec("INSERT INTO Ｔ＿生徒 (生徒番号, 利用者, 学科, 学年, クラス, 出席番号, 性別, 生徒氏名, ふりがな) VALUES (@p0, @p1, '', @p2, @p3, 1, '1', @p4, @p5)",
+             no, kind, grade, klass, name, kana)
+    End Sub
+
+    Private Sub AddTitle(ByVal id As Integer, ByVal title As String, ByVal kana As String, ByVal author As String)
+        Exec("INSERT INTO Ｔ＿図書詳細 (ID, 書名, 書名かな, 著者名, 出版社, ISBN, 内容紹介) VALUES (@p0, @p1, @p2, @p3, 'こどもの本社', '', '')",
+             id, title, kana, author)
+    End Sub
+
+    Private Sub AddCopy(ByVal no As Double, ByVal id As Integer, ByVal notOut As Integer, ByVal withdrawn As Integer)
+        Exec("INSERT INTO Ｔ＿図書 (登録番号, ID, 請求番号, 分類記号, 帯出禁止フラグ, 除籍フラグ, 不明図書フラグ) VALUES (@p0, @p1, '913ナ', '913', @p2, @p3, 0)",
+             no, id, notOut, withdrawn)
+    End Sub
+
+End Module
+
+''' <summary>Drives the program's forms as a user would, through their own event handlers.</summary>
+Public Module Ui
+
+    ''' <summary>The texts of the message boxes that were shown, oldest first.</summary>
+    Public ReadOnly Messages As New List(Of String)
+    ''' <summary>The answer given to the next message boxes.</summary>
+    Public Answer As DialogResult = DialogResult.OK
+    Private WithEvents m_Watch As Timer
+
+    ''' <summary>Closes every form and starts watching for message boxes afresh.</summary>
+    Public Sub Reset()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Close()
+        Next
+        Application.DoEvents()
+        Messages.Clear()
+        Answer = DialogResult.OK
+        If m_Watch Is Nothing Then
+            m_Watch = New Timer With {.Interval = 100, .Enabled = True}
+        End If
+    End Sub
+
+    ''' <summary>Answers a message box left open, as a user would, and records its text.</summary>
+    Private Sub m_Watch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Watch.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name = "MessageBoxForm" Then
+                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.DialogResult = Answer
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Runs an event handler or other member of a form that is not public.</summary>
+    Public Function Raise(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Dim method As MethodInfo = target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+        Return method.Invoke(target, args)
+    End Function
+
+    ''' <summary>Clicks a control through its form's Click handler.</summary>
+    Public Sub Click(ByVal target As Form, ByVal handler As String, ByVal control As Control)
+        Raise(target, handler, control, EventArgs.Empty)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The newest open form of type T.</summary>
+    Public Function OpenForm(Of T As Form)() As T
+        Application.DoEvents()
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+End Module
