@@ -39,9 +39,9 @@ Partial Public Class frm_21_Rental
             Select Case UCase(txt_AllCode.Text)
                 Case "F000000001"
                     Call FormInfoClear(True)
-                    ' SendKeys.Send only queues the keystroke, so the F1 handler runs after this
+                    ' SendFunctionKey only queues the key, so the F1 handler runs after this
                     ' event returns, not before keyDownF.
-                    SendKeys.Send("{F1}")
+                    SendFunctionKey(Keys.F1)
                     keyDownF()
                     ' Emptying the field makes the Validated handler stop at its empty check, so
                     ' the function code is never treated as a borrower or book number.
@@ -58,7 +58,7 @@ Partial Public Class frm_21_Rental
                     Exit Sub
                 Case "F000000002"
                     Call FormInfoClear(True)
-                    SendKeys.Send("{F2}")
+                    SendFunctionKey(Keys.F2)
                     keyDownF()
                     txt_AllCode.Text = ""
                     txt_AllCode.Focus()
@@ -71,19 +71,19 @@ Partial Public Class frm_21_Rental
                     Label4.Visible = True
                     Exit Sub
                 Case "F000000003"
-                    SendKeys.Send("{F3}")
+                    SendFunctionKey(Keys.F3)
                     keyDownF()
                     txt_AllCode.Text = ""
                     txt_AllCode.Focus()
                     Exit Sub
                 Case "F000000004"
-                    SendKeys.Send("{F4}")
+                    SendFunctionKey(Keys.F4)
                     keyDownF()
                     txt_AllCode.Text = ""
                     txt_AllCode.Focus()
                     Exit Sub
                 Case "F000000005"
-                    SendKeys.Send("{F5}")
+                    SendFunctionKey(Keys.F5)
                     keyDownF()
                     txt_AllCode.Text = ""
                     txt_AllCode.Focus()
@@ -93,19 +93,19 @@ Partial Public Class frm_21_Rental
                     lbl_Proc.Text = m_LOCAL_MSG(10)
                     lbl_Proc.BackColor = System.Drawing.Color.Blue
                     lbl_Proc.ForeColor = System.Drawing.Color.White
-                    SendKeys.Send("{F6}")
+                    SendFunctionKey(Keys.F6)
                     keyDownF()
                     txt_AllCode.Text = ""
                     txt_AllCode.Focus()
                     Exit Sub
                 Case "F000000007"
-                    SendKeys.Send("{F7}")
+                    SendFunctionKey(Keys.F7)
                     keyDownF()
                     txt_AllCode.Text = ""
                     txt_AllCode.Focus()
                     Exit Sub
                 Case "F000000008"
-                    SendKeys.Send("{F8}")
+                    SendFunctionKey(Keys.F8)
                     keyDownF()
                     txt_AllCode.Text = ""
                     txt_AllCode.Focus()
@@ -113,7 +113,7 @@ Partial Public Class frm_21_Rental
                 ' Unlike the other codes, this one does not move focus back to the entry field.
                 Case "F000000010"
                     Call FormInfoClear(True)
-                    SendKeys.Send("{F10}")
+                    SendFunctionKey(Keys.F10)
                     keyDownF()
                     txt_AllCode.Text = ""
                     Exit Sub

@@ -562,14 +562,14 @@ Partial Public Class frm_21_Rental
     Private Sub txt_Simei_TextChanged1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_Simei.TextChanged
 
         ' Due date is today plus the class loan period, or plus the individual period otherwise;
-        ' with a period of 14 it is 14 days after today. Setting Text raises ValueChanged when the
+        ' with a period of 14 it is 14 days after today. Setting Value raises ValueChanged when the
         ' date changes, which updates lbl_Yotei.
         If txt_Simei.Text = "*クラス貸出*" Then
-            dtp_HenkouYotei.Text = _
-            Format(DateAdd(DateInterval.Day, m_gBaseInfo.ClassRentalPeriod, Now), "yyyy/MM/dd")
+            dtp_HenkouYotei.Value = _
+            CDate(Format(DateAdd(DateInterval.Day, m_gBaseInfo.ClassRentalPeriod, Now), "yyyy/MM/dd"))
         Else
-            dtp_HenkouYotei.Text = _
-            Format(DateAdd(DateInterval.Day, m_gBaseInfo.gIndiviRentalPeriod.IndRenPer_S01, Now), "yyyy/MM/dd")
+            dtp_HenkouYotei.Value = _
+            CDate(Format(DateAdd(DateInterval.Day, m_gBaseInfo.gIndiviRentalPeriod.IndRenPer_S01, Now), "yyyy/MM/dd"))
         End If
         Color_Chenge()
 

@@ -97,4 +97,12 @@ Partial Public Class frm_21_Rental
         txt_Return.Text = Format(getReturnDataCount(Nothing), "#,##0")
     End Sub
 
+    ''' <summary>
+    ''' Queues a function key for this form's KeyDown, as SendKeys.Send("{Fn}") does on Windows
+    ''' (Mono's SendKeys sends function keys as letters).
+    ''' </summary>
+    Private Sub SendFunctionKey(ByVal key As Keys)
+        BeginInvoke(New Action(Sub() OnKeyDown(New KeyEventArgs(key))))
+    End Sub
+
 End Class

@@ -344,7 +344,7 @@ Partial Public Class frm_21_Rental
                     ' SendKeys.Send only queues the keystroke, so the lines below run before the
                     ' F1 handler sees it. Each known function code is replayed as its matching
                     ' function key.
-                    System.Windows.Forms.SendKeys.Send("{F1}")
+                    SendFunctionKey(Keys.F1)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
@@ -360,7 +360,7 @@ Partial Public Class frm_21_Rental
                     Exit Sub
                 Case "F000000002"
                     FormInfoClear(True)
-                    System.Windows.Forms.SendKeys.Send("{F2}")
+                    SendFunctionKey(Keys.F2)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
@@ -375,14 +375,14 @@ Partial Public Class frm_21_Rental
                     Label4.Visible = True
                     Exit Sub
                 Case "F000000003"
-                    System.Windows.Forms.SendKeys.Send("{F3}")
+                    SendFunctionKey(Keys.F3)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000004"
-                    System.Windows.Forms.SendKeys.Send("{F4}")
+                    SendFunctionKey(Keys.F4)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
@@ -390,7 +390,7 @@ Partial Public Class frm_21_Rental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000005"
-                    System.Windows.Forms.SendKeys.Send("{F5}")
+                    SendFunctionKey(Keys.F5)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
@@ -398,7 +398,7 @@ Partial Public Class frm_21_Rental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000006"
-                    System.Windows.Forms.SendKeys.Send("{F6}")
+                    SendFunctionKey(Keys.F6)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
@@ -406,7 +406,7 @@ Partial Public Class frm_21_Rental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000007"
-                    System.Windows.Forms.SendKeys.Send("{F7}")
+                    SendFunctionKey(Keys.F7)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
@@ -414,7 +414,7 @@ Partial Public Class frm_21_Rental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000008"
-                    System.Windows.Forms.SendKeys.Send("{F8}")
+                    SendFunctionKey(Keys.F8)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
@@ -424,7 +424,7 @@ Partial Public Class frm_21_Rental
                 ' F000000010 sends F10, which closes the form, so focus is not set again. F-codes
                 ' not listed here fall through and stay in the field.
                 Case "F000000010"
-                    System.Windows.Forms.SendKeys.Send("{F10}")
+                    SendFunctionKey(Keys.F10)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
@@ -693,7 +693,7 @@ Partial Public Class frm_21_Rental
             Select Case UCase(txt_BooksCode.Text)
                 Case "F000000001"
                     FormInfoClear(True)
-                    System.Windows.Forms.SendKeys.Send("{F1}")
+                    SendFunctionKey(Keys.F1)
                     ' keyDownF runs now, before the queued function key is processed.
                     keyDownF()
                     txt_BooksCode.Text = ""
@@ -708,7 +708,7 @@ Partial Public Class frm_21_Rental
                     Exit Sub
                 Case "F000000002"
                     FormInfoClear(True)
-                    System.Windows.Forms.SendKeys.Send("{F2}")
+                    SendFunctionKey(Keys.F2)
                     keyDownF()
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
@@ -720,35 +720,35 @@ Partial Public Class frm_21_Rental
                     Label4.Visible = True
                     Exit Sub
                 Case "F000000003"
-                    System.Windows.Forms.SendKeys.Send("{F3}")
+                    SendFunctionKey(Keys.F3)
                     keyDownF()
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
                     Exit Sub
                 Case "F000000004"
-                    System.Windows.Forms.SendKeys.Send("{F4}")
+                    SendFunctionKey(Keys.F4)
                     keyDownF()
                     txt_BooksCode.Text = ""
                     Exit Sub
                 Case "F000000005"
-                    System.Windows.Forms.SendKeys.Send("{F5}")
+                    SendFunctionKey(Keys.F5)
                     keyDownF()
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
                     Exit Sub
                 Case "F000000006"
-                    System.Windows.Forms.SendKeys.Send("{F6}")
+                    SendFunctionKey(Keys.F6)
                     keyDownF()
                     txt_BooksCode.Text = ""
                     Exit Sub
                 Case "F000000007"
-                    System.Windows.Forms.SendKeys.Send("{F7}")
+                    SendFunctionKey(Keys.F7)
                     keyDownF()
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
                     Exit Sub
                 Case "F000000008"
-                    System.Windows.Forms.SendKeys.Send("{F8}")
+                    SendFunctionKey(Keys.F8)
                     keyDownF()
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
@@ -756,7 +756,7 @@ Partial Public Class frm_21_Rental
                 Case "F000000010"
                     FormInfoClear(True)
                     keyDownF()
-                    System.Windows.Forms.SendKeys.Send("{F10}")
+                    SendFunctionKey(Keys.F10)
                     txt_BooksCode.Text = ""
                     Exit Sub
                 Case Else
