@@ -393,6 +393,8 @@ Partial Public Class frm_21_Rental
         dgHistory.CaptionVisible = True
 
         dgHistory.ReadOnly = True
+        ' No new-row line either: Mono's DataGrid takes that line for a row and fails when an empty grid gets focus.
+        m_tblRental.DefaultView.AllowNew = False
 
         dgHistory.DataSource = m_tblRental
 

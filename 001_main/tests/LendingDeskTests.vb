@@ -3,11 +3,15 @@ Imports System.ComponentModel
 ''' <summary>The lending desk (本をかりる・かえす), opened from the main menu.</summary>
 Public Class LendingDeskTests
 
-    Private ReadOnly m_Desk As frm_21_Rental
+    Private m_Desk As frm_21_Rental
 
     Public Sub New()
-        Db.Reset()
         Ui.Reset()
+        Db.Reset()
+    End Sub
+
+    ''' <summary>Starts the program and opens the desk from the main menu.</summary>
+    Private Sub OpenDesk()
         Dim menu As frm_01_Main = Global.main.My.MyProject.Forms.frm_01_Main
         menu.Show()
         Ui.Click(menu, "Lbl_1_Click", menu.Lbl_1)
@@ -24,15 +28,59 @@ Public Class LendingDeskTests
 
     <Fact>
     Public Sub LendsABookToAPupil()
+        Db.Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, 1, 1000001)", Now.AddDays(-1))
+        OpenDesk()
         Scan("1000001")
         Scan("101")
 
         Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 1000001 AND 登録番号 = 101 AND 貸出中フラグ = 1"))
+        Assert.InRange(CDate(Db.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出")), Today.AddDays(7), Today.AddDays(10))
+        Assert.Equal(0, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿予約"))
+        Assert.Equal("1", m_Desk.txt_Rental.Text)
+        Assert.Equal(1, m_Desk.m_tblRental.Rows.Count)
         Assert.Empty(Ui.Messages)
     End Sub
 
     <Fact>
+    Public Sub LendsAndReturnsWithSeparateBorrowerAndBookBoxes()
+        Db.Exec("UPDATE Ｔ＿基本情報 SET 蔵書スタート番号 = 0, 蔵書エンド番号 = 0, 生徒スタート番号 = 0, 生徒エンド番号 = 0 WHERE ID = 1")
+        OpenDesk()
+        Enter(m_Desk.txt_GuestCode, "txt_GuestCode", "1000001")
+        Enter(m_Desk.txt_BooksCode, "txt_BooksCode", "101")
+        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 1000001 AND 貸出中フラグ = 1"))
+
+        Enter(m_Desk.txt_BooksCode, "txt_BooksCode", "F000000002")
+        Enter(m_Desk.txt_BooksCode, "txt_BooksCode", "101")
+        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 1000001 AND 貸出中フラグ = 0"))
+        Assert.Equal("かえしました。", m_Desk.lbl_action.Text)
+    End Sub
+
+    ''' <summary>Types a code into one of the separate boxes and leaves it.</summary>
+    Private Sub Enter(ByVal box As TextBox, ByVal name As String, ByVal code As String)
+        box.Text = code
+        Ui.Raise(m_Desk, name & "_Validating", box, New CancelEventArgs)
+        Ui.Raise(m_Desk, name & "_Validated", box, EventArgs.Empty)
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub DueDateFollowsTheBorrowersTypeAndSkipsClosedDays()
+        Dim pupilsDue As Date = Today.AddDays(7)
+        Db.Exec("INSERT INTO Ｔ＿休館日マスタ (休館日) VALUES (@p0), (@p1)", pupilsDue, pupilsDue.AddDays(1))
+        OpenDesk()
+        Scan("1000001")
+        Scan("101")
+        Scan("2000001")
+        Scan("201")
+
+        Dim due As Date = CDate(Db.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出 WHERE 生徒番号 = 1000001"))
+        Assert.InRange(due, pupilsDue.AddDays(2), pupilsDue.AddDays(5))
+        Assert.InRange(CDate(Db.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出 WHERE 生徒番号 = 2000001")), Today.AddDays(14), Today.AddDays(17))
+    End Sub
+
+    <Fact>
     Public Sub ReturnsABookAndSaysWhenItIsReserved()
+        OpenDesk()
         Scan("1000001")
         Scan("101")
         Db.Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, 1, 1000002)", Now)
@@ -48,11 +96,134 @@ Public Class LendingDeskTests
     Public Sub ReturnsALoanOfThePreviousYear()
         Db.KanendoExec("INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 学科, 学年, クラス, 貸出中フラグ, 貸出年月日, 返却予定日, 生徒氏名, 書名) " &
                        "VALUES (201, 1000001, '', 3, '2', 1, '2026/03/10', '2026/03/17', 'やまだ　たろう', 'はらぺこあおむし')")
+        OpenDesk()
         Scan("F000000002")
         Scan("201")
 
         Assert.Equal(0, Db.KanendoScalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 登録番号 = 201"))
         Assert.Equal("かえしました。", m_Desk.lbl_action.Text)
+    End Sub
+
+    <Fact>
+    Public Sub RefusesWhatMayNotBeLent()
+        Db.Exec("UPDATE Ｔ＿基本情報 SET 帯出禁止フラグ = 1, [最大貸出可能冊数(生徒）] = 1 WHERE ID = 1")
+        Db.Exec("UPDATE Ｔ＿図書 SET 不明図書フラグ = 1 WHERE 登録番号 = 102")
+        OpenDesk()
+        Scan("1000009")
+        Dim said As New List(Of String) From {m_Desk.Mssage.Text}
+        For Each book As String In {"301", "401", "102", "201", "101"}
+            Scan("1000001")
+            Scan(book)
+            said.Add(m_Desk.Mssage.Text)
+        Next
+
+        Assert.Equal({"ばんごうのせいとはいません。", "この本は、かしだすことができません。", "この本は、かしだすことができません。",
+                      "この本は、かしだすことができません。", "", "貸出冊数の制限をこえています。貸し出せません。2冊目"}, said)
+        Assert.Equal(201.0, Db.Scalar("SELECT 登録番号 FROM Ｔ＿貸出"))
+    End Sub
+
+    <Fact>
+    Public Sub RefusesLendingInARestrictionPeriod()
+        Db.Exec("UPDATE Ｔ＿基本情報 SET 長期スタート2 = @p0, 長期エンド2 = @p1 WHERE ID = 1", Today.AddDays(-1), Today.AddDays(1))
+        OpenDesk()
+        Scan("1000001")
+        Scan("101")
+
+        Assert.Equal(0, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出"))
+        Assert.Equal(Db.Scalar("SELECT メッセージ FROM Ｔ＿メッセージ WHERE ID = 2"), m_Desk.Mssage.Text)
+    End Sub
+
+    <Fact>
+    Public Sub LendsToAClass()
+        OpenDesk()
+        Ui.WhenShown(Of frm_ClassRental)(Sub(dialog)
+                                             dialog.cmb_Class.SelectedIndex = 1
+                                             Ui.Click(dialog, "btn_Find_Click", dialog.btn_Find)
+                                         End Sub)
+        Scan("F000000006")
+        Scan("101")
+
+        Assert.Equal("*クラス貸出*", m_Desk.txt_Simei.Text)
+        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 0 AND 学年 = 3 AND クラス = '2' AND 登録番号 = 101"))
+    End Sub
+
+    <Fact>
+    Public Sub FindsABorrowerByName()
+        OpenDesk()
+        Ui.WhenShown(Of frm_Etc_UserSearch)(Sub(dialog)
+                                                dialog.txt_NameMeibo.Text = "ヤマダ"
+                                                Ui.Click(dialog, "btn_Search_Click", dialog.btn_Search)
+                                                Ui.Click(dialog, "btn_Find_Click", dialog.btn_Find)
+                                            End Sub)
+        Ui.Click(m_Desk, "btn_Search2_Click", m_Desk.btn_Search2)
+
+        Assert.Equal("1000001", m_Desk.txt_GuestCode.Text)
+        Assert.Equal("やまだ　たろう", m_Desk.txt_Simei.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ExtendsAndCancelsALoanFromTheHistory()
+        OpenDesk()
+        Scan("1000001")
+        Scan("101")
+        Dim due As Date = CDate(Db.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出"))
+        m_Desk.dgHistory.CurrentCell = New DataGridCell(0, m_Desk.m_tblRental.Columns.Count - 3)
+        Ui.Click(m_Desk, "dgHistory_Click", m_Desk.dgHistory)
+
+        Dim extended As Date = CDate(Db.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出"))
+        Assert.InRange(extended, due.AddDays(7), due.AddDays(10))
+        Assert.Equal("やまだ　たろうさんのへんきゃく日をのばしました。", m_Desk.Mssage.Text)
+
+        m_Desk.dgHistory.CurrentCell = New DataGridCell(0, m_Desk.m_tblRental.Columns.Count - 2)
+        Ui.Click(m_Desk, "dgHistory_Click", m_Desk.dgHistory)
+        Assert.Equal(0, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出"))
+    End Sub
+
+    <Fact>
+    Public Sub NextLoanTakesTheChosenLoanDateAndDueDate()
+        OpenDesk()
+        Scan("1000001")
+        Ui.Click(m_Desk, "Button1_Click", m_Desk.Button1)
+        m_Desk.dtp_Now.Value = Today.AddDays(-2)
+        Scan("F000000005")
+        m_Desk.dtp_HenkouYotei.Value = Today.AddDays(30)
+        Dim due As Date = m_Desk.dtp_HenkouYotei.Value
+        Scan("101")
+
+        Assert.Equal(Today.AddDays(-2), Db.Scalar("SELECT 貸出年月日 FROM Ｔ＿貸出"))
+        Assert.Equal(due, Db.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出"))
+        Assert.InRange(due, Today.AddDays(30), Today.AddDays(33))
+    End Sub
+
+    <Fact>
+    Public Sub ShowsTheBorrowersReservations()
+        Db.Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, 2, 1000001)", Now.AddDays(-1))
+        OpenDesk()
+        Scan("1000001")
+        Dim popup As Form2 = Ui.OpenForm(Of Form2)()
+
+        Assert.Contains("はらぺこあおむし", IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "Database", "Yoyaku.html"), System.Text.Encoding.GetEncoding("Shift_JIS")))
+    End Sub
+
+    <Fact>
+    Public Sub UndoesTheLastLoanAndTheLastReturn()
+        Db.Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, 1, 1000001)", Now.AddDays(-1))
+        OpenDesk()
+        Scan("1000001")
+        Scan("101")
+        Assert.Equal(0, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿予約"))
+        Scan("F000000004")
+
+        Assert.Equal(0, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出"))
+        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿予約 WHERE 生徒番号 = 1000001 AND ID = 1"))
+        Assert.Equal("やまだ　たろうさんの貸出を取り消しました。", m_Desk.Mssage.Text)
+
+        Scan("1000001")
+        Scan("201")
+        Scan("F000000002")
+        Scan("201")
+        Scan("F000000004")
+        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 登録番号 = 201 AND 貸出中フラグ = 1 AND 返却年月日 IS NULL"))
     End Sub
 
 End Class

@@ -2,8 +2,8 @@
 Public Class StartTests
 
     Public Sub New()
-        Db.Reset()
         Ui.Reset()
+        Db.Reset()
     End Sub
 
     <Fact>

@@ -94,7 +94,7 @@ Public Module Db
     ''' 帯出禁止), 4 ねないこだれだ (401, 除籍).
     ''' </summary>
     Public Sub Reset()
-        For Each table As String In {"Ｔ＿貸出", "Ｔ＿予約", "Ｔ＿予約ランク", "Ｔ＿個人別読書実績", "Ｔ＿図書", "Ｔ＿図書詳細", "Ｔ＿生徒"}
+        For Each table As String In {"Ｔ＿貸出", "Ｔ＿予約", "Ｔ＿予約ランク", "Ｔ＿個人別読書実績", "Ｔ＿休館日マスタ", "Ｔ＿図書", "Ｔ＿図書詳細", "Ｔ＿生徒"}
             Exec("DELETE FROM " & table)
         Next
         KanendoExec("DELETE FROM Ｔ＿貸出")
@@ -148,7 +148,17 @@ Public Module Ui
     Public ReadOnly Messages As New List(Of String)
     ''' <summary>The answer given to the next message boxes.</summary>
     Public Answer As DialogResult = DialogResult.OK
+    Private ReadOnly m_Pending As New List(Of Func(Of Form, Boolean))
     Private WithEvents m_Watch As Timer
+
+    ''' <summary>What a user does in the next dialog of type T (a form the program shows modally).</summary>
+    Public Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
+        m_Pending.Add(Function(f As Form)
+                          If TypeOf f IsNot T OrElse Not f.Visible Then Return False
+                          action(DirectCast(f, T))
+                          Return True
+                      End Function)
+    End Sub
 
     ''' <summary>Closes every form and starts watching for message boxes afresh.</summary>
     Public Sub Reset()
@@ -157,10 +167,11 @@ Public Module Ui
         Next
         Application.DoEvents()
         Messages.Clear()
+        m_Pending.Clear()
         Answer = DialogResult.OK
-        If m_Watch Is Nothing Then
-            m_Watch = New Timer With {.Interval = 100, .Enabled = True}
-        End If
+        ' A new watch on the thread that runs this test, whose message loop drives it.
+        If m_Watch IsNot Nothing Then m_Watch.Dispose()
+        m_Watch = New Timer With {.Interval = 100, .Enabled = True}
     End Sub
 
     ''' <summary>Answers a message box left open, as a user would, and records its text.</summary>
@@ -170,6 +181,9 @@ Public Module Ui
                 Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
                 f.DialogResult = Answer
             End If
+            For Each pending As Func(Of Form, Boolean) In m_Pending.ToList()
+                If pending(f) Then m_Pending.Remove(pending)
+            Next
         Next
     End Sub
 
