@@ -20,10 +20,7 @@ Public Class LendingDeskTests
 
     ''' <summary>Scans a code into the single code box, as the barcode reader does.</summary>
     Private Sub Scan(ByVal code As String)
-        m_Desk.txt_AllCode.Text = code
-        Ui.Raise(m_Desk, "txt_AllCode_Validating", m_Desk.txt_AllCode, New CancelEventArgs)
-        Ui.Raise(m_Desk, "txt_AllCode_Validated", m_Desk.txt_AllCode, EventArgs.Empty)
-        Application.DoEvents()
+        Enter(m_Desk.txt_AllCode, "txt_AllCode", code)
     End Sub
 
     <Fact>
