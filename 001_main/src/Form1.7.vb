@@ -367,6 +367,8 @@ Partial Public Class Form1
             cnn.Dispose()
         End Try
 
+        ' Bound afresh: Mono's DataGrid shows no rows that Fill adds to a table it already shows.
+        Grid_Search.DataSource = Nothing
         Grid_Search.SetDataBinding(dtSet, "検索")
         Label7.Visible = True
         Label9.Visible = True
