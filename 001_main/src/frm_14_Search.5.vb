@@ -190,6 +190,8 @@ Partial Public Class frm_14_Search
             da.Fill(dtSet, "検索")
             Me.tblSearch = dtSet.Tables("検索")
 
+            ' Bound afresh: Mono's DataGrid shows no rows that Fill adds to a table it already shows.
+            Me.Grid_Search.DataSource = Nothing
             Me.Grid_Search.SetDataBinding(dtSet, "検索")
 
             If Me.tblSearch.Rows.Count > 0 Then

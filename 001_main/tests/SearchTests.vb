@@ -67,3 +67,38 @@ Public Class SearchTests
     End Sub
 
 End Class
+
+''' <summary>The staff's book search (Mode other than 0) and what it opens.</summary>
+Public Class StaffSearchTests
+
+    Private m_Search As frm_14_Search
+
+    Public Sub New()
+        Ui.Reset()
+        Db.Reset()
+        Config.SetSwitch("Mode", "1")
+        Dim menu As frm_01_Main = Global.main.My.MyProject.Forms.frm_01_Main
+        menu.Show()
+        Ui.Click(menu, "Lbl_2_Click", menu.Lbl_2)
+        m_Search = Ui.OpenForm(Of frm_14_Search)()
+    End Sub
+
+    <Fact>
+    Public Sub FindsBooksByItemsJoinedWithAndOr()
+        Dim found As New List(Of String)
+        For Each query As String() In {New String() {"ぐり", "エリック", "and"}, New String() {"ぐり", "エリック", "or"}, New String() {"ぐりぐら", "", "あいまい"}}
+            m_Search.cob_item1.Text = "書名"
+            m_Search.txt_start1.Text = query(0)
+            m_Search.cob_item2.Text = If(query(1) = "", "", "著者名")
+            m_Search.txt_start2.Text = query(1)
+            m_Search.lbl_and.Checked = query(2) = "and"
+            m_Search.lbl_or.Checked = query(2) = "or"
+            m_Search.CheckBox1.Checked = query(2) = "あいまい"
+            Ui.Click(m_Search, "but_search_Click", m_Search.but_search)
+            found.Add(Ui.ShownRows(m_Search.Grid_Search) & ":" & String.Join(",", m_Search.tblSearch.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名"))).OrderBy(Function(t) t)))
+        Next
+
+        Assert.Equal({"0:", "2:ぐりとぐら,はらぺこあおむし", "1:ぐりとぐら"}, found)
+    End Sub
+
+End Class

@@ -16,11 +16,19 @@ Public NotInheritable Class LibraryServer
 
     Private ReadOnly m_Process As Process
 
+    ''' <summary>The folder of the repository.</summary>
+    Public Shared ReadOnly Property Root As String
+        Get
+            Dim folder As String = AppContext.BaseDirectory
+            Do Until File.Exists(Path.Combine(folder, "SchoolLibrary.slnx"))
+                folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
+            Loop
+            Return folder
+        End Get
+    End Property
+
     Public Sub New()
-        Dim root As String = AppContext.BaseDirectory
-        Do Until File.Exists(Path.Combine(root, "SchoolLibrary.slnx"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
+        Dim root As String = LibraryServer.Root
         Dim configuration As String = New DirectoryInfo(AppContext.BaseDirectory).Parent.Name
         Dim server As String = Path.Combine(root, "stubs", "SqlServerStandIn", "bin", configuration, "net10.0", "SqlServerStandIn.dll")
         Dim schema As String = Path.Combine(root, "001_main", "src", "Schema", "SchoolLibrary.sql")
@@ -166,6 +174,7 @@ Public Module Ui
             f.Close()
         Next
         Application.DoEvents()
+        Config.Reset()
         Messages.Clear()
         m_Pending.Clear()
         Answer = DialogResult.OK
@@ -199,10 +208,35 @@ Public Module Ui
         Application.DoEvents()
     End Sub
 
+    ''' <summary>How many rows a grid draws (Mono's DataGrid keeps its own row list).</summary>
+    Public Function ShownRows(ByVal grid As DataGrid) As Integer
+        Return DirectCast(GetType(DataGrid).GetField("rows", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(grid), Array).Length
+    End Function
+
     ''' <summary>The newest open form of type T.</summary>
     Public Function OpenForm(Of T As Form)() As T
         Application.DoEvents()
         Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+End Module
+
+''' <summary>The program's switches in SpJrConfig.xml beside it, as shipped unless a test changes them.</summary>
+Public Module Config
+
+    Public Sub SetSwitch(ByVal name As String, ByVal value As String)
+        Dim settings As New XmlDocument
+        settings.Load(FileName())
+        settings.DocumentElement(name).InnerText = value
+        settings.Save(FileName())
+    End Sub
+
+    Public Sub Reset()
+        File.Copy(Path.Combine(LibraryServer.Root, "001_main", "src", "SpJrConfig.xml"), FileName(), True)
+    End Sub
+
+    Private Function FileName() As String
+        Return Path.Combine(Application.StartupPath, "SpJrConfig.xml")
     End Function
 
 End Module
