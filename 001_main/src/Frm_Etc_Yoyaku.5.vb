@@ -190,10 +190,10 @@ Partial Public Class frm_Etc_Yoyaku
             Return
         End If
 
-        ' With the 15 columns built in YoyakuBookSerch this is index 10. Every offset in this
-        ' handler counts back from Columns.Count, so adding, removing or reordering a column there
-        ' moves all of them.
-        If Grid_Yoyaku.CurrentCell.ColumnNumber = (tblYoyaku.Columns.Count - 5) Then
+        ' The 取消 cell is the eighth grid column (CreateStyle); with the 15 columns built in
+        ' YoyakuBookSerch that is Count-8. Every offset in this handler counts back from
+        ' Columns.Count, so adding, removing or reordering a column there moves all of them.
+        If Grid_Yoyaku.CurrentCell.ColumnNumber = (tblYoyaku.Columns.Count - 8) Then
 
             ' Count-13 is index 2 (ID), Count-10 is index 5 (生徒番号) and Count-14 is index 1 (予約日).
             ' These three values are the key that both deletes below match on.

@@ -66,6 +66,9 @@ Partial Public Class frm_14_Search
         Dim Cn As New SqlConnection
         Dim sImagePath As String = Replace(ImagePath, "'", "''")
 		
+        ' Unbound while it is refilled: Mono's DataGrid neither shows the rows Fill adds to a table it
+        ' already shows nor keeps its current cell when they are cleared.
+        Me.Grid_Search.DataSource = Nothing
 		Me.tblSearch.Rows.Clear()
         If Me.tblSearch.Columns.Count = 0 Then
 		Me.tblSearch.Clear()
@@ -190,8 +193,6 @@ Partial Public Class frm_14_Search
             da.Fill(dtSet, "検索")
             Me.tblSearch = dtSet.Tables("検索")
 
-            ' Bound afresh: Mono's DataGrid shows no rows that Fill adds to a table it already shows.
-            Me.Grid_Search.DataSource = Nothing
             Me.Grid_Search.SetDataBinding(dtSet, "検索")
 
             If Me.tblSearch.Rows.Count > 0 Then

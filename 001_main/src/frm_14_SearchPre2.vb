@@ -33,9 +33,16 @@ Public Class frm_14_SearchPre2
         Controls.Add(btn_Print)
     End Sub
 
-    Private Sub frm_14_SearchPre2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    ''' <summary>Reads the list each time the form is shown, since it is shown through its default instance.</summary>
+    Private Sub frm_14_SearchPre2_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        If Not Visible Then Return
+        m_Rows.Clear()
         Dim xml As New System.Xml.XmlDocument
-        xml.Load(Application.StartupPath & "\Database\Kensaku2.xml ")
+        ' Read through file IO under the exact name frm_14_Search saved (XmlDocument.Load would
+        ' drop the trailing space of the name, which only Windows drops as well).
+        Using list As IO.Stream = IO.File.OpenRead(Application.StartupPath & "\Database\Kensaku2.xml ")
+            xml.Load(list)
+        End Using
         m_Count = xml.DocumentElement("件数").InnerText
         For Each book As System.Xml.XmlNode In xml.DocumentElement.SelectNodes("Kensaku")
             Dim row(m_Columns.Length - 1) As String
@@ -45,6 +52,7 @@ Public Class frm_14_SearchPre2
             m_Rows.Add(row)
         Next
         PrintPreviewControl1.Document = PrintDocument1
+        PrintPreviewControl1.InvalidatePreview()
     End Sub
 
     Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs) Handles PrintDocument1.BeginPrint
@@ -85,11 +93,6 @@ Public Class frm_14_SearchPre2
 
     Private Sub btn_Close_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Close.Click
         Close()
-    End Sub
-
-    ' The form is shown through its default instance; disposing it makes the next 印刷 read the list afresh.
-    Private Sub frm_14_SearchPre2_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
-        Dispose()
     End Sub
 
 End Class

@@ -395,6 +395,14 @@ Partial Public Class frm_Etc_Yoyaku
         myGridStyleCol50.ReadOnly = True
         myGridTableStyle.GridColumnStyles.Add(myGridStyleCol50)
 
+        '列スタイル 取消: the Delete.jpg cell that cancels the row's reservation
+        Dim myGridStyleColDelete As New DataGridImageTextBoxColumn
+        myGridStyleColDelete.HeaderText = "取消"
+        myGridStyleColDelete.MappingName = "取消"
+        myGridStyleColDelete.Width = 60
+        myGridStyleColDelete.Alignment = HorizontalAlignment.Center
+        myGridTableStyle.GridColumnStyles.Add(myGridStyleColDelete)
+
         myGridTableStyle.AlternatingBackColor = System.Drawing.Color.Lavender
         myGridTableStyle.GridLineColor = System.Drawing.Color.SlateGray
         '明細グリッドスタイル設定

@@ -7,6 +7,9 @@ Partial Public Class frm_Etc_Yoyaku
     ''' shows the full exception text and keeps any rows added before the failure.
     ''' </summary>
     Private Sub YoyakuSearch()
+        ' Unbound while it is refilled: Mono's DataGrid loses its current cell when the rows of a
+        ' table it shows are cleared and added one by one.
+        Grid_Yoyaku.DataSource = Nothing
         Me.tblYoyaku.Rows.Clear()
 
         Dim StrSQL As String
@@ -230,6 +233,7 @@ Partial Public Class frm_Etc_Yoyaku
         Finally
             If Not oDataReader Is Nothing Then oDataReader.Close()
             If Not oConn Is Nothing Then oConn.Close()
+            Grid_Yoyaku.DataSource = tblYoyaku
         End Try
     End Sub
 

@@ -23,16 +23,27 @@ Public Class SearchTests
         Next
     End Sub
 
+    ''' <summary>Starts the children's search, types words into one of its boxes and searches.</summary>
+    Private Function SearchFor(ByVal box As String, ByVal words As String) As Form1
+        Dim search As Form1 = OpenSearch(Of Form1)()
+        Ui.Raise(search, box & "_GotFocus", search.Controls.Find(box, True)(0), EventArgs.Empty)
+        Type(search, words)
+        Ui.Click(search, "M_Serach_Click", search.but_search)
+        Return search
+    End Function
+
+    ''' <summary>The book detail page that the detail screens write and show.</summary>
+    Friend Shared Function DetailPage() As String
+        Return IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "Database", "BookID_Detail.html"), System.Text.Encoding.GetEncoding(932))
+    End Function
+
     Private Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
 
     <Fact>
     Public Sub ChildrenFindBooksWithTheOnScreenKeyboard()
-        Dim search As Form1 = OpenSearch(Of Form1)()
-        Ui.Raise(search, "txt_Syomei_GotFocus", search.txt_Syomei, EventArgs.Empty)
-        Type(search, "あおむし")
-        Ui.Click(search, "M_Serach_Click", search.but_search)
+        Dim search As Form1 = SearchFor("txt_Syomei", "あおむし")
 
         Assert.Equal("はらぺこあおむし", search.tblSearch.Rows(0)("書名"))
         Assert.EndsWith("Zoom.bmp", CStr(search.tblSearch.Rows(0)("詳細")))
@@ -41,10 +52,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub ChosenSortOrderIsKeptAndApplied()
-        Dim search As Form1 = OpenSearch(Of Form1)()
-        Ui.Raise(search, "txt_KeyWord_GotFocus", search.txt_KeyWord, EventArgs.Empty)
-        Type(search, "こ")
-        Ui.Click(search, "M_Serach_Click", search.but_search)
+        Dim search As Form1 = SearchFor("txt_KeyWord", "こ")
         search.cob_Narabi1.SelectedIndex = 2
         Ui.Click(search, "but_Decision_Click", search.but_Decision)
 
@@ -56,14 +64,21 @@ Public Class SearchTests
 
     <Fact>
     Public Sub ChildrenFindNothingForAWordNoBookHas()
-        Dim search As Form1 = OpenSearch(Of Form1)()
-        Ui.Raise(search, "txt_KeyWord_GotFocus", search.txt_KeyWord, EventArgs.Empty)
-        Type(search, "かめ")
-        Ui.Click(search, "M_Serach_Click", search.but_search)
+        Dim search As Form1 = SearchFor("txt_KeyWord", "かめ")
 
         Assert.Equal(0, search.tblSearch.Rows.Count)
         Assert.Equal("本のかず　-　[なし]", search.Grid_Search.CaptionText)
         Assert.Equal({"じょうけんにあう本は、ありません"}, Ui.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub ChildrenSeeABooksDetail()
+        Dim search As Form1 = SearchFor("txt_Syomei", "あおむし")
+        Ui.WhenShown(Of frm_Etc_BookID_Detail3)(Sub(dialog) Ui.Click(dialog, "Btn_Exit_Click", dialog.Btn_Exit))
+        search.Grid_Search.CurrentCell = New DataGridCell(0, search.tblSearch.Columns.Count - 4)
+        Application.DoEvents()
+
+        Assert.Contains("はらぺこあおむし", DetailPage())
     End Sub
 
 End Class
@@ -99,6 +114,95 @@ Public Class StaffSearchTests
         Next
 
         Assert.Equal({"0:", "2:ぐりとぐら,はらぺこあおむし", "1:ぐりとぐら"}, found)
+    End Sub
+
+    ''' <summary>Searches one title and clicks a cell of the first book of the list.</summary>
+    Private Sub ClickCellOf(ByVal title As String, ByVal fromRight As Integer)
+        m_Search.cob_item1.Text = "書名"
+        m_Search.txt_start1.Text = title
+        Ui.Click(m_Search, "but_search_Click", m_Search.but_search)
+        m_Search.Grid_Search.CurrentCell = New DataGridCell(0, m_Search.tblSearch.Columns.Count - fromRight)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Scans or types a borrower number into the reservation screen and presses Enter.</summary>
+    Private Shared Sub Reserve(ByVal dialog As frm_Etc_Yoyaku, ByVal borrower As String)
+        dialog.ActiveControl = dialog.txt_Code
+        dialog.txt_Code.Text = borrower
+        Ui.Raise(dialog, "frm_Etc_Yoyaku_KeyPress", dialog, New KeyPressEventArgs(ChrW(13)))
+    End Sub
+
+    ''' <summary>Clicks the 予約 cell of a title and reserves it for a borrower.</summary>
+    Private Sub ReserveTitle(ByVal title As String, ByVal borrower As String)
+        Ui.WhenShown(Of frm_Etc_Yoyaku)(Sub(dialog)
+                                            Reserve(dialog, borrower)
+                                            Ui.Click(dialog, "but_Close_Click", dialog.but_Close)
+                                        End Sub)
+        ClickCellOf(title, 4)
+    End Sub
+
+    <Fact>
+    Public Sub ReservesABookByBorrowerNumber()
+        ReserveTitle("ぐり", "1000001")
+
+        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿予約 WHERE ID = 1 AND 生徒番号 = 1000001"))
+        Assert.Empty(Ui.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub ShowsABooksDetailWithItsLoans()
+        Db.Exec("INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 学科, 学年, クラス, 貸出中フラグ, 貸出年月日, 返却予定日) VALUES (101, 1000001, '', 3, '2', 1, @p0, @p1)", Today, Today.AddDays(7))
+        Ui.WhenShown(Of frm_Etc_BookID_Detail)(Sub(dialog) Ui.Click(dialog, "Btn_Exit_Click", dialog.Btn_Exit))
+        ClickCellOf("ぐり", 3)
+
+        Dim page As String = SearchTests.DetailPage()
+        Assert.Contains("ぐりとぐら", page)
+        Assert.Contains("貸出中", page)
+    End Sub
+
+    <Fact>
+    Public Sub PreviewsTheListForPrinting()
+        Dim previewed As New List(Of String)
+        Ui.WhenShown(Of frm_14_SearchPre2)(Sub(preview)
+                                               previewed.Add(preview.m_Count)
+                                               previewed.AddRange(preview.m_Rows.Select(Function(r) String.Join("/", r)))
+                                               Ui.Click(preview, "btn_Close_Click", preview.btn_Close)
+                                           End Sub)
+        m_Search.cob_item1.Text = "書名"
+        m_Search.txt_start1.Text = "ぐり"
+        Ui.Click(m_Search, "but_search_Click", m_Search.but_search)
+        Ui.Click(m_Search, "M_Button1_Click", m_Search.M_Button1)
+
+        Assert.Equal({"2冊", "ぐりとぐら/なかがわ　りえこ/101/913ナ///貸出可能/", "ぐりとぐら/なかがわ　りえこ/102/913ナ///貸出可能/"}, previewed)
+    End Sub
+
+    <Fact>
+    Public Sub CancelsAReservation()
+        Db.Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, 1, 1000001), (@p0, 1, 1000002)", Now.AddDays(-1))
+        Ui.Answer = DialogResult.Yes
+        Ui.WhenShown(Of frm_Etc_Yoyaku)(Sub(dialog)
+                                            Dim row As Integer = dialog.tblYoyaku.Rows.IndexOf(dialog.tblYoyaku.Select("生徒番号 = '1000002'")(0))
+                                            Dim columns As GridColumnStylesCollection = dialog.Grid_Yoyaku.TableStyles(0).GridColumnStyles
+                                            dialog.Grid_Yoyaku.CurrentCell = New DataGridCell(row, columns.IndexOf(columns("取消")))
+                                            Ui.Click(dialog, "but_Close_Click", dialog.but_Close)
+                                        End Sub)
+        ClickCellOf("ぐり", 4)
+
+        Assert.Equal({"取り消してよろしいですか？"}, Ui.Messages)
+        Assert.Equal(1000001.0, Db.Scalar("SELECT 生徒番号 FROM Ｔ＿予約"))
+    End Sub
+
+    <Theory>
+    <InlineData("1", "1000001", "この本はすでに予約されています。")>
+    <InlineData("2,3,4", "1000002", "予約されている可能冊数を超過しています")>
+    Public Sub RefusesAReservation(ByVal reservedTitles As String, ByVal borrower As String, ByVal message As String)
+        For Each title As String In reservedTitles.Split(","c)
+            Db.Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, @p1, @p2)", Now.AddDays(-1), CInt(title), CDbl(borrower))
+        Next
+        ReserveTitle("ぐり", borrower)
+
+        Assert.Equal({message}, Ui.Messages)
+        Assert.Equal(reservedTitles.Split(","c).Length, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿予約"))
     End Sub
 
 End Class

@@ -138,12 +138,12 @@ Public Module Db
     End Sub
 
     Private Sub AddTitle(ByVal id As Integer, ByVal title As String, ByVal kana As String, ByVal author As String)
-        Exec("INSERT INTO Ｔ＿図書詳細 (ID, 書名, 書名かな, 著者名, 出版社, ISBN, 内容紹介) VALUES (@p0, @p1, @p2, @p3, 'こどもの本社', '', '')",
+        Exec("INSERT INTO Ｔ＿図書詳細 (ID, 書名, 書名かな, 著者名, 出版社, 版年, 頁数, 本体価格, ISBN, 内容紹介) VALUES (@p0, @p1, @p2, @p3, 'こどもの本社', 1990, '32', 1000, '', '')",
              id, title, kana, author)
     End Sub
 
     Private Sub AddCopy(ByVal no As Double, ByVal id As Integer, ByVal notOut As Integer, ByVal withdrawn As Integer)
-        Exec("INSERT INTO Ｔ＿図書 (登録番号, ID, 請求番号, 分類記号, 帯出禁止フラグ, 除籍フラグ, 不明図書フラグ) VALUES (@p0, @p1, '913ナ', '913', @p2, @p3, 0)",
+        Exec("INSERT INTO Ｔ＿図書 (登録番号, ID, 請求番号, 分類記号, 受入日, 帯出禁止フラグ, 除籍フラグ, 不明図書フラグ) VALUES (@p0, @p1, '913ナ', '913', '2020/04/01', @p2, @p3, 0)",
              no, id, notOut, withdrawn)
     End Sub
 
@@ -159,11 +159,14 @@ Public Module Ui
     Private ReadOnly m_Pending As New List(Of Func(Of Form, Boolean))
     Private WithEvents m_Watch As Timer
 
-    ''' <summary>What a user does in the next dialog of type T (a form the program shows modally).</summary>
+    ''' <summary>
+    ''' What a user does in the next dialog of type T (a form the program shows modally). It runs
+    ''' from the dialog's message loop, where the watch can still answer its message boxes.
+    ''' </summary>
     Public Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
         m_Pending.Add(Function(f As Form)
                           If TypeOf f IsNot T OrElse Not f.Visible Then Return False
-                          action(DirectCast(f, T))
+                          f.BeginInvoke(New Action(Sub() action(DirectCast(f, T))))
                           Return True
                       End Function)
     End Sub
@@ -228,11 +231,20 @@ Public Module Config
         Dim settings As New XmlDocument
         settings.Load(FileName())
         settings.DocumentElement(name).InnerText = value
+        ReleaseReaders()
         settings.Save(FileName())
     End Sub
 
     Public Sub Reset()
+        ReleaseReaders()
         File.Copy(Path.Combine(LibraryServer.Root, "001_main", "src", "SpJrConfig.xml"), FileName(), True)
+    End Sub
+
+    ' The forms read the file to its end without closing their reader; the file is shared
+    ' again once those readers are collected.
+    Private Sub ReleaseReaders()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 
     Private Function FileName() As String
