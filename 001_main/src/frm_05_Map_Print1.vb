@@ -28,7 +28,11 @@ Public Class frm_05_Map_Print1
 
         ' Clears any document left in the viewer before a new sheet is built.
         ViewerControl1.Clear()
-        xml.Load(Application.StartupPath & "\Database\Map_Print.xml ")
+        ' Read through file IO under the exact name frm_05_Map saved (XmlDocument.Load would drop
+        ' the trailing space of the name, which only Windows drops as well).
+        Using list As IO.Stream = IO.File.OpenRead(Application.StartupPath & "\Database\Map_Print.xml ")
+            xml.Load(list)
+        End Using
 
         Dim nodes1 As System.Xml.XmlNodeList = xml.SelectNodes("/MAP")
 

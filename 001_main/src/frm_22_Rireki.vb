@@ -417,7 +417,8 @@ Public Class frm_22_Rireki
         tStyle.GridLineColor = Color.SlateGray
         'グリットにデータテーブルを設定する
         DG_Rireki.DataSource = tblRireki
-        DG_Rireki.TableStyles.Add(tStyle)
+        ' Already added above: Mono's DataGrid refuses the same style twice, where Windows lists it again.
+        If Not DG_Rireki.TableStyles.Contains(tStyle) Then DG_Rireki.TableStyles.Add(tStyle)
         DG_Rireki.CaptionVisible = False
         DG_Rireki.ParentRowsVisible = False
         DG_Rireki.GridLineColor = Color.SlateGray
@@ -549,7 +550,8 @@ Public Class frm_22_Rireki
 
         DG_Rireki.DataSource = tblRireki
         'グリットにデータテーブルを設定する
-        DG_Rireki.TableStyles.Add(tStyle)
+        ' Already added above: Mono's DataGrid refuses the same style twice, where Windows lists it again.
+        If Not DG_Rireki.TableStyles.Contains(tStyle) Then DG_Rireki.TableStyles.Add(tStyle)
         DG_Rireki.CaptionVisible = False
         DG_Rireki.ParentRowsVisible = False
         DG_Rireki.TableStyles.Item(0).RowHeaderWidth = 25
