@@ -3,4 +3,6 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export LANG=ja_JP.UTF-8 MONO_IOMAP=all
-xvfb-run -a dotnet test SchoolLibrary.slnx
+# dotnet test builds only the test projects and what they reference: the rest is built first.
+dotnet build SchoolLibrary.slnx
+xvfb-run -a dotnet test SchoolLibrary.slnx --no-build
