@@ -1499,54 +1499,9 @@ Public Class frm_25_Kojinn
 
     End Sub
 
+    ''' <summary>True when CD有無 of Ｔ＿基本情報 is 1 (the rule MC.Ctr.GetCD_FLG holds).</summary>
     Public Function GetCD_FLG() As Boolean
-
-
-        Dim ret As Boolean
-        Dim sqlSelect As String
-        Dim sqlConn As New SqlConnection
-        Dim sqlComm As New SqlCommand
-        Dim sqlReader As SqlDataReader = Nothing
-
-        'CD有無の取得
-        sqlSelect = "SELECT CD有無 "
-        sqlSelect = sqlSelect + "FROM Ｔ＿基本情報"
-
-        Try
-            sqlConn.ConnectionString = Connection
-            sqlComm.Connection = sqlConn
-            sqlComm.CommandText = sqlSelect
-            sqlConn.Open()
-
-            sqlReader = sqlComm.ExecuteReader()
-            'データセットの取得 **************************************************
-            sqlReader.Read()
-
-            ' Only the first row of Ｔ＿基本情報 is read, and CD有無 = 1 gives True. With an empty table
-            ' the column read fails, and the Catch turns that into False.
-            If sqlReader("CD有無") = 1 Then
-                ret = True
-            Else
-                ret = False
-            End If
-
-        Catch ex As Exception
-            ret = False
-
-        Finally
-
-            If sqlReader IsNot Nothing Then
-                sqlReader.Close()
-            End If
-
-            If sqlConn IsNot Nothing Then
-                sqlConn.Close()
-            End If
-
-        End Try
-
-        Return ret
-
+        Return MC.Ctr.GetCD_FLG()
     End Function
 
     ''' <summary>
