@@ -12,10 +12,7 @@ Public Class LendingDeskTests
 
     ''' <summary>Starts the program and opens the desk from the main menu.</summary>
     Private Sub OpenDesk()
-        Dim menu As frm_01_Main = Global.main.My.MyProject.Forms.frm_01_Main
-        menu.Show()
-        Ui.Click(menu, "Lbl_1_Click", menu.Lbl_1)
-        m_Desk = Ui.OpenForm(Of frm_21_Rental)()
+        m_Desk = Ui.FromMenu(Of frm_21_Rental)("Lbl_1")
     End Sub
 
     ''' <summary>Scans a code into the single code box, as the barcode reader does.</summary>

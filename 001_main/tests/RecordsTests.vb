@@ -6,14 +6,6 @@ Public Class RecordsTests
         Db.Reset()
     End Sub
 
-    ''' <summary>Starts the program and clicks a menu entry.</summary>
-    Private Function Open(Of T As Form)(ByVal entry As String) As T
-        Dim menu As frm_01_Main = Global.main.My.MyProject.Forms.frm_01_Main
-        menu.Show()
-        Ui.Click(menu, entry & "_Click", menu.Controls.Find(entry, True)(0))
-        Return Ui.OpenForm(Of T)()
-    End Function
-
     ''' <summary>Types a number into a box and presses Enter, as the barcode reader does.</summary>
     Private Sub Scan(ByVal screen As Form, ByVal box As TextBox, ByVal handler As String, ByVal code As String)
         box.Text = code
@@ -32,7 +24,7 @@ Public Class RecordsTests
         Loan(101, 1000001, Today.AddDays(-20), Today.AddDays(-13), Nothing)
         Loan(201, 1000001, Today.AddDays(-2), Today.AddDays(5), Nothing)
         Loan(301, 1000001, Today.AddDays(-40), Today.AddDays(-33), Today.AddDays(-35))
-        Dim record As frm_25_Kojinn = Open(Of frm_25_Kojinn)("Lbl_3")
+        Dim record As frm_25_Kojinn = Ui.FromMenu(Of frm_25_Kojinn)("Lbl_3")
         record.txt_Date1.Text = Today.AddDays(-60).ToString("yyyy/MM/dd")
         Scan(record, record.txt_SeitoNo, "txt_SeitoNo_KeyPress", "1000001")
 
@@ -51,7 +43,7 @@ Public Class RecordsTests
     <InlineData("Lbl_3", "txt_SeitoNo", "txt_SeitoNo_KeyPress", "1000009")>
     <InlineData("Lbl_4", "txt_TourokuNo", "TextBox4_KeyPress", "109")>
     Public Sub SaysAnUnknownNumberIsWrong(ByVal entry As String, ByVal box As String, ByVal handler As String, ByVal code As String)
-        Dim screen As Form = Open(Of Form)(entry)
+        Dim screen As Form = Ui.FromMenu(Of Form)(entry)
         Scan(screen, DirectCast(screen.Controls.Find(box, True)(0), TextBox), handler, code)
 
         Assert.Equal({"にゅうりょくされたばんごうが、まちがっています。"}, Ui.Messages)
@@ -63,7 +55,7 @@ Public Class RecordsTests
         Loan(101, 1000001, Today.AddDays(-20), Today.AddDays(-13), Today.AddDays(-15))
         Loan(101, 1000002, Today.AddDays(-2), Today.AddDays(5), Nothing)
         Loan(102, 2000001, Today.AddDays(-2), Today.AddDays(12), Nothing)
-        Dim history As frm_22_Rireki = Open(Of frm_22_Rireki)("Lbl_4")
+        Dim history As frm_22_Rireki = Ui.FromMenu(Of frm_22_Rireki)("Lbl_4")
         history.txt_Date1.Text = Today.AddDays(-60).ToString("yyyy/MM/dd")
         Scan(history, history.txt_TourokuNo, "TextBox4_KeyPress", "101")
 
@@ -78,7 +70,7 @@ Public Class RecordsTests
         For i As Integer = 1 To books
             Loan(101, 1000001, Today, Today.AddDays(7), Today)
         Next
-        Dim map As frm_05_Map = Open(Of frm_05_Map)("Lbl_5")
+        Dim map As frm_05_Map = Ui.FromMenu(Of frm_05_Map)("Lbl_5")
         map.txt_No.Text = "1000001"
         Ui.Raise(map, "txt_No_Validated", map.txt_No, EventArgs.Empty)
         Application.DoEvents()

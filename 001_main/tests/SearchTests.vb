@@ -6,14 +6,6 @@ Public Class SearchTests
         Db.Reset()
     End Sub
 
-    ''' <summary>Starts the program and opens the search from the main menu.</summary>
-    Private Function OpenSearch(Of T As Form)() As T
-        Dim menu As frm_01_Main = Global.main.My.MyProject.Forms.frm_01_Main
-        menu.Show()
-        Ui.Click(menu, "Lbl_2_Click", menu.Lbl_2)
-        Return Ui.OpenForm(Of T)()
-    End Function
-
     ''' <summary>Presses the keys of the children's on-screen keyboard.</summary>
     Private Sub Type(ByVal search As Form1, ByVal text As String)
         For Each c As Char In text
@@ -25,7 +17,7 @@ Public Class SearchTests
 
     ''' <summary>Starts the children's search, types words into one of its boxes and searches.</summary>
     Private Function SearchFor(ByVal box As String, ByVal words As String) As Form1
-        Dim search As Form1 = OpenSearch(Of Form1)()
+        Dim search As Form1 = Ui.FromMenu(Of Form1)("Lbl_2")
         Ui.Raise(search, box & "_GotFocus", search.Controls.Find(box, True)(0), EventArgs.Empty)
         Type(search, words)
         Ui.Click(search, "M_Serach_Click", search.but_search)
@@ -92,10 +84,7 @@ Public Class StaffSearchTests
         Ui.Reset()
         Db.Reset()
         Config.SetSwitch("Mode", "1")
-        Dim menu As frm_01_Main = Global.main.My.MyProject.Forms.frm_01_Main
-        menu.Show()
-        Ui.Click(menu, "Lbl_2_Click", menu.Lbl_2)
-        m_Search = Ui.OpenForm(Of frm_14_Search)()
+        m_Search = Ui.FromMenu(Of frm_14_Search)("Lbl_2")
     End Sub
 
     <Fact>

@@ -222,6 +222,14 @@ Public Module Ui
         Return Application.OpenForms.OfType(Of T)().Last()
     End Function
 
+    ''' <summary>Starts the program, clicks an entry of the main menu and returns the screen it opens.</summary>
+    Public Function FromMenu(Of T As Form)(ByVal entry As String) As T
+        Dim menu As frm_01_Main = Global.main.My.MyProject.Forms.frm_01_Main
+        menu.Show()
+        Click(menu, entry & "_Click", menu.Controls.Find(entry, True)(0))
+        Return OpenForm(Of T)()
+    End Function
+
 End Module
 
 ''' <summary>The program's switches in SpJrConfig.xml beside it, as shipped unless a test changes them.</summary>
