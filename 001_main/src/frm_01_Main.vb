@@ -192,7 +192,7 @@ Public Class frm_01_Main
         Label2.Text = Now.Day
         ' Weekday is counted from Sunday. Only the first character of the system weekday name is
         ' shown, next to the "ようび" or "曜日" caption.
-        Label5.Text = Mid(WeekdayName(Weekday(Now(), vbSunday), 0, vbSystem), 1, 1)
+        Label5.Text = Mid(WeekdayName(Weekday(Now(), vbSunday), 0, FirstDayOfWeek.System), 1, 1)
 
         Me.Location = New Point(Me.Left, Me.Top)
         Me.ClientSize = Me.ClientSize

@@ -181,7 +181,7 @@ And Format(Now, "yyyy/MM/dd") <= Format(m_gBaseInfo.gTotal4.Total4End, "yyyy/MM/
         Debug.WriteLine("Rental_Insert 1：" & (System.Environment.TickCount - StartTime).ToString & "ミリ秒")
         '--
         StartTime = System.Environment.TickCount()
-        m_strBeforeSyoribi = Format(Now, "yyyy/MM/dd")
+        m_strBeforeSyoribi = Format(CDate(Nitiji_K), "yyyy/MM/dd")
         Debug.WriteLine("Rental_Insert 2：" & (System.Environment.TickCount - StartTime).ToString & "ミリ秒")
         '--
         m_strBeforeSyori = lbl_Proc.Text

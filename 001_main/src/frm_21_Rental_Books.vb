@@ -414,7 +414,7 @@ Partial Public Class frm_21_Rental
         ' counters are read.
         thrdelYoyaku.Join()
 
-        m_strBeforeSyoribi = Format(Now(), "yyyy/MM/dd")
+        m_strBeforeSyoribi = Format(CDate(Nitiji_K), "yyyy/MM/dd")
         m_strBeforeSyori = lbl_Proc.Text
 
         ' The counters are read after the insert, so today's loan count already includes this

@@ -49,6 +49,14 @@ Public Class LendingDeskTests
         Assert.Equal("かえしました。", m_Desk.lbl_action.Text)
     End Sub
 
+    ''' <summary>Picks class 3-2 in the class-lending dialog when F6 opens it.</summary>
+    Private Sub PickClass3_2WhenAsked()
+        Ui.WhenShown(Of frm_ClassRental)(Sub(dialog)
+                                             dialog.cmb_Class.SelectedIndex = 1
+                                             Ui.Click(dialog, "btn_Find_Click", dialog.btn_Find)
+                                         End Sub)
+    End Sub
+
     ''' <summary>Types a code into one of the separate boxes and leaves it.</summary>
     Private Sub Enter(ByVal box As TextBox, ByVal name As String, ByVal code As String)
         box.Text = code
@@ -130,10 +138,7 @@ Public Class LendingDeskTests
     <Fact>
     Public Sub LendsToAClass()
         OpenDesk()
-        Ui.WhenShown(Of frm_ClassRental)(Sub(dialog)
-                                             dialog.cmb_Class.SelectedIndex = 1
-                                             Ui.Click(dialog, "btn_Find_Click", dialog.btn_Find)
-                                         End Sub)
+        PickClass3_2WhenAsked()
         Scan("F000000006")
         Scan("101")
 
@@ -187,6 +192,25 @@ Public Class LendingDeskTests
         Assert.Equal(Today.AddDays(-2), Db.Scalar("SELECT 貸出年月日 FROM Ｔ＿貸出"))
         Assert.Equal(due, Db.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出"))
         Assert.InRange(due, Today.AddDays(30), Today.AddDays(33))
+    End Sub
+
+    <Fact>
+    Public Sub UndoesABackDatedLoanToAPupilOrAClass()
+        OpenDesk()
+        Ui.Click(m_Desk, "Button1_Click", m_Desk.Button1)
+        m_Desk.dtp_Now.Value = Today.AddDays(-7)
+        Scan("1000001")
+        Scan("101")
+        Assert.Equal(Today.AddDays(-7), Db.Scalar("SELECT 貸出年月日 FROM Ｔ＿貸出"))
+        Scan("F000000004")
+        Assert.Equal(0, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出"))
+
+        PickClass3_2WhenAsked()
+        Scan("F000000006")
+        Scan("101")
+        Assert.Equal(Today.AddDays(-7), Db.Scalar("SELECT 貸出年月日 FROM Ｔ＿貸出 WHERE 生徒番号 = 0"))
+        Scan("F000000004")
+        Assert.Equal(0, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出"))
     End Sub
 
     <Fact>

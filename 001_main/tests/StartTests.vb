@@ -17,6 +17,7 @@ Public Class StartTests
         Loop
 
         Assert.Equal(Db.Scalar("SELECT 学校名 FROM Ｔ＿基本情報 WHERE ID = 1"), menu.Label9.Text)
+        Assert.Equal("日月火水木金土".Substring(Today.DayOfWeek, 1), menu.Label5.Text)
         Assert.StartsWith(menu.TextBox1.Text, message)
         Assert.True(menu.Lbl_1.Enabled AndAlso menu.Lbl_5.Enabled)
         Assert.Empty(Ui.Messages)
