@@ -405,6 +405,7 @@ Public Class frm_Etc_UserSearch
 
 		Dim Yomi As String
 
+		Me.DG_User.DataSource = Nothing
 		tblMeibo.Rows.Clear()
 		If tblMeibo.Columns.Count = 0 Then
 			tblMeibo.Columns.Clear()

@@ -161,6 +161,21 @@ Public Class LendingDeskTests
     End Sub
 
     <Fact>
+    Public Sub TakesTheBorrowerPickedFromAClassList()
+        OpenDesk()
+        Ui.WhenShown(Of frm_Etc_UserSearch)(Sub(dialog)
+                                                dialog.cmb_ClassMeibo.SelectedItem = "3 年 2 組 "
+                                                Ui.Click(dialog, "btn_Search_Click", dialog.btn_Search)
+                                                dialog.DG_User.CurrentCell = New DataGridCell(1, 0)
+                                                Ui.Click(dialog, "btn_Find_Click", dialog.btn_Find)
+                                            End Sub)
+        Ui.Click(m_Desk, "btn_Search2_Click", m_Desk.btn_Search2)
+
+        Assert.Equal("1000002", m_Desk.txt_GuestCode.Text)
+        Assert.Equal("すずき　はなこ", m_Desk.txt_Simei.Text)
+    End Sub
+
+    <Fact>
     Public Sub ExtendsAndCancelsALoanFromTheHistory()
         OpenDesk()
         Scan("1000001")
