@@ -15,6 +15,10 @@ until grep -q "listening on" var/server.out; do
     kill -0 $server
     sleep 0.2
 done
+# CUPS with the PDF printer (.ci/run sets it up), for the list preview and its print.
+if command -v cupsd > /dev/null && ! pgrep -x cupsd > /dev/null; then
+    if [ "$(id -u)" = 0 ]; then cupsd; else sudo cupsd; fi
+fi
 cd 001_main/src/bin/Debug/net48
 export LANG=ja_JP.UTF-8 MONO_IOMAP=all
 if [ -n "${DISPLAY:-}" ]; then mono main.exe; else xvfb-run -a mono main.exe; fi

@@ -62,7 +62,13 @@ Public Class frm_14_SearchPre2
     ''' <summary>Draws the count and a header line, then as many rows as fit on the page.</summary>
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim font As New Font("ＭＳ ゴシック", 9)
-        Dim area As Rectangle = e.MarginBounds
+        Dim area As RectangleF = e.MarginBounds
+        If Not PrintDocument1.PrintController.IsPreview Then
+            ' Mono's printer page places text in points (1/72 inch) whatever the page unit is, so the
+            ' page is drawn in points there; the margins are in 1/100 inch.
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            area = New RectangleF(area.X * 0.72F, area.Y * 0.72F, area.Width * 0.72F, area.Height * 0.72F)
+        End If
         Dim lineHeight As Single = font.GetHeight(e.Graphics) + 4
         Dim y As Single = area.Top
         e.Graphics.DrawString("検索結果一覧　" & m_Count, font, Brushes.Black, area.Left, y)
@@ -78,7 +84,7 @@ Public Class frm_14_SearchPre2
         e.HasMorePages = m_NextRow < m_Rows.Count
     End Sub
 
-    Private Sub DrawLine(ByVal g As Graphics, ByVal font As Font, ByVal area As Rectangle, ByVal y As Single, ByVal cells() As String)
+    Private Sub DrawLine(ByVal g As Graphics, ByVal font As Font, ByVal area As RectangleF, ByVal y As Single, ByVal cells() As String)
         Dim x As Single = area.Left
         For i As Integer = 0 To cells.Length - 1
             Dim width As Single = area.Width * m_Widths(i)
@@ -88,7 +94,12 @@ Public Class frm_14_SearchPre2
     End Sub
 
     Private Sub btn_Print_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Print.Click
+        ' Under Mono the preview control keeps the document's PrintController pointed at the preview,
+        ' so the list is sent to the printer through a standard controller and the preview's is put back.
+        Dim preview As PrintController = PrintDocument1.PrintController
+        PrintDocument1.PrintController = New StandardPrintController
         PrintDocument1.Print()
+        PrintDocument1.PrintController = preview
     End Sub
 
     Private Sub btn_Close_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Close.Click

@@ -149,12 +149,22 @@ Public Class StaffSearchTests
         Assert.Contains("貸出中", page)
     End Sub
 
+    ''' <summary>The print jobs the default printer (the PDF printer, see .ci/run) has had.</summary>
+    Private Shared Function PrintJobs() As Integer
+        Dim lpstat As Process = Process.Start(New ProcessStartInfo("lpstat", "-W all -o") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim jobs As String = lpstat.StandardOutput.ReadToEnd()
+        lpstat.WaitForExit()
+        Return jobs.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length
+    End Function
+
     <Fact>
-    Public Sub PreviewsTheListForPrinting()
+    Public Sub PreviewsAndPrintsTheList()
         Dim previewed As New List(Of String)
+        Dim jobs As Integer = PrintJobs()
         Ui.WhenShown(Of frm_14_SearchPre2)(Sub(preview)
                                                previewed.Add(preview.m_Count)
                                                previewed.AddRange(preview.m_Rows.Select(Function(r) String.Join("/", r)))
+                                               Ui.Click(preview, "btn_Print_Click", preview.btn_Print)
                                                Ui.Click(preview, "btn_Close_Click", preview.btn_Close)
                                            End Sub)
         m_Search.cob_item1.Text = "書名"
@@ -163,6 +173,7 @@ Public Class StaffSearchTests
         Ui.Click(m_Search, "M_Button1_Click", m_Search.M_Button1)
 
         Assert.Equal({"2冊", "ぐりとぐら/なかがわ　りえこ/101/913ナ///貸出可能/", "ぐりとぐら/なかがわ　りえこ/102/913ナ///貸出可能/"}, previewed)
+        Assert.Equal(jobs + 1, PrintJobs())
     End Sub
 
     <Fact>
