@@ -413,6 +413,7 @@ Partial Public Class Form1
         PictureBox4.Visible = True
         PictureBox3.Visible = True
         PictureBox1.Visible = True
+        UnbindGrid_Search()
         tblSearch.Rows.Clear()
         Dim i As Integer
         For i = 0 To 3

@@ -161,6 +161,18 @@ Partial Public Class Form1
         Return "[" & name.Replace("]", "]]") & "]"
     End Function
 
+    ''' <summary>
+    ''' Unbinds the list, with no row left selected, before its rows are cleared for a new search.
+    ''' Mono's DataGrid otherwise moves its current cell while Fill refills the table it shows, and
+    ''' keeps the old list's selection: either way the list takes no click after.
+    ''' </summary>
+    Private Sub UnbindGrid_Search()
+        For row As Integer = 0 To tblSearch.Rows.Count - 1
+            Grid_Search.UnSelect(row)
+        Next
+        Grid_Search.DataSource = Nothing
+    End Sub
+
     '/*----------------------------------------------------------------------------
     '/　機能：編集データ一覧をDataGridにセットする
     '/　引数：cm 検索条件        
@@ -176,6 +188,7 @@ Partial Public Class Form1
         Try
 
 
+            UnbindGrid_Search()
             tblSearch.Rows.Clear()
 
             ' Columnsの数が0ならColumnsを作る
@@ -367,8 +380,6 @@ Partial Public Class Form1
             cnn.Dispose()
         End Try
 
-        ' Bound afresh: Mono's DataGrid shows no rows that Fill adds to a table it already shows.
-        Grid_Search.DataSource = Nothing
         Grid_Search.SetDataBinding(dtSet, "検索")
         Label7.Visible = True
         Label9.Visible = True

@@ -465,7 +465,9 @@ Partial Public Class Form1
                 Grid_Search.Select(Grid_Search.CurrentCell.RowNumber)
             End If
         End If
-        Grid_Search.CurrentCell = New DataGridCell(Grid_Search.CurrentCell.RowNumber, 0)
+        ' Set after this handler returns: Mono ignores a current cell set while it is still setting
+        ' one, and a second click on the same icon cell would then raise no change.
+        BeginInvoke(New MethodInvoker(Sub() Grid_Search.CurrentCell = New DataGridCell(Grid_Search.CurrentCell.RowNumber, 0)))
         Me.Cursor = Cursors.Arrow
     End Sub
     Friend Structure Rec_Search

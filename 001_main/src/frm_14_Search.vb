@@ -222,9 +222,10 @@ Partial Public Class frm_14_Search
             End Select
 
             ' Moving the current cell back to column 0 lets a second click on the same icon cell
-            ' count as a cell change and raise this event again. The assignment itself re-enters
-            ' this handler through the Case Else path.
-            Grid_Search.CurrentCell = New DataGridCell(Grid_Search.CurrentCell.RowNumber, 0)
+            ' count as a cell change and raise this event again. It is set after this handler
+            ' returns (Mono ignores a current cell set while it is still setting one), and then
+            ' runs this handler through the Case Else path.
+            BeginInvoke(New MethodInvoker(Sub() Grid_Search.CurrentCell = New DataGridCell(Grid_Search.CurrentCell.RowNumber, 0)))
         End If
 
         Me.Cursor = Cursors.Arrow

@@ -407,7 +407,9 @@ Partial Public Class frm_Etc_Yoyaku
         myGridTableStyle.GridLineColor = System.Drawing.Color.SlateGray
         '明細グリッドスタイル設定
         'グリッドに書式を反映
-        Grid_Yoyaku.TableStyles.Add(myGridTableStyle)
+        ' Added once: CreateStyle runs again from Load, and Mono's DataGrid refuses a second style
+        ' with the same mapping name, where Windows lists it again.
+        If Not Grid_Yoyaku.TableStyles.Contains(myGridTableStyle.MappingName) Then Grid_Yoyaku.TableStyles.Add(myGridTableStyle)
         Grid_Yoyaku.DataSource = tblYoyaku
         Grid_Yoyaku.CaptionVisible = True
         Grid_Yoyaku.ParentRowsVisible = False

@@ -52,6 +52,7 @@ Public Class SearchTests
         order.Load(IO.Path.Combine(Application.StartupPath, "Database", "NarabikaeKensaku.xml"))
         Assert.Equal("著者名", order.SelectSingleNode("//Personal1").InnerText)
         Assert.Equal({"はらぺこあおむし", "ちいさなうさこちゃん", "ぐりとぐら"}, search.tblSearch.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名"))))
+        Assert.Contains("はらぺこあおむし", ClickDetailOf(search))
     End Sub
 
     <Fact>
@@ -63,14 +64,40 @@ Public Class SearchTests
         Assert.Equal({"じょうけんにあう本は、ありません"}, Ui.Messages)
     End Sub
 
-    <Fact>
-    Public Sub ChildrenSeeABooksDetail()
-        Dim search As Form1 = SearchFor("txt_Syomei", "あおむし")
-        Ui.WhenShown(Of frm_Etc_BookID_Detail3)(Sub(dialog) Ui.Click(dialog, "Btn_Exit_Click", dialog.Btn_Exit))
-        search.Grid_Search.CurrentCell = New DataGridCell(0, search.tblSearch.Columns.Count - 4)
-        Application.DoEvents()
+    ''' <summary>Clicks the 詳細 cell of the first book of the children's list, closes the detail and returns its page.</summary>
+    Private Function ClickDetailOf(ByVal search As Form1) As String
+        Dim shown As Boolean = False
+        Ui.WhenShown(Of frm_Etc_BookID_Detail3)(Sub(dialog)
+                                                    shown = True
+                                                    Ui.Click(dialog, "Btn_Exit_Click", dialog.Btn_Exit)
+                                                End Sub)
+        Ui.ClickCell(search.Grid_Search, 0, search.tblSearch.Columns.Count - 4)
+        Return If(shown, DetailPage(), "")
+    End Function
 
-        Assert.Contains("はらぺこあおむし", DetailPage())
+    <Fact>
+    Public Sub ChildrenSeeABooksDetailAfterSearchingAgain()
+        Dim search As Form1 = SearchFor("txt_KeyWord", "こ")
+        Ui.ClickCell(search.Grid_Search, 2, 0)
+        Ui.Click(search, "M_Button51_Click", search.M_Button51)
+        Ui.Raise(search, "txt_Syomei_GotFocus", search.txt_Syomei, EventArgs.Empty)
+        Type(search, "あおむし")
+        Ui.Click(search, "M_Serach_Click", search.but_search)
+
+        Assert.Contains("はらぺこあおむし", ClickDetailOf(search))
+        Assert.Contains("はらぺこあおむし", ClickDetailOf(search))
+    End Sub
+
+    <Fact>
+    Public Sub ChildrenReserveABook()
+        Dim search As Form1 = SearchFor("txt_Syomei", "あおむし")
+        Ui.WhenShown(Of frm_Etc_Yoyaku)(Sub(dialog)
+                                            StaffSearchTests.Reserve(dialog, "1000001")
+                                            Ui.Click(dialog, "but_Close_Click", dialog.but_Close)
+                                        End Sub)
+        Ui.ClickCell(search.Grid_Search, 0, search.tblSearch.Columns.Count - 5)
+
+        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿予約 WHERE ID = 2 AND 生徒番号 = 1000001"))
     End Sub
 
 End Class
@@ -115,7 +142,7 @@ Public Class StaffSearchTests
     End Sub
 
     ''' <summary>Scans or types a borrower number into the reservation screen and presses Enter.</summary>
-    Private Shared Sub Reserve(ByVal dialog As frm_Etc_Yoyaku, ByVal borrower As String)
+    Friend Shared Sub Reserve(ByVal dialog As frm_Etc_Yoyaku, ByVal borrower As String)
         dialog.ActiveControl = dialog.txt_Code
         dialog.txt_Code.Text = borrower
         Ui.Raise(dialog, "frm_Etc_Yoyaku_KeyPress", dialog, New KeyPressEventArgs(ChrW(13)))
@@ -139,11 +166,20 @@ Public Class StaffSearchTests
     End Sub
 
     <Fact>
-    Public Sub ShowsABooksDetailWithItsLoans()
+    Public Sub ShowsABooksDetailWithItsLoansAtEachClick()
         Db.Exec("INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 学科, 学年, クラス, 貸出中フラグ, 貸出年月日, 返却予定日) VALUES (101, 1000001, '', 3, '2', 1, @p0, @p1)", Today, Today.AddDays(7))
-        Ui.WhenShown(Of frm_Etc_BookID_Detail)(Sub(dialog) Ui.Click(dialog, "Btn_Exit_Click", dialog.Btn_Exit))
+        Dim shown As Integer = 0
+        Dim close As Action(Of frm_Etc_BookID_Detail) = Sub(dialog)
+                                                            shown += 1
+                                                            Ui.Click(dialog, "Btn_Exit_Click", dialog.Btn_Exit)
+                                                        End Sub
+        Ui.WhenShown(close)
         ClickCellOf("ぐり", 3)
+        Ui.WhenShown(close)
+        m_Search.Grid_Search.CurrentCell = New DataGridCell(0, m_Search.tblSearch.Columns.Count - 3)
+        Application.DoEvents()
 
+        Assert.Equal(2, shown)
         Dim page As String = SearchTests.DetailPage()
         Assert.Contains("ぐりとぐら", page)
         Assert.Contains("貸出中", page)

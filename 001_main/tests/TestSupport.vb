@@ -211,6 +211,15 @@ Public Module Ui
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Clicks a grid cell with the mouse, through the grid's own mouse handling.</summary>
+    Public Sub ClickCell(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
+        Dim cell As Rectangle = grid.GetCellBounds(row, column)
+        Dim mouse As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+        Raise(grid, "OnMouseDown", mouse)
+        Raise(grid, "OnMouseUp", mouse)
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>How many rows a grid draws (Mono's DataGrid keeps its own row list).</summary>
     Public Function ShownRows(ByVal grid As DataGrid) As Integer
         Return DirectCast(GetType(DataGrid).GetField("rows", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(grid), Array).Length
