@@ -1225,7 +1225,9 @@ Public Class frm_05_Map
         ' Only the input box is cleared. The student's details and route stay on screen.
         txt_No.Text = ""
 
-        txt_No.Focus()
+        ' Given once Enter's move to the next control has ended: Mono validates before the move,
+        ' while txt_No still has the focus, and Focus() then does nothing.
+        BeginInvoke(New MethodInvoker(Sub() txt_No.Focus()))
 
         '2017・09・13
         System.Threading.Thread.Sleep(1000)     '1000=１秒停止

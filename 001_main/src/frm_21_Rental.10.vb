@@ -355,7 +355,10 @@ Partial Public Class frm_21_Rental
                                 Call DataSetKasidasi() 'ADD 2008/10/22
                                 If txt_GuestCode.Text <> "" Then Call CreateRentalHistory(CDbl(txt_GuestCode.Text))
                             End If
-                            txt_AllCode.Focus()
+                            ' Given once Enter's move to the next control has ended: Mono validates
+                            ' before the move, while txt_AllCode still has the focus, and Focus()
+                            ' then does nothing.
+                            BeginInvoke(New MethodInvoker(Sub() txt_AllCode.Focus()))
                             txt_AllCode.Text = ""
                             ' Debug.WriteLine only writes in debug builds, so these timings cost
                             ' nothing in release.
@@ -475,7 +478,8 @@ Partial Public Class frm_21_Rental
                         lbl_Proc.Text = m_LOCAL_MSG(11)
                         Call Color_Chenge()
                         If Group_Code.Visible = True Then
-                            txt_AllCode.Focus()
+                            ' Given once Enter's move has ended, as after a loan above.
+                            BeginInvoke(New MethodInvoker(Sub() txt_AllCode.Focus()))
                         Else
                             txt_GuestCode.ReadOnly = True
                             txt_GuestCode.Enabled = False
@@ -720,7 +724,8 @@ Partial Public Class frm_21_Rental
                         ' can rebuild this borrower's history through m_strBeforeGuest.
                         If m_strBeforeGuest = "" Then m_strBeforeGuest = txt_GuestCode.Text     'ADD 20140325
 
-                        txt_AllCode.Focus()
+                        ' Given once Enter's move has ended, as after a loan above.
+                        BeginInvoke(New MethodInvoker(Sub() txt_AllCode.Focus()))
                         txt_AllCode.Text = ""
 
                     End If

@@ -36,6 +36,21 @@ Public Class LendingDeskTests
     End Sub
 
     <Fact>
+    Public Sub TakesARunOfScansTypedWithEnterAlone()
+        OpenDesk()
+        m_Desk.txt_AllCode.Focus()
+        For Each code As String In {"1000001", "101", "102", "F000000001", "1000001", "201"}
+            Ui.TypeKeys(m_Desk, code)
+        Next
+        Assert.Equal(3, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 貸出中フラグ = 1"))
+
+        For Each code As String In {"F000000002", "101", "102"}
+            Ui.TypeKeys(m_Desk, code)
+        Next
+        Assert.Equal(201.0, Db.Scalar("SELECT 登録番号 FROM Ｔ＿貸出 WHERE 貸出中フラグ = 1"))
+    End Sub
+
+    <Fact>
     Public Sub LendsAndReturnsWithSeparateBorrowerAndBookBoxes()
         Db.Exec("UPDATE Ｔ＿基本情報 SET 蔵書スタート番号 = 0, 蔵書エンド番号 = 0, 生徒スタート番号 = 0, 生徒エンド番号 = 0 WHERE ID = 1")
         OpenDesk()

@@ -78,6 +78,17 @@ Public Class RecordsTests
     End Function
 
     <Fact>
+    Public Sub TheMapTakesCardAfterCardTypedWithEnterAlone()
+        Dim map As frm_05_Map = Ui.FromMenu(Of frm_05_Map)("Lbl_5")
+        map.txt_No.Focus()
+        Ui.TypeKeys(map, "1000001")
+        Ui.TypeKeys(map, "1000002")
+
+        Assert.Equal("すずき　はなこ", map.lbl_Name.Text)
+        Assert.True(map.Visible)
+    End Sub
+
+    <Fact>
     Public Sub TheMapDrawsALegForEachStep()
         Dim map As frm_05_Map = ShowMap(3)
 

@@ -220,6 +220,33 @@ Public Module Ui
         Application.DoEvents()
     End Sub
 
+    ''' <summary>
+    ''' Types a code and Enter as the barcode reader does: as key messages to whichever control of the
+    ''' form has the focus, so that the form's key preview, its Enter handling and its focus moves run.
+    ''' </summary>
+    Public Sub TypeKeys(ByVal form As Form, ByVal code As String)
+        For Each key As Char In code & vbCr
+            For Each kind As Integer In {&H100, &H102, &H101}
+                Dim target As Control = FocusedControl(form)
+                If target Is Nothing Then Continue For
+                Dim keyMessage() As Object = {Message.Create(target.Handle, kind, New IntPtr(AscW(If(kind = &H102, key, Char.ToUpper(key)))), IntPtr.Zero)}
+                GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, keyMessage)
+            Next
+        Next
+        For i As Integer = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+
+    Private Function FocusedControl(ByVal parent As Control) As Control
+        For Each child As Control In parent.Controls
+            If child.Focused Then Return child
+            Dim inside As Control = FocusedControl(child)
+            If inside IsNot Nothing Then Return inside
+        Next
+        Return Nothing
+    End Function
+
     ''' <summary>How many rows a grid draws (Mono's DataGrid keeps its own row list).</summary>
     Public Function ShownRows(ByVal grid As DataGrid) As Integer
         Return DirectCast(GetType(DataGrid).GetField("rows", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(grid), Array).Length
