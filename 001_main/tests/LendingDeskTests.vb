@@ -161,33 +161,22 @@ Public Class LendingDeskTests
         Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 0 AND 学年 = 3 AND クラス = '2' AND 登録番号 = 101"))
     End Sub
 
-    <Fact>
-    Public Sub FindsABorrowerByName()
+    <Theory>
+    <InlineData("ヤマダ", "", 0, "1000001", "やまだ　たろう")>
+    <InlineData("", "3 年 2 組 ", 1, "1000002", "すずき　はなこ")>
+    Public Sub TakesTheBorrowerPickedFromTheSearch(ByVal name As String, ByVal klass As String, ByVal row As Integer, ByVal no As String, ByVal fullName As String)
         OpenDesk()
         Ui.WhenShown(Of frm_Etc_UserSearch)(Sub(dialog)
-                                                dialog.txt_NameMeibo.Text = "ヤマダ"
+                                                dialog.txt_NameMeibo.Text = name
+                                                dialog.cmb_ClassMeibo.SelectedItem = klass
                                                 Ui.Click(dialog, "btn_Search_Click", dialog.btn_Search)
+                                                dialog.DG_User.CurrentCell = New DataGridCell(row, 0)
                                                 Ui.Click(dialog, "btn_Find_Click", dialog.btn_Find)
                                             End Sub)
         Ui.Click(m_Desk, "btn_Search2_Click", m_Desk.btn_Search2)
 
-        Assert.Equal("1000001", m_Desk.txt_GuestCode.Text)
-        Assert.Equal("やまだ　たろう", m_Desk.txt_Simei.Text)
-    End Sub
-
-    <Fact>
-    Public Sub TakesTheBorrowerPickedFromAClassList()
-        OpenDesk()
-        Ui.WhenShown(Of frm_Etc_UserSearch)(Sub(dialog)
-                                                dialog.cmb_ClassMeibo.SelectedItem = "3 年 2 組 "
-                                                Ui.Click(dialog, "btn_Search_Click", dialog.btn_Search)
-                                                dialog.DG_User.CurrentCell = New DataGridCell(1, 0)
-                                                Ui.Click(dialog, "btn_Find_Click", dialog.btn_Find)
-                                            End Sub)
-        Ui.Click(m_Desk, "btn_Search2_Click", m_Desk.btn_Search2)
-
-        Assert.Equal("1000002", m_Desk.txt_GuestCode.Text)
-        Assert.Equal("すずき　はなこ", m_Desk.txt_Simei.Text)
+        Assert.Equal(no, m_Desk.txt_GuestCode.Text)
+        Assert.Equal(fullName, m_Desk.txt_Simei.Text)
     End Sub
 
     <Fact>
