@@ -405,6 +405,9 @@ Public Class frm_Etc_UserSearch
 
 		Dim Yomi As String
 
+		For row As Integer = 0 To tblMeibo.Rows.Count - 1
+			Me.DG_User.UnSelect(row)
+		Next
 		Me.DG_User.DataSource = Nothing
 		tblMeibo.Rows.Clear()
 		If tblMeibo.Columns.Count = 0 Then

@@ -167,10 +167,13 @@ Public Class LendingDeskTests
     Public Sub TakesTheBorrowerPickedFromTheSearch(ByVal name As String, ByVal klass As String, ByVal row As Integer, ByVal no As String, ByVal fullName As String)
         OpenDesk()
         Ui.WhenShown(Of frm_Etc_UserSearch)(Sub(dialog)
+                                                dialog.cmb_ClassMeibo.SelectedItem = "3 年 2 組 "
+                                                Ui.Click(dialog, "btn_Search_Click", dialog.btn_Search)
+                                                Ui.ClickCell(dialog.DG_User, 1, 0)
                                                 dialog.txt_NameMeibo.Text = name
                                                 dialog.cmb_ClassMeibo.SelectedItem = klass
                                                 Ui.Click(dialog, "btn_Search_Click", dialog.btn_Search)
-                                                dialog.DG_User.CurrentCell = New DataGridCell(row, 0)
+                                                Ui.ClickCell(dialog.DG_User, row, 0)
                                                 Ui.Click(dialog, "btn_Find_Click", dialog.btn_Find)
                                             End Sub)
         Ui.Click(m_Desk, "btn_Search2_Click", m_Desk.btn_Search2)

@@ -216,6 +216,7 @@ Public Module Ui
         Dim cell As Rectangle = grid.GetCellBounds(row, column)
         Dim mouse As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
         Raise(grid, "OnMouseDown", mouse)
+        Raise(grid, "OnClick", mouse)
         Raise(grid, "OnMouseUp", mouse)
         Application.DoEvents()
     End Sub
