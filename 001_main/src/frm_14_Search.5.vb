@@ -66,8 +66,12 @@ Partial Public Class frm_14_Search
         Dim Cn As New SqlConnection
         Dim sImagePath As String = Replace(ImagePath, "'", "''")
 		
-        ' Unbound while it is refilled: Mono's DataGrid neither shows the rows Fill adds to a table it
-        ' already shows nor keeps its current cell when they are cleared.
+        ' Unbound, with no row left selected, while it is refilled: Mono's DataGrid neither shows the
+        ' rows Fill adds to a table it already shows nor keeps its current cell when they are cleared,
+        ' and a selected row past the end of the new list makes the next click fail.
+        For row As Integer = 0 To Me.tblSearch.Rows.Count - 1
+            Me.Grid_Search.UnSelect(row)
+        Next
         Me.Grid_Search.DataSource = Nothing
 		Me.tblSearch.Rows.Clear()
         If Me.tblSearch.Columns.Count = 0 Then

@@ -137,8 +137,7 @@ Public Class StaffSearchTests
         m_Search.cob_item1.Text = "書名"
         m_Search.txt_start1.Text = title
         Ui.Click(m_Search, "but_search_Click", m_Search.but_search)
-        m_Search.Grid_Search.CurrentCell = New DataGridCell(0, m_Search.tblSearch.Columns.Count - fromRight)
-        Application.DoEvents()
+        Ui.ClickCell(m_Search.Grid_Search, 0, m_Search.tblSearch.Columns.Count - fromRight)
     End Sub
 
     ''' <summary>Scans or types a borrower number into the reservation screen and presses Enter.</summary>
@@ -173,11 +172,13 @@ Public Class StaffSearchTests
                                                             shown += 1
                                                             Ui.Click(dialog, "Btn_Exit_Click", dialog.Btn_Exit)
                                                         End Sub
+        m_Search.cob_item1.Text = "書名"
+        Ui.Click(m_Search, "but_search_Click", m_Search.but_search)
+        Ui.ClickCell(m_Search.Grid_Search, m_Search.tblSearch.Rows.Count - 1, 0)
         Ui.WhenShown(close)
         ClickCellOf("ぐり", 3)
         Ui.WhenShown(close)
-        m_Search.Grid_Search.CurrentCell = New DataGridCell(0, m_Search.tblSearch.Columns.Count - 3)
-        Application.DoEvents()
+        Ui.ClickCell(m_Search.Grid_Search, 0, m_Search.tblSearch.Columns.Count - 3)
 
         Assert.Equal(2, shown)
         Dim page As String = SearchTests.DetailPage()
