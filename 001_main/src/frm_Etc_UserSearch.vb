@@ -405,6 +405,9 @@ Public Class frm_Etc_UserSearch
 
 		Dim Yomi As String
 
+		' Unbound, with no row left selected, while it is refilled: Mono's DataGrid first bound to the
+		' empty list never moves its current row, and a selected row past the end of a shorter new list
+		' makes the next click fail.
 		For row As Integer = 0 To tblMeibo.Rows.Count - 1
 			Me.DG_User.UnSelect(row)
 		Next
