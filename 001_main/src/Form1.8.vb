@@ -461,6 +461,7 @@ Partial Public Class Form1
                     frmw.txt_BookID = tblSearch.Rows.Item(Grid_Search.CurrentRowIndex).Item(4)
                 End If
                 frmw.ShowDialog()
+                frmw.Dispose()
             Else
                 Grid_Search.Select(Grid_Search.CurrentCell.RowNumber)
             End If

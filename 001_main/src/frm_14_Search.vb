@@ -213,6 +213,7 @@ Partial Public Class frm_14_Search
                             .txt_BookID = tblSearch.Rows(Grid_Search.CurrentRowIndex).Item(5)
                         End If
                         .ShowDialog()
+                        .Dispose()
                     End With
 
                 Case Else

@@ -89,6 +89,24 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub ChildrenOpenOneBookDetailAfterAnother()
+        Dim search As Form1 = SearchFor("txt_KeyWord", "こ")
+        Dim pages As New List(Of Form)
+        For row As Integer = 0 To 2
+            Ui.WhenShown(Of frm_Etc_BookID_Detail3)(Sub(dialog)
+                                                        pages.Add(dialog)
+                                                        Ui.Click(dialog, "Btn_Exit_Click", dialog.Btn_Exit)
+                                                    End Sub)
+            Ui.ClickCell(search.Grid_Search, row, search.tblSearch.Columns.Count - 4)
+            Assert.Contains(CStr(search.tblSearch.Rows(row)("書名")), DetailPage())
+        Next
+
+        ' A closed page left to the collector shut down the browser of the page being opened (Mono).
+        Assert.Equal(3, pages.Count)
+        Assert.All(pages, Sub(page) Assert.True(page.IsDisposed))
+    End Sub
+
+    <Fact>
     Public Sub ChildrenReserveABook()
         Dim search As Form1 = SearchFor("txt_Syomei", "あおむし")
         Ui.WhenShown(Of frm_Etc_Yoyaku)(Sub(dialog)
@@ -167,9 +185,9 @@ Public Class StaffSearchTests
     <Fact>
     Public Sub ShowsABooksDetailWithItsLoansAtEachClick()
         Db.Exec("INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 学科, 学年, クラス, 貸出中フラグ, 貸出年月日, 返却予定日) VALUES (101, 1000001, '', 3, '2', 1, @p0, @p1)", Today, Today.AddDays(7))
-        Dim shown As Integer = 0
+        Dim pages As New List(Of Form)
         Dim close As Action(Of frm_Etc_BookID_Detail) = Sub(dialog)
-                                                            shown += 1
+                                                            pages.Add(dialog)
                                                             Ui.Click(dialog, "Btn_Exit_Click", dialog.Btn_Exit)
                                                         End Sub
         m_Search.cob_item1.Text = "書名"
@@ -180,7 +198,8 @@ Public Class StaffSearchTests
         Ui.WhenShown(close)
         Ui.ClickCell(m_Search.Grid_Search, 0, m_Search.tblSearch.Columns.Count - 3)
 
-        Assert.Equal(2, shown)
+        Assert.Equal(2, pages.Count)
+        Assert.All(pages, Sub(closed) Assert.True(closed.IsDisposed))
         Dim page As String = SearchTests.DetailPage()
         Assert.Contains("ぐりとぐら", page)
         Assert.Contains("貸出中", page)
