@@ -1133,6 +1133,8 @@ Public Class frm_05_Map
             ' An unknown number clears the screen and stops before any count is taken.
             If oDataReader.HasRows = False Then
                 Btn_Clear_Click(sender, e)
+                ' Its Focus() came before Enter's move; given again once the move has ended, as below.
+                BeginInvoke(New MethodInvoker(Sub() txt_No.Focus()))
 
                 If oDataReader IsNot Nothing Then
                     oDataReader.Close()

@@ -292,7 +292,8 @@ Partial Public Class frm_21_Rental
                                 Label2.Text = "さんが"
                                 lbl_siryoumei.Text = ""
                                 lbl_action.Text = ""
-                                txt_AllCode.Focus()
+                                ' Given once Enter's move has ended, as after a loan below.
+                                BeginInvoke(New MethodInvoker(Sub() txt_AllCode.Focus()))
                                 Mssage.BackColor = System.Drawing.Color.LightYellow
                                 clsCommon2.WriteTraceLog(m_strBeforeBookNo & "-" & "該当する資料がありません。".ToString, Nothing) 'ADD 20140304
                                 Exit Sub

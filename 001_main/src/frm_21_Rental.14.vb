@@ -309,6 +309,9 @@ Partial Public Class frm_21_Rental
         'テーブル準備
         '--------------------------------------------------------------------
         '閲覧中のテーブルをクリアする
+        ' The grid is unbound while its list is refilled and bound again after (Mono's DataGrid kept
+        ' the old rows, and failed when Enter's move reached it).
+        dgHistory.DataSource = Nothing
         m_tblRental.Rows.Clear()
         DataTable_WK.Rows.Clear()
 
@@ -390,6 +393,7 @@ Partial Public Class frm_21_Rental
         For Each DataRowView As DataRowView In dv
             m_tblRental.ImportRow(DataRowView.Row)
         Next
+        dgHistory.DataSource = m_tblRental
 
         ' Per-borrower counts show only when a guest code has been typed; otherwise every count
         ' box is blanked. txt_Torioki is blank in both branches.

@@ -684,11 +684,13 @@ Partial Public Class frm_21_Rental
             txt_AllCode.Focus()
 
         Else
+            ' The focus for the next scan is given once Enter's move has ended: Mono validates before
+            ' the move, while txt_BooksCode still has the focus, and the move would then win.
             If lbl_action.Text <> "" Then
                 ' During a class loan, focus stays on the book field so the next book goes to the
                 ' same class.
                 If txt_Simei.Text = "*クラス貸出*" Then
-                    txt_BooksCode.Focus()
+                    BeginInvoke(New MethodInvoker(Sub() txt_BooksCode.Focus()))
 
                 Else
                     ' In lend mode the borrower is cleared for the next person. In return mode
@@ -696,11 +698,11 @@ Partial Public Class frm_21_Rental
                     If lbl_Proc.Text = m_LOCAL_MSG(10) Then
                         '貸出
                         txt_GuestCode.Text = ""
-                        txt_GuestCode.Focus()
+                        BeginInvoke(New MethodInvoker(Sub() txt_GuestCode.Focus()))
                     Else
                         '貸出以外
                         txt_BooksCode.Text = ""
-                        txt_BooksCode.Focus()
+                        BeginInvoke(New MethodInvoker(Sub() txt_BooksCode.Focus()))
                     End If
                 End If
             End If

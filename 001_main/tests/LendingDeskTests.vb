@@ -4,6 +4,8 @@ Imports System.ComponentModel
 Public Class LendingDeskTests
 
     Private m_Desk As frm_21_Rental
+    ''' <summary>With no number ranges the desk takes the borrower and the book in separate boxes.</summary>
+    Private Const UseSeparateBoxes As String = "UPDATE Ｔ＿基本情報 SET 蔵書スタート番号 = 0, 蔵書エンド番号 = 0, 生徒スタート番号 = 0, 生徒エンド番号 = 0 WHERE ID = 1"
 
     Public Sub New()
         Ui.Reset()
@@ -39,7 +41,7 @@ Public Class LendingDeskTests
     Public Sub TakesARunOfScansTypedWithEnterAlone()
         OpenDesk()
         m_Desk.txt_AllCode.Focus()
-        For Each code As String In {"1000001", "101", "102", "F000000001", "1000001", "201"}
+        For Each code As String In {"1000001", "999", "101", "102", "F000000001", "1000001", "201"}
             Ui.TypeKeys(m_Desk, code)
         Next
         Assert.Equal(3, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 貸出中フラグ = 1"))
@@ -52,15 +54,18 @@ Public Class LendingDeskTests
 
     <Fact>
     Public Sub LendsAndReturnsWithSeparateBorrowerAndBookBoxes()
-        Db.Exec("UPDATE Ｔ＿基本情報 SET 蔵書スタート番号 = 0, 蔵書エンド番号 = 0, 生徒スタート番号 = 0, 生徒エンド番号 = 0 WHERE ID = 1")
+        Db.Exec(UseSeparateBoxes)
         OpenDesk()
-        Enter(m_Desk.txt_GuestCode, "txt_GuestCode", "1000001")
-        Enter(m_Desk.txt_BooksCode, "txt_BooksCode", "101")
-        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 1000001 AND 貸出中フラグ = 1"))
+        For Each code As String In {"1000001", "101", "1000002", "201"}
+            Ui.TypeKeys(m_Desk, code)
+        Next
+        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 1000001 AND 登録番号 = 101 AND 貸出中フラグ = 1"))
+        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 1000002 AND 登録番号 = 201 AND 貸出中フラグ = 1"))
 
-        Enter(m_Desk.txt_BooksCode, "txt_BooksCode", "F000000002")
-        Enter(m_Desk.txt_BooksCode, "txt_BooksCode", "101")
-        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 1000001 AND 貸出中フラグ = 0"))
+        For Each code As String In {"F000000002", "101", "201"}
+            Ui.TypeKeys(m_Desk, code)
+        Next
+        Assert.Equal(0, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 貸出中フラグ = 1"))
         Assert.Equal("かえしました。", m_Desk.lbl_action.Text)
     End Sub
 
@@ -150,15 +155,19 @@ Public Class LendingDeskTests
         Assert.Equal(Db.Scalar("SELECT メッセージ FROM Ｔ＿メッセージ WHERE ID = 2"), m_Desk.Mssage.Text)
     End Sub
 
-    <Fact>
-    Public Sub LendsToAClass()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub LendsToAClassByKeysAlone(ByVal separateBoxes As Boolean)
+        If separateBoxes Then Db.Exec(UseSeparateBoxes)
         OpenDesk()
         PickClass3_2WhenAsked()
-        Scan("F000000006")
-        Scan("101")
+        For Each code As String In {"F000000006", "101", "201"}
+            Ui.TypeKeys(m_Desk, code)
+        Next
 
         Assert.Equal("*クラス貸出*", m_Desk.txt_Simei.Text)
-        Assert.Equal(1, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 0 AND 学年 = 3 AND クラス = '2' AND 登録番号 = 101"))
+        Assert.Equal(2, Db.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 生徒番号 = 0 AND 学年 = 3 AND クラス = '2' AND 貸出中フラグ = 1"))
     End Sub
 
     <Theory>

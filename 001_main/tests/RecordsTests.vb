@@ -77,11 +77,13 @@ Public Class RecordsTests
         Return map
     End Function
 
-    <Fact>
-    Public Sub TheMapTakesCardAfterCardTypedWithEnterAlone()
+    <Theory>
+    <InlineData("1000001")>
+    <InlineData("1000009")>
+    Public Sub TheMapTakesCardAfterCardTypedWithEnterAlone(ByVal firstCard As String)
         Dim map As frm_05_Map = Ui.FromMenu(Of frm_05_Map)("Lbl_5")
         map.txt_No.Focus()
-        Ui.TypeKeys(map, "1000001")
+        Ui.TypeKeys(map, firstCard)
         Ui.TypeKeys(map, "1000002")
 
         Assert.Equal("すずき　はなこ", map.lbl_Name.Text)
