@@ -97,7 +97,6 @@ internal partial class Module
 			{
 				return (_FDGG*)((long)recHeader + 8L);
 			}
-			offset += (int)recLen;
 			if (*(ushort*)((long)recHeader + 2L) == 61451)
 			{
 				break;
