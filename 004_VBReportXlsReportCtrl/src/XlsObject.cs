@@ -259,12 +259,12 @@ namespace VBReport.XlsReportCtrl
       if (m_typeWorkbooks == null || m_objWorkbooks == null)
         return false;
 
-      Object objWorkbook = m_typeWorkbooks.InvokeMember("Close",
+      m_typeWorkbooks.InvokeMember("Close",
         BindingFlags.InvokeMethod,
         null,
         m_objWorkbooks,
         null);
-      return (bool)objWorkbook;
+      return true;
     }
 
     public Workbook Add()
@@ -642,13 +642,13 @@ namespace VBReport.XlsReportCtrl
       Parameter = new object[2];
       Parameter[0] = strFileName;
       Parameter[1] = nVersion;
-      object obj = m_typeWorkbook.InvokeMember("SaveAs",
+      m_typeWorkbook.InvokeMember("SaveAs",
         BindingFlags.InvokeMethod,
         null,
         m_objWorkbook,
         Parameter);
-      // The late-bound call's return is cast to bool, which fails if the method returns nothing.
-      return (bool)obj;
+      // The late-bound call returns nothing, so success is reported once it completes.
+      return true;
     }
 
     public bool PrintOut(int nFrom, int nTo, int nCopies, bool bPreview, string strPrinterName)
@@ -687,12 +687,12 @@ namespace VBReport.XlsReportCtrl
       Object[] Parameter = new Object[1];
       Parameter[0] = bSaveChanges;
 
-      Object obj = m_typeWorkbook.InvokeMember("Close",
+      m_typeWorkbook.InvokeMember("Close",
         BindingFlags.InvokeMethod,
         null,
         m_objWorkbook,
         Parameter);
-      return (bool)obj;
+      return true;
     }
 
     /// <summary>
