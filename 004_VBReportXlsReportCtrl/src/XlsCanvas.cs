@@ -314,7 +314,7 @@ namespace VBReport.XlsReportCtrl
         m_CanvasData.clrForeColor,
         m_CanvasData.clrBackColor,
         m_CanvasData.nAngle,
-        (int)m_CanvasData.nNext);
+        m_CanvasData.nNext);
     }
 
     public void Shape(double x, double y,
@@ -325,7 +325,7 @@ namespace VBReport.XlsReportCtrl
       Shape(x, y, dblWidth, dblHeight, nShapeType, nLineStyle, dblLineWeight,
         m_CanvasData.clrForeColor, m_CanvasData.clrBackColor,
         m_CanvasData.nAngle,
-        (int)m_CanvasData.nNext);
+        m_CanvasData.nNext);
     }
 
     public void Shape(double x, double y,
@@ -337,7 +337,7 @@ namespace VBReport.XlsReportCtrl
       Shape(x, y, dblWidth, dblHeight, nShapeType, nLineStyle, dblLineWeight,
         clrLineForeColor, clrLineBackColor,
         m_CanvasData.nAngle,
-        (int)m_CanvasData.nNext);
+        m_CanvasData.nNext);
     }
 
     /// <summary>
@@ -346,7 +346,7 @@ namespace VBReport.XlsReportCtrl
     /// </summary>
     private int ConvertScale(double dblValue)
     {
-      switch ((xlScaleMode)m_XlsReport.CanvasScale)
+      switch (m_XlsReport.CanvasScale)
       {
         case xlScaleMode.smTwips:		// twips
           return (Int32)(dblValue * 2540 / 1440);
@@ -375,7 +375,7 @@ namespace VBReport.XlsReportCtrl
     /// </summary>
     private double ConvertScale2(int nValue)
     {
-      switch ((xlScaleMode)m_XlsReport.CanvasScale)
+      switch (m_XlsReport.CanvasScale)
       {
         case xlScaleMode.smTwips:		// twips
           return (double)nValue * 1440 / 96;
