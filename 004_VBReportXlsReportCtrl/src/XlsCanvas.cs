@@ -23,7 +23,7 @@ namespace VBReport.XlsReportCtrl
       m_CanvasData = new CanvasData();
       // Arrow ends and both line weights start at zero. LineTo and Shape read m_dblWeightL and
       // m_dblWeightS rather than nWeight.
-      m_CanvasData.nArrow = m_nArrowM = m_nArrowL = 0;
+      m_CanvasData.nArrow = m_nArrowM = m_nArrowL = (int)xlArrowType.None;
       m_CanvasData.nStyle = (int)xlASLineStyle.AsTinySolid;
       m_CanvasData.nWeight = (int)xlASLineWeight.AsHairline;
       m_CanvasData.clrForeColor = Color.Black;
