@@ -1280,8 +1280,8 @@ Public Class frm_05_Map
 
     Private Sub Wave_Sub()
 
-        ' Flag 1 is SND_ASYNC, so the call returns without waiting for the sound to finish.
-        PlaySound(Application.StartupPath & "\Wave\SpWave2.WAV", 0, 1)
+        ' With SND_ASYNC the call returns without waiting for the sound to finish.
+        PlaySound(Application.StartupPath & "\Wave\SpWave2.WAV", 0, SND_ASYNC)
 
     End Sub
 

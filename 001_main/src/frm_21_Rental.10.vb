@@ -332,7 +332,7 @@ Partial Public Class frm_21_Rental
                                         msg = m_LOCAL_MSG(18)
                                         Mssage.Text = msg
                                         Dim strFileName As String = Application.StartupPath & "\Wave\SpWave3.WAV"
-                                        Call PlaySound(strFileName, 0, 1)
+                                        Call PlaySound(strFileName, 0, SND_ASYNC)
                                         Chenge_Color(3, 1)   '3:黄色　2:赤色
                                     End If
 
@@ -428,7 +428,7 @@ Partial Public Class frm_21_Rental
                             Mssage.Text = msg
                             Call Chenge_Color(3, 1)   '3:黄色　2:赤色
                             Dim strFileName As String = Application.StartupPath & "\Wave\SpWave3.WAV"
-                            Call PlaySound(strFileName, 0, 1)
+                            Call PlaySound(strFileName, 0, SND_ASYNC)
                             clsCommon2.WriteTraceLog(Mssage.Text, Nothing) 'ADD 20140304
                         End If
                     End If

@@ -229,7 +229,7 @@ Partial Public Class frm_21_Rental
                                         Call Chenge_Color(3, 1)
                                         '//////////  Start Add 2011.10.05 //////////////////////
                                         Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                        PlaySound(wavPath, 0, 1)
+                                        PlaySound(wavPath, 0, SND_ASYNC)
                                         Call clsCommon2.WriteTraceLog("貸出冊数の制限をこえています。" & dr.Item("貸出中フラグのカウント") + 1 & "冊目")
                                         '//////////  En Add 2011.10.05 //////////////////////
                                         If Me.txt_AllCode.Visible Then
@@ -248,7 +248,7 @@ Partial Public Class frm_21_Rental
                                         Call Chenge_Color(2, 1)
                                         '//////////  Start Add 2011.10.05 //////////////////////
                                         Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                        PlaySound(wavPath, 0, 1)
+                                        PlaySound(wavPath, 0, SND_ASYNC)
                                         Call clsCommon2.WriteTraceLog("貸出冊数の制限をこえています。貸し出せません。" & dr.Item("貸出中フラグのカウント") + 1 & "冊目")
                                         '//////////  En Add 2011.10.05 //////////////////////
                                         If Me.txt_AllCode.Visible Then
@@ -280,7 +280,7 @@ Partial Public Class frm_21_Rental
                                         Call Chenge_Color(3, 1)
                                         '//////////  Start Add 2011.10.05 //////////////////////
                                         Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                        PlaySound(wavPath, 0, 1)
+                                        PlaySound(wavPath, 0, SND_ASYNC)
                                         Call clsCommon2.WriteTraceLog("貸出冊数の制限をこえています。" & dr.Item("貸出中フラグのカウント") + 1 & "冊目")
                                         '//////////  En Add 2011.10.05 //////////////////////
                                         If Me.txt_AllCode.Visible Then
@@ -297,7 +297,7 @@ Partial Public Class frm_21_Rental
                                         Call Chenge_Color(2, 1)
                                         '//////////  Start Add 2011.10.05 //////////////////////
                                         Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                        PlaySound(wavPath, 0, 1)
+                                        PlaySound(wavPath, 0, SND_ASYNC)
                                         Call clsCommon2.WriteTraceLog("貸出冊数の制限をこえています。貸し出せません。" & dr.Item("貸出中フラグのカウント") + 1 & "冊目")
                                         '//////////  En Add 2011.10.05 //////////////////////
                                         If Me.txt_AllCode.Visible Then
@@ -349,7 +349,7 @@ Partial Public Class frm_21_Rental
 
                                                 '//////////  Start Add 2011.10.05 //////////////////////
                                                 Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                                PlaySound(wavPath, 0, 1)
+                                                PlaySound(wavPath, 0, SND_ASYNC)
                                                 Call clsCommon2.WriteTraceLog("貸出冊数の制限をこえています。" & dr.Item("貸出中フラグのカウント") + 1 & "冊目")
                                                 '//////////  En Add 2011.10.05 /////////////////////
                                                 If Me.txt_AllCode.Visible Then
@@ -366,7 +366,7 @@ Partial Public Class frm_21_Rental
                                                 Call Chenge_Color(2, 1)
                                                 '//////////  Start Add 2011.10.05 //////////////////////
                                                 Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                                PlaySound(wavPath, 0, 1)
+                                                PlaySound(wavPath, 0, SND_ASYNC)
                                                 Call clsCommon2.WriteTraceLog("貸出冊数の制限をこえています。貸し出せません。" & dr.Item("貸出中フラグのカウント") + 1 & "冊目")
                                                 '//////////  En Add 2011.10.05 //////////////////////
                                                 If Me.txt_AllCode.Visible Then
@@ -399,7 +399,7 @@ Partial Public Class frm_21_Rental
 
                                                 '//////////  Start Add 2011.10.05 //////////////////////
                                                 Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                                PlaySound(wavPath, 0, 1)
+                                                PlaySound(wavPath, 0, SND_ASYNC)
                                                 ' The log gets the same text as the on-screen
                                                 ' message.
                                                 Call clsCommon2.WriteTraceLog(Mssage.Text)
@@ -417,7 +417,7 @@ Partial Public Class frm_21_Rental
                                                 Call Chenge_Color(2, 1)
                                                 '//////////  Start Add 2011.10.05 //////////////////////
                                                 Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                                PlaySound(wavPath, 0, 1)
+                                                PlaySound(wavPath, 0, SND_ASYNC)
                                                 Call clsCommon2.WriteTraceLog(m_strMedium(myMediumCount) & "が貸出冊数の制限をこえています。貸し出せません。" & dr.Item("貸出中フラグのカウント") + 1 & "冊目")
                                                 '//////////  En Add 2011.10.05 //////////////////////
                                                 If Me.txt_AllCode.Visible Then
@@ -471,7 +471,7 @@ Partial Public Class frm_21_Rental
 
                                     '//////////  Start Add 2011.10.05 //////////////////////
                                     Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                    PlaySound(wavPath, 0, 1)
+                                    PlaySound(wavPath, 0, SND_ASYNC)
                                     ' ERR_F is set to 1 only in this branch without per-medium
                                     ' limits; the per-medium branches leave it unchanged.
                                     ERR_F = 1                                       'Add リストボックスへスルーフラグ
@@ -493,7 +493,7 @@ Partial Public Class frm_21_Rental
 
                                     '//////////  Start Add 2011.10.05 //////////////////////
                                     Dim wavPath As String = Application.StartupPath + "\Wave\" + WAV1
-                                    PlaySound(wavPath, 0, 1)
+                                    PlaySound(wavPath, 0, SND_ASYNC)
                                     ERR_F = 1                                       'Add リストボックスへスルーフラグ
 
                                     Call clsCommon2.WriteTraceLog("貸出冊数の制限をこえています。貸し出せません。" & dr.Item("貸出中フラグのカウント") + 1 & "冊目")

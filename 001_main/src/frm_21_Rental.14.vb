@@ -475,7 +475,7 @@ Partial Public Class frm_21_Rental
                                 Mssage.Text = ""
                                 Mssage.Text = m_LOCAL_MSG(31)
                                 Call Chenge_Color(4, 1)
-                                Call PlaySound(Application.StartupPath & "\Wave\" & WAV3, 0, 1)
+                                Call PlaySound(Application.StartupPath & "\Wave\" & WAV3, 0, SND_ASYNC)
                             Else
                                 '予約[最上段 ON]
                                 If m_gBaseInfo.ReserveIndicationFlag = True Then
@@ -487,7 +487,7 @@ Partial Public Class frm_21_Rental
                                         Mssage.Text = m_LOCAL_MSG(31) & "/ " & CStr(dr("書名")) & " / " & CStr(dr("登録番号"))
                                     End If
                                     Call Chenge_Color(4, 1)
-                                    Call PlaySound(Application.StartupPath & "\Wave\" & WAV1, 0, 1)
+                                    Call PlaySound(Application.StartupPath & "\Wave\" & WAV1, 0, SND_ASYNC)
                                 End If
                             End If
                             Yoyaku_f = 1    '次のテキストボックスにフォーカスを移す

@@ -417,7 +417,7 @@ Partial Public Class frm_21_Rental
                 Mssage.Font = New System.Drawing.Font("ＭＳ ゴシック", 20.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
                 Mssage.ForeColor = Color.Black
                 If flg = 0 Then
-                    PlaySound(Application.StartupPath & "\Wave\" & WAV4, 0, 1)
+                    PlaySound(Application.StartupPath & "\Wave\" & WAV4, 0, SND_ASYNC)
 
                 End If
 
@@ -426,7 +426,7 @@ Partial Public Class frm_21_Rental
                 Mssage.Font = New System.Drawing.Font("ＭＳ ゴシック", 16.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
                 Mssage.ForeColor = Color.Black
                 If flg = 0 Then
-                    PlaySound(Application.StartupPath & "\Wave\" & WAV4, 0, 1)
+                    PlaySound(Application.StartupPath & "\Wave\" & WAV4, 0, SND_ASYNC)
 
                 End If
 
@@ -435,7 +435,7 @@ Partial Public Class frm_21_Rental
                 Mssage.Font = New System.Drawing.Font("ＭＳ ゴシック", 21.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
                 Mssage.ForeColor = Color.Black
             Case 5
-                PlaySound(Application.StartupPath & "\Wave\" & WAV3, 0, 1)
+                PlaySound(Application.StartupPath & "\Wave\" & WAV3, 0, SND_ASYNC)
 
         End Select
 

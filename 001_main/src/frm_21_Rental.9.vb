@@ -510,7 +510,7 @@ Partial Public Class frm_21_Rental
                         Mssage.Text = strMessage1
                         Chenge_Color(3, 1)
                         '音声
-                        PlaySound(System.Windows.Forms.Application.StartupPath & "\Wave\SpWave3.WAV", 0&, 1)
+                        PlaySound(System.Windows.Forms.Application.StartupPath & "\Wave\SpWave3.WAV", 0&, SND_ASYNC)
                     End If
                 End If
 
@@ -652,7 +652,7 @@ Partial Public Class frm_21_Rental
                         YoyakuBook(CDbl(m_strBeforeBookNo))
                         Chenge_Color(3, 1)
                         '音声
-                        PlaySound(System.Windows.Forms.Application.StartupPath & "\Wave\SpWave3.WAV", 0&, 1)
+                        PlaySound(System.Windows.Forms.Application.StartupPath & "\Wave\SpWave3.WAV", 0&, SND_ASYNC)
                     End If
 
                     '２００３．０３　速度改善の為条件文内容変更
