@@ -23,7 +23,7 @@ Public Class DataGridTextAlignColumn
                           If(TextAlign = HorizontalAlignment.Right, StringAlignment.Far, StringAlignment.Near))
         sf.LineAlignment = StringAlignment.Center
         sf.FormatFlags = StringFormatFlags.NoWrap
-        g.DrawString(text, DataGridTableStyle.DataGrid.Font, foreBrush, RectangleF.op_Implicit(bounds), sf)
+        g.DrawString(text, DataGridTableStyle.DataGrid.Font, foreBrush, bounds, sf)
     End Sub
 
 End Class
