@@ -5,7 +5,7 @@ using Microsoft.VisualC;
 
 internal partial class Module
 {
-	public static unsafe int bxh(byte* ioRecord, int len, _FConnectorRule** ppFConnectorRule)
+	public static unsafe int FindConnectorRule(byte* ioRecord, int len, _FConnectorRule** ppFConnectorRule)
 	{
 		*(int*)ppFConnectorRule = 0;
 		int result = 0;
@@ -67,7 +67,7 @@ internal partial class Module
 		return result;
 	}
 
-	public static unsafe _FDGG* bxi(byte* ioRecord, int len)
+	public static unsafe _FDGG* FindFDGG(byte* ioRecord, int len)
 	{
 		int offset = 0;
 		while (offset < len)
@@ -107,7 +107,7 @@ internal partial class Module
 		return (_FDGG*)0;
 	}
 
-	public static unsafe void* bxj(List* a, uint b)
+	public static unsafe void* ListDeletingDestructor(List* a, uint b)
 	{
 		Module.bjz(a);
 		if ((b & 1U) != 0U)
@@ -131,7 +131,7 @@ internal partial class Module
 			{
 				result = -6;
 			}
-			else if (Module.bwr(*(int*)pfcb, SheetNo) < 0)
+			else if (Module.SeekSheet(*(int*)pfcb, SheetNo) < 0)
 			{
 				result = -35;
 			}
@@ -157,7 +157,7 @@ internal partial class Module
 			{
 				result = -6;
 			}
-			else if (Module.bwr(*(int*)pfcb, szSheetName) < 0)
+			else if (Module.SeekSheet(*(int*)pfcb, szSheetName) < 0)
 			{
 				result = -35;
 			}
@@ -183,7 +183,7 @@ internal partial class Module
 			{
 				result = -6;
 			}
-			else if (Module.bws(*(int*)pfcb, szSheetName) < 0)
+			else if (Module.SeekSheetW(*(int*)pfcb, szSheetName) < 0)
 			{
 				result = -35;
 			}
@@ -443,7 +443,7 @@ internal partial class Module
 		return value;
 	}
 
-	public static unsafe void bxk(CFCB* pfcb, CSCB* pscb, int sx, int ex, int wid, XLRec_007d* pXRec)
+	public static unsafe void SetColInfoWidth(CFCB* pfcb, CSCB* pscb, int sx, int ex, int wid, XLRec_007d* pXRec)
 	{
 		int byteIndex;
 		if (wid == 0)
@@ -609,7 +609,7 @@ internal partial class Module
 
 	public static unsafe int XP_WriteBin(uint dwID, int SheetNo, int id, int len, void* dt)
 	{
-		int status = Module.bxs(dwID, SheetNo);
+		int status = Module.ValidateAndSelectSheet(dwID, SheetNo);
 		int result;
 		if (status != 0)
 		{
@@ -637,7 +637,7 @@ internal partial class Module
 
 	public static unsafe int XP_SetGridMode(uint dwID, int SheetNo, int fGridMode)
 	{
-		int status = Module.bxs(dwID, SheetNo);
+		int status = Module.ValidateAndSelectSheet(dwID, SheetNo);
 		int result;
 		if (status != 0)
 		{
@@ -664,7 +664,7 @@ internal partial class Module
 		return result;
 	}
 
-	public static unsafe int bxs(uint dwID, int SheetNo)
+	public static unsafe int ValidateAndSelectSheet(uint dwID, int SheetNo)
 	{
 		int result;
 		if (dwID == 0U)
@@ -687,7 +687,7 @@ internal partial class Module
 		return result;
 	}
 
-	public static unsafe int byg(List* list, int id, void* pRec, int reclen, int reccnt)
+	public static unsafe int AddRecordArray(List* list, int id, void* pRec, int reclen, int reccnt)
 	{
 		sbyte* record = (sbyte*)pRec;
 		int result = 0;
@@ -1062,7 +1062,7 @@ internal partial class Module
 		return result;
 	}
 
-	public static unsafe int byw(int nLen, byte* ioRecord, CELLATTR_t* pCell, int X97flg)
+	public static unsafe int ReadXfRecord(int nLen, byte* ioRecord, CELLATTR_t* pCell, int X97flg)
 	{
 		short word;
 		int dword;

@@ -2,7 +2,7 @@ using System.Runtime.CompilerServices;
 
 internal unsafe partial class Module
 {
-	public static int bst(CSerializer* a, CFileIO* pFileIO)
+	public static int WriteRecords(CSerializer* a, CFileIO* pFileIO)
 	{
 		int result;
 		if (pFileIO == null || bsi(pFileIO) == 0) {
@@ -10,8 +10,8 @@ internal unsafe partial class Module
 		}
 		else {
 			int status = 0;
-			for (int index = 0; (uint)index < btl((ATL.fg*)a); index++) {
-				_SERREC* rec = *bto((ATL.fg*)a, (uint)index);
+			for (int index = 0; (uint)index < SerRecArrayGetCount((ATL.fg*)a); index++) {
+				_SERREC* rec = *SerRecArrayGetAt((ATL.fg*)a, (uint)index);
 				if (biz(pFileIO, rec, 12) > 0 && (*(int*)((nint)rec + 8) == 0 || biz(pFileIO, (void*)*(int*)((nint)rec + 12), *(int*)((nint)rec + 8)) > 0)) {
 					continue;
 				}
@@ -32,7 +32,7 @@ internal unsafe partial class Module
 		}
 	}
 
-	public static int bta(CSerializeFcb* a, void* pBookv)
+	public static int SerializeBoundSheets(CSerializeFcb* a, void* pBookv)
 	{
 		TBookFcb* book = (TBookFcb*)pBookv;
 		_SERREC* rec = (_SERREC*)@new(16U);
@@ -63,7 +63,7 @@ internal unsafe partial class Module
 		return bsp((CSerializer*)a, rec);
 	}
 
-	public static int btb(CSerializeFcb* a, void* pfcbv, _SERREC* prec)
+	public static int DeserializeBoundSheets(CSerializeFcb* a, void* pfcbv, _SERREC* prec)
 	{
 		CFCB* fcb = (CFCB*)pfcbv;
 		TBookFcb* book = (TBookFcb*)*(int*)fcb;
@@ -110,7 +110,7 @@ internal unsafe partial class Module
 		return 0;
 	}
 
-	public static int bte(CSerializeFcb* a, void* pscbv, int SheetNo)
+	public static int SerializeSheet(CSerializeFcb* a, void* pscbv, int SheetNo)
 	{
 		CSCB* ptr = (CSCB*)pscbv;
 		btf(a, pscbv, SheetNo);
@@ -146,7 +146,7 @@ internal unsafe partial class Module
 		return 0;
 	}
 
-	public static void* bti(StrBlock* a, uint b)
+	public static void* StrBlockDeletingDestructor(StrBlock* a, uint b)
 	{
 		btw(a);
 		if ((b & 1U) != 0U)
@@ -191,7 +191,7 @@ internal unsafe partial class Module
 	}
 
 	[SpecialName]
-	public static ATL.fg* btk(ATL.fg* a)
+	public static ATL.fg* SerRecArrayInit(ATL.fg* a)
 	{
 		*(int*)a = 0;
 		*(int*)((nint)a + 4) = 0;
@@ -200,20 +200,20 @@ internal unsafe partial class Module
 		return a;
 	}
 
-	public static uint btl(ATL.fg* a)
+	public static uint SerRecArrayGetCount(ATL.fg* a)
 	{
 		return (uint)(*(int*)((nint)a + 4));
 	}
 
-	public static void btm(ATL.fg* a)
+	public static void SerRecArrayRemoveAll(ATL.fg* a)
 	{
-		btq(a, 0, -1);
+		SerRecArraySetCount(a, 0, -1);
 	}
 
-	public static uint btn(ATL.fg* a, _SERREC** element)
+	public static uint SerRecArrayAdd(ATL.fg* a, _SERREC** element)
 	{
 		uint num = (uint)(*(int*)((nint)a + 4));
-		if (num >= (uint)(*(int*)((nint)a + 8)) && !btr(a, num + 1U))
+		if (num >= (uint)(*(int*)((nint)a + 8)) && !SerRecArrayGrowBuffer(a, num + 1U))
 		{
 			azq(-2147024882);
 		}
@@ -226,7 +226,7 @@ internal unsafe partial class Module
 		return num;
 	}
 
-	public static _SERREC** bto(ATL.fg* a, uint iElement)
+	public static _SERREC** SerRecArrayGetAt(ATL.fg* a, uint iElement)
 	{
 		if (iElement >= (uint)(*(int*)((nint)a + 4)))
 		{
@@ -235,16 +235,16 @@ internal unsafe partial class Module
 		return (_SERREC**)(*(int*)a + (int)iElement * 4);
 	}
 
-	public static void btp(ATL.fg* a)
+	public static void SerRecArrayFree(ATL.fg* a)
 	{
 		if (*(int*)a != 0)
 		{
-			bts((_SERREC**)*(int*)a, (uint)(*(int*)((nint)a + 4)));
+			DestructSerRecElements((_SERREC**)*(int*)a, (uint)(*(int*)((nint)a + 4)));
 			free((void*)*(int*)a);
 		}
 	}
 
-	public static bool btq(ATL.fg* a, uint nNewSize, int nGrowBy)
+	public static bool SerRecArraySetCount(ATL.fg* a, uint nNewSize, int nGrowBy)
 	{
 		if (nGrowBy != -1)
 		{
@@ -254,7 +254,7 @@ internal unsafe partial class Module
 		{
 			if (*(int*)a != 0)
 			{
-				bts((_SERREC**)*(int*)a, (uint)(*(int*)((nint)a + 4)));
+				DestructSerRecElements((_SERREC**)*(int*)a, (uint)(*(int*)((nint)a + 4)));
 				free((void*)*(int*)a);
 				*(int*)a = 0;
 			}
@@ -269,11 +269,11 @@ internal unsafe partial class Module
 			}
 			else if ((uint)(*(int*)((nint)a + 4)) > nNewSize)
 			{
-				bts((_SERREC**)(*(int*)a + (int)(nNewSize * 4U)), (uint)(*(int*)((nint)a + 4)) - nNewSize);
+				DestructSerRecElements((_SERREC**)(*(int*)a + (int)(nNewSize * 4U)), (uint)(*(int*)((nint)a + 4)) - nNewSize);
 			}
 			*(int*)((nint)a + 4) = (int)nNewSize;
 		}
-		else if (!btr(a, nNewSize))
+		else if (!SerRecArrayGrowBuffer(a, nNewSize))
 		{
 			return false;
 		}
@@ -285,7 +285,7 @@ internal unsafe partial class Module
 		return true;
 	}
 
-	public static bool btr(ATL.fg* a, uint nNewSize)
+	public static bool SerRecArrayGrowBuffer(ATL.fg* a, uint nNewSize)
 	{
 		if (nNewSize > (uint)(*(int*)((nint)a + 8)))
 		{
@@ -330,7 +330,7 @@ internal unsafe partial class Module
 				{
 					return false;
 				}
-				btt(ptr, (_SERREC**)*(int*)a, (uint)(*(int*)((nint)a + 4)));
+				RelocateSerRecElements(ptr, (_SERREC**)*(int*)a, (uint)(*(int*)((nint)a + 4)));
 				free((void*)*(int*)a);
 				*(int*)a = (int)ptr;
 				*(int*)((nint)a + 8) = (int)num3;
@@ -339,16 +339,16 @@ internal unsafe partial class Module
 		return true;
 	}
 
-	public static void bts(_SERREC** pElements, uint nElements)
+	public static void DestructSerRecElements(_SERREC** pElements, uint nElements)
 	{
 	}
 
-	public static void btt(_SERREC** pDest, _SERREC** pSrc, uint nElements)
+	public static void RelocateSerRecElements(_SERREC** pDest, _SERREC** pSrc, uint nElements)
 	{
 		memmove((void*)pDest, (void*)pSrc, nElements * 4U);
 	}
 
-	public static void* btx(CTblTool* a, uint b)
+	public static void* CTblToolDeletingDestructor(CTblTool* a, uint b)
 	{
 		buj(a);
 		if ((b & 1U) != 0U)
@@ -358,7 +358,7 @@ internal unsafe partial class Module
 		return a;
 	}
 
-	public static int btz(StrBlock* a, sbyte* rec, int len)
+	public static int AddSstOrContinueRecord(StrBlock* a, sbyte* rec, int len)
 	{
 		int num;
 		if (*(int*)((nint)a + 36) != 0)
@@ -382,7 +382,7 @@ internal unsafe partial class Module
 		return result;
 	}
 
-	public static void bug(StrBlock* a, sbyte* pDst, int nDstSz, short bkt, int lOffset)
+	public static void BuildExtSst(StrBlock* a, sbyte* pDst, int nDstSz, short bkt, int lOffset)
 	{
 		int step = bkt / *(short*)((nint)a + 8276);
 		memset((void*)pDst, 0, (uint)nDstSz);
@@ -395,7 +395,7 @@ internal unsafe partial class Module
 		}
 	}
 
-	public static int buh(StrBlock* a, sbyte* pTbl)
+	public static int ReadExtSst(StrBlock* a, sbyte* pTbl)
 	{
 		uint position = 0U;
 		*(short*)((nint)a + 8276) = *(short*)pTbl;
@@ -424,7 +424,7 @@ internal unsafe partial class Module
 		return result;
 	}
 
-	public static int buk(CTblTool* a, TblChn_s* p)
+	public static int AppendChainNode(CTblTool* a, TblChn_s* p)
 	{
 		TblChn_s* ptr = (TblChn_s*)@new(16U);
 		int result;
@@ -468,12 +468,12 @@ internal unsafe partial class Module
 		}
 		else
 		{
-			result = bur(a);
+			result = FlushAndClose(a);
 		}
 		return result;
 	}
 
-	public static int bur(CXlsTemporaryFile* a)
+	public static int FlushAndClose(CXlsTemporaryFile* a)
 	{
 		int result;
 		if (*(int*)((nint)a + 521) != -1 && *(int*)((nint)a + 525) != 0 && *(int*)((nint)a + 529) > 0)
@@ -502,9 +502,9 @@ internal unsafe partial class Module
 		return buu(a, (void*)pData, strlen(pData));
 	}
 
-	public static void buw(CXlsTemporaryFile* a)
+	public static void CloseAndDeleteTempFile(CXlsTemporaryFile* a)
 	{
-		bur(a);
+		FlushAndClose(a);
 		if (*(sbyte*)((nint)a + 4) != 0)
 		{
 			DeleteFileA((sbyte*)a + 4);
@@ -517,20 +517,20 @@ internal unsafe partial class Module
 	}
 
 	[SpecialName]
-	public static TUnicnv* bux(TUnicnv* a)
+	public static TUnicnv* TUnicnvInit(TUnicnv* a)
 	{
 		*(int*)a = 0;
 		*(int*)((nint)a + 4) = 0;
 		return a;
 	}
 
-	public static void buy(TUnicnv* a)
+	public static void TUnicnvFree(TUnicnv* a)
 	{
 		ccg((void*)*(int*)a);
 		ccg((void*)*(int*)((nint)a + 4));
 	}
 
-	public static ushort* buz(TUnicnv* a, sbyte* lpStr)
+	public static ushort* AnsiToUnicode(TUnicnv* a, sbyte* lpStr)
 	{
 		ushort* result;
 		if (lpStr == null)
@@ -548,12 +548,12 @@ internal unsafe partial class Module
 		return result;
 	}
 
-	public static int buz(ushort* BiffString, sbyte* lpStr, int nBytes)
+	public static int AnsiToUnicode(ushort* BiffString, sbyte* lpStr, int nBytes)
 	{
 		return (int)MultiByteToWideChar(0U, 0U, lpStr, nBytes, BiffString, nBytes);
 	}
 
-	public static int bva(TUnicnv* a, sbyte* lpStr, ushort* BiffString, int nChrCnt)
+	public static int UnicodeToAnsi(TUnicnv* a, sbyte* lpStr, ushort* BiffString, int nChrCnt)
 	{
 		return (int)UNICODEtoASCII(lpStr, BiffString, nChrCnt, 0, -1);
 	}
@@ -665,20 +665,20 @@ internal unsafe partial class Module
 		return result;
 	}
 
-	public static int bvd(CBiffString* a, void* BiffString, int nChrCnt)
+	public static int SetAnsiFromUnicode(CBiffString* a, void* BiffString, int nChrCnt)
 	{
 		bib((CBuffer*)a, nChrCnt * 2 + 1, 0);
 		return (int)UNICODEtoASCII((sbyte*)*(int*)a, (ushort*)BiffString, nChrCnt, 1, -1);
 	}
 
 	[SpecialName]
-	public static CVarName* bve(CVarName* a)
+	public static CVarName* CVarNameInit(CVarName* a)
 	{
 		bkq((CCtrlBaseEx*)a);
 		return a;
 	}
 
-	public static XLRec_VarName* bvg(CVarName* a, int sx, int sy, short ixfe, ushort* szName, short len)
+	public static XLRec_VarName* NewVarNameRec(CVarName* a, int sx, int sy, short ixfe, ushort* szName, short len)
 	{
 		if (len == 0)
 		{
@@ -694,7 +694,7 @@ internal unsafe partial class Module
 		return ptr;
 	}
 
-	public static int bvi(XLRec_VarName* drec, ushort* szName, int sx, int sy)
+	public static int CompareVarNameRec(XLRec_VarName* drec, ushort* szName, int sx, int sy)
 	{
 		int num = _wcsicmp((ushort*)((nint)drec + 8), szName);
 		int result;
@@ -725,12 +725,12 @@ internal unsafe partial class Module
 		return result;
 	}
 
-	public static sbyte* bvp(CXlsTemporaryFile* a)
+	public static sbyte* GetTempFilePath(CXlsTemporaryFile* a)
 	{
 		return (sbyte*)((nint)a + 4);
 	}
 
-	public static void bvt(CWMFGzip* a)
+	public static void FreeBuffers(CWMFGzip* a)
 	{
 		ccg((void*)*(int*)((nint)a + 4));
 		ccg((void*)*(int*)((nint)a + 8));
@@ -751,7 +751,7 @@ internal unsafe partial class Module
 		return *(long*)((nint)a + 20);
 	}
 
-	public static byte* bwc(CAdvCrypt* a, uint pos)
+	public static byte* GetBufferPtr(CAdvCrypt* a, uint pos)
 	{
 		return (byte*)(*(int*)((nint)a + 942) + (int)pos);
 	}
@@ -770,17 +770,17 @@ internal unsafe partial class Module
 		return bix((CFileIO*)*(int*)((nint)a + 24), Buff, (int)nLen);
 	}
 
-	public static int bwn(TBookFcb* a, void* Buff, uint nLen)
+	public static int BookWrite(TBookFcb* a, void* Buff, uint nLen)
 	{
 		return biz((CFileIO*)*(int*)((nint)a + 24), Buff, (int)nLen);
 	}
 
-	public static int bwo(TBookFcb* a, int pos)
+	public static int BookSeek(TBookFcb* a, int pos)
 	{
 		return (int)biv((CFileIO*)*(int*)((nint)a + 24), pos, 0U);
 	}
 
-	public static int bws(TBookFcb* a, ushort* szSheetName)
+	public static int SeekSheetW(TBookFcb* a, ushort* szSheetName)
 	{
 		XLBOUNDSHEET_t* ptr = (XLBOUNDSHEET_t*)*(int*)((nint)a + 100);
 		uint nameLength = szSheetName != null ? (uint)wcslen(szSheetName) : 0U;
@@ -800,7 +800,7 @@ internal unsafe partial class Module
 		return -1;
 	}
 
-	public static int bwr(TBookFcb* a, int SheetNo)
+	public static int SeekSheet(TBookFcb* a, int SheetNo)
 	{
 		XLBOUNDSHEET_t* ptr = (XLBOUNDSHEET_t*)*(int*)((nint)a + 100);
 		for (int i = 0; i < *(short*)((nint)a + 1668); i++)
@@ -819,7 +819,7 @@ internal unsafe partial class Module
 		return -1;
 	}
 
-	public static void* bwx(CBuffer* a)
+	public static void* GetBufferData(CBuffer* a)
 	{
 		return (void*)*(int*)a;
 	}
@@ -834,7 +834,7 @@ internal unsafe partial class Module
 		blc(a, dwKey, (uint*)((nint)a + 24));
 	}
 
-	public static void bwz(CTextInfo* a)
+	public static void FreeTextBuffers(CTextInfo* a)
 	{
 		ccg((void*)*(int*)((nint)a + 16));
 		ccg((void*)*(int*)((nint)a + 20));
