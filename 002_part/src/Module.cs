@@ -286,7 +286,7 @@ internal partial class Module
 			{
 				result = -6;
 			}
-			else if ((int)(*szSheetName) == 0)
+			else if (*szSheetName == 0)
 			{
 				result = -31;
 			}
@@ -336,7 +336,6 @@ internal partial class Module
 
 	public static int ColReVal(int wid)
 	{
-		int value = 0;
 		short whole = (short)(wid / 100);
 		short fraction = (short)(wid % 100);
 		if (whole == 0)
@@ -439,8 +438,7 @@ internal partial class Module
 				fraction = 0;
 			}
 		}
-		value = (int)(whole * 100 + fraction);
-		return value;
+		return whole * 100 + fraction;
 	}
 
 	public static unsafe void SetColInfoWidth(CFCB* pfcb, CSCB* pscb, int sx, int ex, int wid, XLRec_007d* pXRec)
@@ -479,8 +477,7 @@ internal partial class Module
 
 	public static int XP_SetColWidth(uint dwID, int SheetNo, int sx, int ex, int wid)
 	{
-		int result = Module.XP_SetColWidthEx(dwID, SheetNo, sx, ex, wid * 100);
-		return result;
+		return Module.XP_SetColWidthEx(dwID, SheetNo, sx, ex, wid * 100);
 	}
 
 	public static double RowReVal(double dbVal)
@@ -559,52 +556,44 @@ internal partial class Module
 			}
 			break;
 		}
-		double result = (double)(whole * 100 + fraction) / 100.0;
-		return result;
+		return (double)(whole * 100 + fraction) / 100.0;
 	}
 
 	public static unsafe int XM_InitAttr(CELLATTR_t* pCell)
 	{
 		Module.memset(pCell, 255, 52U);
 		*(short*)((long)pCell + 46L) = 999;
-		int result = 0;
-		return result;
+		return 0;
 	}
 
 	public static unsafe int XP_WriteStr(uint dwID, int SheetNo, int x, int y, sbyte* str)
 	{
-		int result = Module.XP_WriteStr2(dwID, SheetNo, x, y, str, 15);
-		return result;
+		return Module.XP_WriteStr2(dwID, SheetNo, x, y, str, 15);
 	}
 
 	public static unsafe int XP_WriteStrW(uint dwID, int SheetNo, int x, int y, ushort* str)
 	{
-		int result = Module.XP_WriteStr2W(dwID, SheetNo, x, y, str, 15);
-		return result;
+		return Module.XP_WriteStr2W(dwID, SheetNo, x, y, str, 15);
 	}
 
 	public static int XP_WriteInt(uint dwID, int SheetNo, int x, int y, int dt)
 	{
-		int result = Module.XP_WriteInt2(dwID, SheetNo, x, y, dt, 15);
-		return result;
+		return Module.XP_WriteInt2(dwID, SheetNo, x, y, dt, 15);
 	}
 
 	public static int XP_WriteDouble(uint dwID, int SheetNo, int x, int y, double dt)
 	{
-		int result = Module.XP_WriteDouble2(dwID, SheetNo, x, y, dt, 15);
-		return result;
+		return Module.XP_WriteDouble2(dwID, SheetNo, x, y, dt, 15);
 	}
 
 	public static unsafe int XP_WriteFunc(uint dwID, int SheetNo, int x, int y, sbyte* str)
 	{
-		int result = Module.XP_WriteFunc2(dwID, SheetNo, x, y, str, 15);
-		return result;
+		return Module.XP_WriteFunc2(dwID, SheetNo, x, y, str, 15);
 	}
 
 	public static unsafe int XP_WriteFuncW(uint dwID, int SheetNo, int x, int y, ushort* str)
 	{
-		int result = Module.XP_WriteFunc2W(dwID, SheetNo, x, y, str, 15);
-		return result;
+		return Module.XP_WriteFunc2W(dwID, SheetNo, x, y, str, 15);
 	}
 
 	public static unsafe int XP_WriteBin(uint dwID, int SheetNo, int id, int len, void* dt)
@@ -625,14 +614,12 @@ internal partial class Module
 
 	public static unsafe int XP_SetAttr2(uint dwID, int SheetNo, int x, int y, CELLATTR_t* pCell)
 	{
-		int result = Module.byl(dwID, SheetNo, x, y, pCell, 1);
-		return result;
+		return Module.byl(dwID, SheetNo, x, y, pCell, 1);
 	}
 
 	public static unsafe int XP_SetAttrExt2(uint dwID, int SheetNo, int sx, int sy, int ex, int ey, CELLATTR_t* pCell)
 	{
-		int result = Module.bym(dwID, SheetNo, sx, sy, ex, ey, pCell, 1);
-		return result;
+		return Module.bym(dwID, SheetNo, sx, sy, ex, ey, pCell, 1);
 	}
 
 	public static unsafe int XP_SetGridMode(uint dwID, int SheetNo, int fGridMode)
@@ -654,14 +641,12 @@ internal partial class Module
 
 	public static unsafe int XP_WriteFunc2(uint dwID, int SheetNo, int x, int y, sbyte* str, int xfno)
 	{
-		int result = Module.XP_WriteFunc3(dwID, SheetNo, x, y, str, xfno, 0);
-		return result;
+		return Module.XP_WriteFunc3(dwID, SheetNo, x, y, str, xfno, 0);
 	}
 
 	public static unsafe int XP_WriteFunc2W(uint dwID, int SheetNo, int x, int y, ushort* str, int xfno)
 	{
-		int result = Module.XP_WriteFunc3W(dwID, SheetNo, x, y, str, xfno, 0);
-		return result;
+		return Module.XP_WriteFunc3W(dwID, SheetNo, x, y, str, xfno, 0);
 	}
 
 	public static unsafe int ValidateAndSelectSheet(uint dwID, int SheetNo)
@@ -1147,8 +1132,7 @@ internal partial class Module
 				*(short*)((long)pCell + 32L) = swap;
 			}
 		}
-		int result = 0;
-		return result;
+		return 0;
 	}
 
 	public static unsafe int XP_GetData(uint dwID, int SheetNo, int* px, int* py, int* pxfno, sbyte* szDstBuff, int DstBuffSize, int* ptype, double* pdbl, int* plong, int bFirst)

@@ -369,9 +369,8 @@ internal unsafe partial class Module
 		{
 			num = 252;
 		}
-		int bkt = num;
 		int result;
-		if (bka((List*)((nint)a + 16), (short)bkt, (short)len, rec) != 0)
+		if (bka((List*)((nint)a + 16), (short)num, (short)len, rec) != 0)
 		{
 			result = -1;
 		}
@@ -555,7 +554,7 @@ internal unsafe partial class Module
 
 	public static int UnicodeToAnsi(TUnicnv* a, sbyte* lpStr, ushort* BiffString, int nChrCnt)
 	{
-		return (int)UNICODEtoASCII(lpStr, BiffString, nChrCnt, 0, -1);
+		return UNICODEtoASCII(lpStr, BiffString, nChrCnt, 0, -1);
 	}
 
 	public static int SetUNI_STRING(UNI_STRING_HEADER* ush, void* dst, void* psrc, int len)
@@ -566,7 +565,7 @@ internal unsafe partial class Module
 			len = (int)strlen(ptr);
 		}
 		int num = 0;
-		while (num < len && ((int)(*(sbyte*)(ptr + num)) & 128) == 0)
+		while (num < len && (*(ptr + num) & 128) == 0)
 		{
 			num++;
 		}
@@ -596,7 +595,6 @@ internal unsafe partial class Module
 			nChrCnt = (int)wcslen(ptr);
 		}
 		*(short*)ush = (short)nChrCnt;
-		int result;
 		if (CanUnicodePack(ptr, nChrCnt) != 0)
 		{
 			*(sbyte*)((nint)ush + 2) = 0;
@@ -611,8 +609,7 @@ internal unsafe partial class Module
 			nChrCnt *= 2;
 			memcpy(dst, (void*)ptr, (uint)nChrCnt);
 		}
-		result = nChrCnt;
-		return result;
+		return nChrCnt;
 	}
 
 	public static int CanUnicodePack(ushort* src, int nChrCnt)
@@ -668,7 +665,7 @@ internal unsafe partial class Module
 	public static int SetAnsiFromUnicode(CBiffString* a, void* BiffString, int nChrCnt)
 	{
 		bib((CBuffer*)a, nChrCnt * 2 + 1, 0);
-		return (int)UNICODEtoASCII((sbyte*)*(int*)a, (ushort*)BiffString, nChrCnt, 1, -1);
+		return UNICODEtoASCII((sbyte*)*(int*)a, (ushort*)BiffString, nChrCnt, 1, -1);
 	}
 
 	[SpecialName]
@@ -684,12 +681,12 @@ internal unsafe partial class Module
 		{
 			len = (short)wcslen(szName);
 		}
-		XLRec_VarName* ptr = (XLRec_VarName*)ccf((uint)((int)len * 2 + 10));
+		XLRec_VarName* ptr = (XLRec_VarName*)ccf((uint)(len * 2 + 10));
 		*(short*)((nint)ptr + 2) = (short)sx;
 		*(short*)ptr = (short)sy;
 		*(short*)((nint)ptr + 4) = ixfe;
-		memcpy((void*)((nint)ptr + 8), (void*)szName, (uint)((int)len * 2));
-		*(short*)((nint)ptr + 8 + (int)len * 2) = 0;
+		memcpy((void*)((nint)ptr + 8), (void*)szName, (uint)(len * 2));
+		*(short*)((nint)ptr + 8 + len * 2) = 0;
 		*(short*)((nint)ptr + 6) = len;
 		return ptr;
 	}
@@ -704,14 +701,14 @@ internal unsafe partial class Module
 		}
 		else
 		{
-			num = (int)(*(ushort*)drec - sy);
+			num = *(ushort*)drec - sy;
 			if (num != 0)
 			{
 				result = num;
 			}
 			else
 			{
-				num = (int)(*(ushort*)((nint)drec + 2) - sx);
+				num = *(ushort*)((nint)drec + 2) - sx;
 				if (num != 0)
 				{
 					result = num;
@@ -900,7 +897,7 @@ internal unsafe partial class Module
 
 	public static int XL_ReadOpen(sbyte* szFileName)
 	{
-		return (int)XM_ReadOpen(szFileName);
+		return XM_ReadOpen(szFileName);
 	}
 
 	public static int XL_ReadOpenW(ushort* szFileName)
