@@ -120,8 +120,9 @@ Public Class ClsSerchCute
 
 
         Catch ex As Exception
-            ' There is no Return here, so a failure yields 0, the default for Long, and no message
-            ' is shown.
+            ' There is no Return here, so a failure yields 0, the default for Long, after the
+            ' message is shown.
+            MsgBox(ex.Message)
             If dr Is Nothing = False Then dr.Close() 'データリーダーをクローズ
             If Cn Is Nothing = False Then Cn.Close() '新しい接続をクローズ
         Finally
@@ -153,6 +154,7 @@ Public Class ClsSerchCute
         Catch ex As Exception
             If dr Is Nothing = False Then dr.Close() 'データリーダーをクローズ
             If Cn Is Nothing = False Then Cn.Close() '新しい接続をクローズ
+            MsgBox(ex.Message)
             Return 0
         Finally
             If dr Is Nothing = False Then dr.Close() 'データリーダーをクローズ
