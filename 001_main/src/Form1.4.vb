@@ -397,6 +397,7 @@ Partial Public Class Form1
             End If
             sqlCon.Dispose()
 
+            System.Windows.Forms.MessageBox.Show(ex.Message)
             Exit Sub
         Finally
             If sqlCon.State <> Data.ConnectionState.Closed Then
@@ -405,6 +406,7 @@ Partial Public Class Form1
             sqlCon.Dispose()
         End Try
         'データグリッドにデータをセットする
+        tblStyle.MappingName = "検索"
         Grid_Search.SetDataBinding(dtSet, "検索")
 
     End Sub
