@@ -556,7 +556,7 @@ Partial Public Class Form1
 
                 End If
                 'Where分　作成
-                If .SearchItemFrom.IndexOf("%") < 0 Then
+                If strAddWhere = "" Then
                     .SearchItemFrom = "%" + .SearchItemFrom + "%"
                 End If
 
@@ -596,7 +596,10 @@ Partial Public Class Form1
                 strAddWhere += String.Format(" OR ({0}{1}) ", _
                                             objSerach.SqlReplace("叢書名等かな"), _
                                             MC.Str.ConvWhereCondition(StrConv(StrConv(.SearchItemFrom, VbStrConv.Katakana), VbStrConv.Narrow)))
-                strWhere = "(" + strAddWhere + ")"
+                If strWhere <> "" Then
+                    strWhere = strWhere + " AND "
+                End If
+                strWhere = strWhere + "(" + strAddWhere + ")"
             End If
         End With
         With SearchKey(2)
@@ -612,7 +615,10 @@ Partial Public Class Form1
                                             objSerach.SqlReplace("著者名かな"), _
                                             MC.Str.ConvWhereCondition(StrConv(StrConv(.SearchItemFrom, VbStrConv.Katakana), VbStrConv.Narrow)))
 
-                strWhere = "(" + strAddWhere + ")"
+                If strWhere <> "" Then
+                    strWhere = strWhere + " AND "
+                End If
+                strWhere = strWhere + "(" + strAddWhere + ")"
             End If
         End With
 
@@ -624,7 +630,10 @@ Partial Public Class Form1
                 strAddWhere = String.Format(" ({0}{1}) ", _
                                             objSerach.SqlReplace(Replace(.SearchItemName, "-", "")), _
                                             MC.Str.ConvWhereCondition(.SearchItemFrom))
-                strWhere = "(" + strAddWhere + ")"
+                If strWhere <> "" Then
+                    strWhere = strWhere + " AND "
+                End If
+                strWhere = strWhere + "(" + strAddWhere + ")"
             End If
         End With
         Return strWhere
