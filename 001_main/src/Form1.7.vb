@@ -372,6 +372,7 @@ Partial Public Class Form1
 
             tblSearch = dtSet.Tables("検索")
         Catch objException As Exception
+            MessageBox.Show(objException.Message & " CreateGrid_editingList")
             If cnn.State <> ConnectionState.Closed Then cnn.Close()
             cnn.Dispose()
             GoTo prt_Exit
@@ -715,6 +716,7 @@ prt_Exit:
             End Try
 
         Catch objException As Exception
+            MessageBox.Show(objException.Message & " CreateGrid_editingList")
             If cnn.State <> ConnectionState.Closed Then cnn.Close()
             cnn.Dispose()
             GoTo prt_Exit
