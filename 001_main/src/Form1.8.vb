@@ -113,7 +113,11 @@ Partial Public Class Form1
                     .Connection = oCon
                     .CommandType = CommandType.Text
                     .CommandText = sSQL
-                    getData = CType(.ExecuteScalar.ToString, Integer)
+                    reader = .ExecuteReader
+                    getData = 0
+                    Do While reader.Read
+                        getData += 1
+                    Loop
                 End With
             Catch ex As Exception
                 MessageBox.Show(ex.Message & Me.Name & ":" & "getData")
@@ -273,7 +277,7 @@ Partial Public Class Form1
 
         If IX2 < 3 And IX2 >= 0 Then
             IX0 = 0
-            Do While IX0 <= IX2
+            Do While IX0 <= 2
                 Select Case YYYY(IX0)
                     Case "本のなまえ"
                         YYY = "書名"
