@@ -28,8 +28,8 @@ Public Class Form2
     ''' </summary>
     Private IN_BOOK_ID As String
     ''' <summary>
-    ''' Page text built up across calls. Nothing in this class clears it, so each set of txt_BookID
-    ''' appends to what is already here.
+    ''' Page text built up across calls. Each set of txt_BookID clears it before the page is
+    ''' rebuilt.
     ''' </summary>
     Private HTML_WK As String = ""
 
@@ -43,6 +43,7 @@ Public Class Form2
             ' rebuilds the page in order: rows, then footer, then file, then navigation. Navigate
             ' must come after SaveHTML so the browser loads the file just written.
             IN_BOOK_ID = value
+            HTML_WK = ""
 
             GetBookInfo1(value)
             SetHTML_FOOTER()
@@ -59,10 +60,10 @@ Public Class Form2
         Dim intY As Integer
 
         '作業エリアの寸法を返す
-        intY = Screen.GetWorkingArea(Me).Height
+        intY = Screen.GetWorkingArea(Me).Bottom
 
         Dim x As Integer
-        x = Screen.GetWorkingArea(Me).Width
+        x = Screen.GetWorkingArea(Me).Right
 
         'ウインドウ寸法を返す
         Dim FormHeight As Integer = Me.Size.Height
@@ -218,6 +219,7 @@ Public Class Form2
                 ' connection has no effect.
                 If MyDataReader IsNot Nothing Then MyDataReader.Close()
                 If m_oConn IsNot Nothing Then m_oConn.Close()
+                MessageBox.Show(ex.ToString + " :GetBookInfo1")
                 Return False
             Finally
                 If MyDataReader IsNot Nothing Then MyDataReader.Close()
@@ -413,7 +415,7 @@ Public Class Form2
 
             MyDataReader = oCommand.ExecuteReader()
             Do While MyDataReader.Read()
-                RENTAL_DATE = MyDataReader("返却予定日")
+                RENTAL_DATE = MyDataReader("返却年月日")
             Loop
             ' 該当データなしならば関数を抜ける
             If MyDataReader.HasRows = False Then
