@@ -3,6 +3,9 @@ Imports System.Data.SqlClient
 Partial Public Class frm_Etc_Yoyaku
     Inherits System.Windows.Forms.Form
 
+    ' Code text left in txt_Code after Enter has already cut it.
+    Private m_sEnterCutCode As String = Nothing
+
     '予約一覧データセット読込
     Private Sub YoyakuBookSerch(ByVal IN_BOOK_ID As String)
 
@@ -41,13 +44,14 @@ Partial Public Class frm_Etc_Yoyaku
 
         Dim sqlSyoki As String
 
-        ' When the flag is "1", student details come back as asterisks or empty strings. The GROUP
-        ' BY still lists the real student columns, so each reserving student still gets one row.
+        ' When the flag is "1", student details come back as asterisks or empty strings, all but
+        ' the number, which no grid column shows and the cancel needs. The GROUP BY still lists
+        ' the real student columns, so each reserving student still gets one row.
         If (Flg_Yayakumei = "1") Then
 
             sqlSyoki = "SELECT Ｔ＿予約.予約日, "
             sqlSyoki += "Ｔ＿予約.ID, "
-            sqlSyoki += "('******')AS 生徒番号, "
+            sqlSyoki += "Ｔ＿生徒.生徒番号, "
             sqlSyoki += "('******')AS 生徒氏名, "
             sqlSyoki += "('******')AS 学科, "
             sqlSyoki += "('')AS 学年, "
@@ -146,13 +150,13 @@ Partial Public Class frm_Etc_Yoyaku
                         tblYoyaku.Rows.Add(False, CDate(oDataReader("予約日")), CInt(oDataReader("ID")), CStr(oDataReader("書名")), CStr(oDataReader("請求番号")), CStr(oDataReader("生徒番号")), CStr(oDataReader("生徒氏名")), CStr(oDataReader("学科")), CStr(oDataReader("学年")), CStr(oDataReader("クラス")), CStr(oDataReader("出席番号")), ImagePath + "Delete.jpg", False, "", CStr(oDataReader("性別")))
                         tblYoyaku.AcceptChanges()
                     Else
-                        tblYoyaku.Rows.Add(False, CDate(oDataReader("予約日")), CInt(oDataReader("ID")), CStr(oDataReader("書名")), CStr(oDataReader("請求番号")), CStr(oDataReader("生徒番号")), CStr(oDataReader("生徒氏名")), CStr(oDataReader("学科")), CStr(oDataReader("学年")), CStr(oDataReader("クラス")), CStr(oDataReader("出席番号")), ImagePath + "Delete.jpg", False, CStr(oDataReader("ふりがな")), CStr(oDataReader("性別")))
+                        tblYoyaku.Rows.Add(False, CDate(oDataReader("予約日")), CInt(oDataReader("ID")), CStr(oDataReader("書名")), CStr(oDataReader("請求番号")), CStr(oDataReader("生徒番号")), CStr(oDataReader("生徒氏名")), CStr(oDataReader("学科")), CStr(oDataReader("学年")), CStr(oDataReader("クラス")), CStr(oDataReader("出席番号")), ImagePath + "Delete.jpg", False, CStr(oDataReader("ふりがな")), oDataReader("性別").ToString())
                         tblYoyaku.AcceptChanges()
                     End If
                 End If
             End While
         Catch ex As Exception
-            ' Rows read before a failure stay in the table and no message is shown. The Finally
+            ' Rows read before a failure stay in the table and a message is shown. The Finally
             ' block runs after this Return and closes the reader and connection a second time.
             If Not oDataReader Is Nothing Then
                 oDataReader.Close()
@@ -160,6 +164,7 @@ Partial Public Class frm_Etc_Yoyaku
             If Not oConn Is Nothing Then
                 oConn.Close()
             End If
+            MsgBox("予約一覧の読込に失敗しました", , "エラー")
             Return
         Finally
             If Not oDataReader Is Nothing Then
@@ -338,6 +343,7 @@ Partial Public Class frm_Etc_Yoyaku
     Private Sub txt_Code_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txt_Code.Validating
         Dim newCode As String = ""
         Dim encoding1 As System.Text.Encoding
+        Dim bEnterCut As Boolean = (txt_Code.Text = m_sEnterCutCode)
         If m_bOthersGuestNo1 = True Then
             ' The guest-number lookup replaces the text only when it returns something. An empty
             ' result leaves the scanned text as it was.
@@ -365,7 +371,7 @@ Partial Public Class frm_Etc_Yoyaku
         If Len(txt_Code.Text) > 0 Then
             ' This drops the last character, for example "1234567890X" becomes "1234567890". The
             ' length check above keeps Mid from being asked for a negative length.
-            If CD_FLG2 = True Then
+            If CD_FLG2 = True AndAlso Not bEnterCut Then
                 Cute_Len = Len(txt_Code.Text)
                 txt_Code.Text = Mid$(txt_Code.Text, 1, Cute_Len - 1)
             End If
@@ -380,7 +386,7 @@ Partial Public Class frm_Etc_Yoyaku
         Else
             ' The student is looked up only while no name is shown, so a code that has already
             ' been resolved is not searched again.
-            If txt_Name.Text = "" Then
+            If txt_Name.Text = "" AndAlso IsNumeric(txt_Code.Text) Then
                 SearchUserInfo(CType(txt_Code.Text, Double))
             End If
         End If
@@ -493,6 +499,7 @@ Partial Public Class frm_Etc_Yoyaku
 
                             '生徒情報取得
                             SearchUserInfo(CType(txt_Code.Text, Double))
+                            m_sEnterCutCode = txt_Code.Text
 
                             e.Handled = False
 
