@@ -54,7 +54,7 @@ Public Class clsReSql
         Try
 
             Cn.ConnectionString = MC.Str.GetServerConnection()
-            SQL.Connection = Cn
+            SQL = Cn.CreateCommand()
 
             '********************
             '本業
@@ -78,8 +78,7 @@ Public Class clsReSql
 
             SQL.ExecuteNonQuery()
 
-            ' The parameters are cleared after running because SQL is shared, so the next call can
-            ' add the same names again.
+            ' SQL is shared with the other methods, so its parameters are cleared after running.
             SQL.Parameters.Clear()
 
             '例外が発生した時の処理
@@ -284,6 +283,8 @@ Public Class clsReSql
 
             If SDR IsNot Nothing Then
                 SDR.Close()
+            End If
+            If SDR1 IsNot Nothing Then
                 SDR1.Close()
             End If
 
@@ -294,6 +295,8 @@ Public Class clsReSql
         Finally
             If SDR IsNot Nothing Then
                 SDR.Close()
+            End If
+            If SDR1 IsNot Nothing Then
                 SDR1.Close()
             End If
 
@@ -1069,6 +1072,10 @@ Public Class clsReSql
             Beep()
 
             Return False
+
+        Finally
+            SqlCommand.Dispose()
+            Cn.Dispose()
 
         End Try
 
