@@ -596,6 +596,7 @@ Public Class frm_01_Main
             Dim gbrush As New LinearGradientBrush( _
                 Me.ClientRectangle, Color.LightSkyBlue, Color.White, mode)
             g.FillRectangle(gbrush, Me.ClientRectangle)
+            gbrush.Dispose()
         Catch ex As Exception
 
         End Try
@@ -628,6 +629,9 @@ Public Class frm_01_Main
         e.Graphics.DrawString(HtmlCode, myFont, shadowBrush, 181, 16)
         '表'
         e.Graphics.DrawString(HtmlCode, myFont, foreBrush, 175, 10)
+        myFont.Dispose()
+        foreBrush.Dispose()
+        shadowBrush.Dispose()
     End Sub
 #End Region
 #Region "文字を大きくしてエンターキーを押したときに切り替え--必要かな: "
@@ -1014,6 +1018,7 @@ Public Class frm_01_Main
         Catch ex As Exception
             clsCommon2.WriteExceptionLog("基本情報のクラス別月別集計の範囲の更新に失敗しました。", ex)
             MessageBox.Show(ex.Message & "frm_01_Main:UpdateKihonjyouhou")
+        Finally
             If Not cRec Is Nothing Then
                 cRec.Close()
             End If
