@@ -57,12 +57,16 @@ Partial Public Class frm_13_Search
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             ' Title and author text is neither narrowed nor checked, only capped. For example, a
-            ' 300-byte title is cut to its first 255 bytes.
+            ' 300-byte title is cut to at most its first 255 bytes, ending on a whole character.
             Case "書名", "副書名", "叢書名", "著者名"
                 'テキストボックスのサイズを超える入力があった場合、カットする
                 Dim myEncoding_文字254 As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If 254 < myEncoding_文字254.GetByteCount(txt_start3.Text) Then
-                    txt_start3.Text = New String(myEncoding_文字254.GetChars(myEncoding_文字254.GetBytes(txt_start3.Text), 0, 255))
+                    Dim cut_文字254 As String = txt_start3.Text
+                    Do While 255 < myEncoding_文字254.GetByteCount(cut_文字254)
+                        cut_文字254 = cut_文字254.Substring(0, cut_文字254.Length - 1)
+                    Loop
+                    txt_start3.Text = cut_文字254
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -405,7 +409,7 @@ Partial Public Class frm_13_Search
 
     ''' <summary>
     ''' Returns True when the copy with this ID is marked as not for loan. The reader and connection
-    ''' are closed in Finally, which also runs after Exit Function in Catch.
+    ''' are closed in Finally, which also runs when Catch throws the error on.
     ''' </summary>
     Private Function Kintai(ByVal IN_BOOK_ID As Double) As Boolean
         Dim TEST_SQL_Kintai As String
@@ -419,7 +423,7 @@ Partial Public Class frm_13_Search
         TEST_SQL_Kintai = TEST_SQL_Kintai & "FROM Ｔ＿図書詳細 "
         ' Rows come back only for an ID whose loan-ban flag is set. So having any row at all means
         ' the copy may not be lent.
-        TEST_SQL_Kintai = TEST_SQL_Kintai & "WHERE 帯出禁止フラグ = TRUE AND "
+        TEST_SQL_Kintai = TEST_SQL_Kintai & "WHERE 帯出禁止フラグ = 1 AND "
         TEST_SQL_Kintai = TEST_SQL_Kintai & "ID = @ID"
         Com.Parameters.AddWithValue("@ID", IN_BOOK_ID)
 
@@ -451,8 +455,7 @@ Partial Public Class frm_13_Search
         Catch excp As Exception
             If Dr IsNot Nothing Then Dr.Close()
             If Con IsNot Nothing Then Con.Close()
-            Kintai = excp.Message
-            Exit Function
+            Throw
         Finally
             If Dr IsNot Nothing Then Dr.Close()
             If Con IsNot Nothing Then Con.Close()
@@ -505,8 +508,7 @@ Partial Public Class frm_13_Search
         Catch excp As Exception
             If Dr IsNot Nothing Then Dr.Close()
             If Con IsNot Nothing Then Con.Close()
-            ID_Syousai = excp.Message
-            Exit Function
+            Throw
         Finally
             If Dr IsNot Nothing Then Dr.Close()
             If Con IsNot Nothing Then Con.Close()
@@ -560,8 +562,7 @@ Partial Public Class frm_13_Search
         Catch excp As Exception
             If Dr IsNot Nothing Then Dr.Close()
             If Con IsNot Nothing Then Con.Close()
-            Kasidasi_Count = excp.Message
-            Exit Function
+            Throw
         Finally
             If Dr IsNot Nothing Then Dr.Close()
             If Con IsNot Nothing Then Con.Close()
@@ -618,8 +619,7 @@ Partial Public Class frm_13_Search
         Catch excp As Exception
             If Dr IsNot Nothing Then Dr.Close()
             If Con IsNot Nothing Then Con.Close()
-            Count = excp.Message
-            Exit Function
+            Throw
         Finally
             If Dr IsNot Nothing Then Dr.Close()
             If Con IsNot Nothing Then Con.Close()
