@@ -41,6 +41,7 @@ Partial Public Class frm_13_Search
             Dim Xmltxtrd As New System.Xml.XmlTextReader(School)
             ' No resolver means DTDs and external entities in the file are not fetched.
             Xmltxtrd.XmlResolver = Nothing
+            Try
             While (Xmltxtrd.Read())
                 strWork01 = Xmltxtrd.LocalName
                 Select Case strWork01
@@ -58,7 +59,9 @@ Partial Public Class frm_13_Search
                 End If
 
             End While
-            Xmltxtrd.Close()
+            Finally
+                Xmltxtrd.Close()
+            End Try
         End If
 
         ' Strubg is used as a folder prefix, so it must end with a path separator. For example,
@@ -157,7 +160,7 @@ Partial Public Class frm_13_Search
             ' list moves which grid column opens each dialog. With the seven query columns, Count
             ' - 4 is 3 and Count - 3 is 4.
             Select Case CellIndex
-                Case tblSearch.Columns.Count - 4
+                Case IIf(Flg_Yoyaku = 1, tblSearch.Columns.Count - 4, -1)
                     ' Item(3) holds the 詳細 icon path from the query. The icon file name decides
                     ' whether the reservation dialog may open.
                     If (InStr(tblSearch.Rows(Grid_Search.CurrentRowIndex).Item(3), "Zoom_3.bmp")) > 0 Then
@@ -229,9 +232,9 @@ Partial Public Class frm_13_Search
     '    プロパティウィンドウには表示されない。
     Private Sub but_first_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles but_first.Click
         'クリック状態　ウエイト追加　2009.03.02
-        Me.Cursor = Cursors.WaitCursor
         ' With no rows there is no position to move to.
         If tblSearch.Rows.Count = 0 Then Exit Sub
+        Me.Cursor = Cursors.WaitCursor
         Dim old_pos As Integer = BindingContext(dtSet, "検索").Position
         BindingContext(dtSet, "検索").Position = 0
         Grid_Search.Select(BindingContext(dtSet, "検索").Position)
