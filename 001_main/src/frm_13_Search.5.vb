@@ -30,7 +30,7 @@ Partial Public Class frm_13_Search
                 cob_start3.Visible = False
                 txt_start3.Width = 144
                 lbl_start.Visible = True
-                txt_Date3.ImeMode = Windows.Forms.ImeMode.Off
+                txt_Date5.ImeMode = Windows.Forms.ImeMode.Off
             Case "媒体種別", "出版社", "財源", "受入先", "保管場所", "不明本", "除籍本", "持ち出し禁止", "バーコード印刷済フラグ", "背ラベル印刷済フラグ", "不明理由", "除籍理由"
                 txt_Date5.Visible = False
                 txt_start3.Visible = False
@@ -136,6 +136,7 @@ Partial Public Class frm_13_Search
                 Loop
                 Obj.SelectedIndex = 0
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
                 If Not (Dr Is Nothing) Then Dr.Close()
                 If Not (MyCon Is Nothing) Then MyCon.Close()
             Finally
