@@ -138,7 +138,7 @@ Partial Public Class frm_13_Search
 
             Select Case SearchKey(1).SearchItemName
                 '書名,書名ヨミ
-                Case "書名", "書名ヨミ"
+                Case "書名", "書名ヨミ", "副書名"
                     SearchKey(1).SearchItemName = Replace(SearchKey(1).SearchItemName, "書名", "書名", , , CompareMethod.Binary)
                     SearchKey(1).SearchItemName = Replace(SearchKey(1).SearchItemName, "ヨミ", "かな", , , CompareMethod.Binary)
                     SearchKey(1).SearchItemFrom = "%" & SearchKey(1).SearchItemFrom & "%"
@@ -247,7 +247,7 @@ Partial Public Class frm_13_Search
 
             Select Case SearchKey(2).SearchItemName
                 '書名,書名ヨミ
-                Case "書名", "書名ヨミ"
+                Case "書名", "書名ヨミ", "副書名"
                     SearchKey(2).SearchItemName = Replace(SearchKey(2).SearchItemName, "書名", "書名", , , CompareMethod.Binary)
                     SearchKey(2).SearchItemName = Replace(SearchKey(2).SearchItemName, "ヨミ", "かな", , , CompareMethod.Binary)
                     SearchKey(2).SearchItemFrom = "%" & SearchKey(2).SearchItemFrom & "%"
@@ -265,7 +265,7 @@ Partial Public Class frm_13_Search
                     wWhere_str = wWhere_str & "OR (叢書名等かな" & _
                                     MC.str.ConvWhereCondition(StrConv(StrConv(SearchKey(2).SearchItemFrom, VbStrConv.Katakana), VbStrConv.Narrow)) & ") "
 
-                Case "著者名", "著者名ヨミ", "内容", "付記", "ISBN", "MARC_NO", "件名"
+                Case "著者名", "著者名ヨミ", "内容", "付記", "ISBN", "MARC_NO", "件名", "分類記号", "図書記号", "巻冊記号", "別置記号"
                     SearchKey(2).SearchItemName = Replace(SearchKey(2).SearchItemName, "書名", "書名", , , CompareMethod.Binary)
                     SearchKey(2).SearchItemName = Replace(SearchKey(2).SearchItemName, "叢書名", "叢書名等", , , CompareMethod.Binary)
                     SearchKey(2).SearchItemName = Replace(SearchKey(2).SearchItemName, "内容", "Ｔ＿図書詳細.内容紹介", , , CompareMethod.Binary)
@@ -365,15 +365,15 @@ Partial Public Class frm_13_Search
         If wWhere2 <> "" Then
 
             If (wWhere3 <> "") Then
-                wWhere = wWhere & wWhere2 & SearchKey(1).SearchItemJoin
+                wWhere = wWhere & wWhere2 & " OR " & SearchKey(1).SearchItemJoin
             Else
-                wWhere = wWhere & " OR " & wWhere2
+                wWhere = wWhere & wWhere2
             End If
 
         End If
 
         If wWhere3 <> "" Then
-            wWhere = wWhere & " OR " & wWhere3
+            wWhere = wWhere & wWhere3
         End If
 
 
