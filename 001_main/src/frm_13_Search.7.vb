@@ -64,6 +64,11 @@ Partial Public Class frm_13_Search
         End If
         strSQL = strSQL & "Ｔ＿図書詳細.ID, " & vbNewLine
         strSQL = strSQL & "Ｑ＿貸出可能冊数.帯出禁止カウント, "
+        strSQL = strSQL & "Ｑ＿貸出可能冊数.貸出可能冊数, " & vbNewLine
+        strSQL = strSQL & "Ｑ＿貸出可能冊数.蔵書数, " & vbNewLine
+        strSQL = strSQL & "Ｑ＿貸出可能冊数.貸出冊数, " & vbNewLine
+        strSQL = strSQL & "Ｔ＿図書.除籍フラグ, " & vbNewLine
+        strSQL = strSQL & "Ｔ＿図書.不明図書フラグ, " & vbNewLine
         strSQL = strSQL & "Ｔ＿図書詳細.書名かな, " & vbNewLine
         strSQL = strSQL & "Ｔ＿図書詳細.著者名かな " & vbNewLine
 
@@ -97,7 +102,7 @@ Partial Public Class frm_13_Search
             If Not Cn Is Nothing Then
                 Cn.Close()
             End If
-            CreateGrid_editingList = CLng(ex.Message)
+            CreateGrid_editingList = Err.Number
             Exit Function
 
         Finally
@@ -147,7 +152,11 @@ Partial Public Class frm_13_Search
                               System.Text.Encoding.GetEncoding("Shift_Jis")
                 '文字バイト数制限
                 If 254 < sjisEnc.GetByteCount(txt_start1.Text) Then
-                    txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 254))
+                    Dim cutText As String = txt_start1.Text
+                    Do While 254 < sjisEnc.GetByteCount(cutText)
+                        cutText = cutText.Substring(0, cutText.Length - 1)
+                    Loop
+                    txt_start1.Text = cutText
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
 
