@@ -24,7 +24,7 @@ Partial Public Class frm_13_Search
                 ' Bytes are counted, not characters: a full-width character takes 2 bytes in
                 ' Shift_JIS, so 5 of them already reach 10.
                 If SJIS.GetByteCount(txt_start2.Text) > 9 Then
-                    e.Handled = True            '入力された文字列のバイト数が10以上なら、入力をキャンセルする
+                    If e.KeyChar <> ChrW(Keys.Back) Then e.Handled = True '入力された文字列のバイト数が10以上なら、入力をキャンセルする
                     ' Keeps the first 10 bytes; the byte array is always at least 10 long here. A
                     ' cut through the middle of a 2-byte character leaves a lone lead byte, which
                     ' decodes to a replacement character rather than being dropped.
@@ -55,7 +55,11 @@ Partial Public Class frm_13_Search
                 Dim SJIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
 
                 If SJIS.GetByteCount(txt_start2.Text) > 254 Then
-                    txt_start2.Text = New String(SJIS.GetChars(SJIS.GetBytes(txt_start2.Text), 0, 254))
+                    Dim s As String = txt_start2.Text
+                    Do While SJIS.GetByteCount(s) > 254
+                        s = s.Substring(0, s.Length - 1)
+                    Loop
+                    txt_start2.Text = s
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
