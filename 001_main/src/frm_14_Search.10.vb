@@ -57,7 +57,11 @@ Partial Public Class frm_14_Search
                 '■バイト数の制限は255桁
                 Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If enc.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = New String(enc.GetChars(enc.GetBytes(txt_start3.Text), 0, 255))
+                    Dim cutText As String = txt_start3.Text
+                    Do While enc.GetByteCount(cutText) > 255
+                        cutText = cutText.Substring(0, cutText.Length - 1)
+                    Loop
+                    txt_start3.Text = cutText
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 
@@ -422,7 +426,8 @@ Partial Public Class frm_14_Search
                 oConn.Close()
 
             End If
-            Return ex.Message
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            Return False
         Finally
             If oDataReader Is Nothing = False Then
                 oDataReader.Close()
@@ -467,7 +472,8 @@ Partial Public Class frm_14_Search
             If oConn Is Nothing = False Then
                 oConn.Close()
             End If
-            Return ex.Message
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            Return 0
         Finally
             If oDataReader Is Nothing = False Then
                 oDataReader.Close()
@@ -513,7 +519,8 @@ Partial Public Class frm_14_Search
             If oConn Is Nothing = False Then
                 oConn.Close()
             End If
-            Return ex.Message
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            Return 0
         Finally
             If oDataReader Is Nothing = False Then
                 oDataReader.Close()
@@ -556,7 +563,8 @@ Partial Public Class frm_14_Search
             If oConn Is Nothing = False Then
                 oConn.Close()
             End If
-            Return ex.Message
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            Return -1
         Finally
             If oDataReader Is Nothing = False Then
                 oDataReader.Close()
