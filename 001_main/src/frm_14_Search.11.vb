@@ -221,7 +221,7 @@ Partial Public Class frm_14_Search
             oCommand.ExecuteNonQuery()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.ToString)
         Finally
             If oConnect Is Nothing = False Then
                 oConnect.Close()
@@ -291,7 +291,7 @@ Partial Public Class frm_14_Search
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.ToString)
             If oConnect Is Nothing = False Then
                 oConnect.Close()
             End If
