@@ -110,7 +110,6 @@ Partial Public Class frm_14_Search
                     Me.lbl_start.Visible = True
                     'IME固定
                     txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
-                    txt_start2.ImeMode = System.Windows.Forms.ImeMode.Hiragana
             End Select
     End Sub
     ''' <summary>
@@ -193,8 +192,7 @@ Partial Public Class frm_14_Search
                 'IME固定
                 txt_start2.ImeMode = System.Windows.Forms.ImeMode.Off
                 txt_start2.ImeMode = System.Windows.Forms.ImeMode.Off
-            ' This case also sets txt_start1's IME mode, so choosing a free-text field here
-            ' changes row 1's input mode as well.
+            ' Only txt_start2's mode is set here. Row 1 keeps its own mode.
             Case Else
                 txt_Date3.Visible = False
                 txt_start2.Width = 234
@@ -205,7 +203,6 @@ Partial Public Class frm_14_Search
                 cob_start2.Width = 200
                 Me.lbl_start.Visible = True
                 'IME固定
-                txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 txt_start2.ImeMode = System.Windows.Forms.ImeMode.Hiragana
         End Select
     End Sub
@@ -248,7 +245,7 @@ Partial Public Class frm_14_Search
                 txt_start3.Width = 144
                 Me.lbl_start.Visible = True
                 'IME固定
-                txt_Date3.ImeMode = System.Windows.Forms.ImeMode.Off
+                txt_Date5.ImeMode = System.Windows.Forms.ImeMode.Off
                 '絞込のみ
             Case "媒体種別", "財源", "不明本", "除籍本", "持ち出し禁止", "バーコード印刷済フラグ", "背ラベル印刷済フラグ", "不明理由", "除籍理由"
                 txt_Date5.Visible = False
