@@ -92,6 +92,10 @@ Partial Public Class frm_14_Search
 
                 Obj.SelectedIndex = 0
             Catch ex As Exception
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Obj.Items.Count > 0 Then
+                    Obj.SelectedIndex = 0
+                End If
                 If oDataReader Is Nothing = False Then
                     oDataReader.Close()
                 End If
