@@ -209,6 +209,8 @@ Partial Public Class frm_14_Search
 
         Catch myExcept As Exception
             If Not Cn Is Nothing Then Cn.Close()
+            MsgBox("検索に失敗しました" & vbCrLf & myExcept.Message, MsgBoxStyle.OkOnly, "エラー")
+            Return -1
         Finally
             If Not Cn Is Nothing Then Cn.Close()
         End Try
