@@ -25,8 +25,8 @@ Partial Public Class frm_14_Search
                 'Err発生、バイト数
                 If enc.GetByteCount(txt_start2.Text) > 9 Then
                     ' Only this item swallows the pending key as well as trimming, so the text
-                    ' stops at 10 bytes.
-                    e.Handled = True
+                    ' stops at 10 bytes. Backspace still passes so deletion keeps working.
+                    If e.KeyChar <> Chr(&H8) Then e.Handled = True
                     ' The count passed to GetChars is one more than the tested limit, and the test
                     ' guarantees at least that many bytes exist, so the range stays valid.
                     txt_start2.Text = New String(enc.GetChars(enc.GetBytes(txt_start2.Text), 0, 10))
