@@ -50,7 +50,8 @@ Partial Public Class frm_14_Search
                 'バイト数チェック
                 Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start3.Text) > 9 Then
-                    txt_start3.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start3.Text), 0, 9))
+                    If e.KeyChar <> vbBack Then e.Handled = True
+                    txt_start3.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start3.Text), 0, 10))
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名", "副書名", "叢書名", "著者名"
@@ -63,7 +64,7 @@ Partial Public Class frm_14_Search
                 ' Shift_JIS kanji and hiragana take 2 bytes each, so 254 bytes holds 127 of them
                 ' or 254 ASCII characters.
                 If sjis.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start3.Text), 0, 254))
+                    txt_start3.Text = CutToByteCount(sjis, txt_start3.Text, 254)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -87,11 +88,11 @@ Partial Public Class frm_14_Search
 
                 'バイト数チェック
                 Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
-                ' The text is cut only after it already exceeds the limit, and this key is not
-                ' cancelled, so the typed character is still added after the cut.
+                ' At four digits the text is kept as it is, and keys other than Backspace are
+                ' cancelled, so no further character is added.
                 If sjis.GetByteCount(txt_start3.Text) > 3 Then
-
-                    txt_start3.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start3.Text), 0, 3))
+                    If e.KeyChar <> vbBack Then e.Handled = True
+                    txt_start3.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start3.Text), 0, 4))
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "頁数"
@@ -146,7 +147,7 @@ Partial Public Class frm_14_Search
                 Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
                 ' 499 bytes holds 249 full-width characters plus one ASCII character.
                 If sjis.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start3.Text), 0, 499))
+                    txt_start3.Text = CutToByteCount(sjis, txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"
@@ -197,6 +198,14 @@ Partial Public Class frm_14_Search
 
 
     End Sub
+
+    Private Function CutToByteCount(ByVal enc As Encoding, ByVal text As String, ByVal maxBytes As Integer) As String
+        Dim n As Integer = text.Length
+        Do While n > 0 AndAlso enc.GetByteCount(text.Substring(0, n)) > maxBytes
+            n -= 1
+        Loop
+        Return text.Substring(0, n)
+    End Function
 
 
 End Class
