@@ -464,7 +464,6 @@ Partial Public Class frm_14_Search
         ' SELECT, since a grouped query can only output grouped expressions. Any change to either
         ' copy must be made to both.
         strSQL += "(IIF(Ｑ＿貸出可能冊数2.貸出可能冊数>0,'" & SqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数2.貸出可能冊数=0 AND Ｑ＿貸出可能冊数2.帯出禁止カウント>0,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数2.蔵書数>1 AND Ｑ＿貸出可能冊数2.貸出冊数>0,'" & SqlImagePath & "Zoom_4.bmp',IIF(Ｔ＿図書.除籍フラグ=1 AND Ｔ＿図書.不明図書フラグ=0,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｔ＿図書.除籍フラグ=0 AND Ｔ＿図書.不明図書フラグ=1,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数2.貸出可能冊数>0,'" & SqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数2.帯出禁止カウント>0 ,'" & SqlImagePath & "Zoom.bmp','" & SqlImagePath & "Zoom_4.bmp')))))))), " & vbNewLine
-        strSQL += "('" & SqlImagePath & "Zoom.jpg'), " & vbNewLine
         strSQL += "Ｔ＿図書詳細.ID, " & vbNewLine
         strSQL += "Ｑ＿貸出可能冊数2.帯出禁止カウント, "
         ' The kana columns are grouped but not selected so that the appended ORDER BY may name
