@@ -33,7 +33,7 @@ Partial Public Class frm_21_Rental
         ' The empty check above guarantees at least one character for Substring. UCase makes a
         ' lowercase "f" prefix match too.
         If UCase(txt_AllCode.Text).Substring(0, 1) = "F" Then
-            txt_AllCode.Text.Trim()
+            txt_AllCode.Text = txt_AllCode.Text.Trim()
 
             'sendkeysを使ってFunctionキーを押す
             Select Case UCase(txt_AllCode.Text)
