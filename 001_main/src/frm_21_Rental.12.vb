@@ -29,8 +29,7 @@ Partial Public Class frm_21_Rental
         End If
 
         Select Case m_strGuestType
-            Case 0                                'すべての利用者に適用の場合
-            Case Else
+            Case Else                             '一般(0)を含むすべての利用者
                 If m_gBaseInfo.Mediumcheck = True Then   '媒体種別ごとの設定かどうか
                     If bName <> "" Then
                         For myMediumCount = 0 To m_iMediumCount  '登録されている媒体種別数ループ
@@ -501,6 +500,7 @@ Partial Public Class frm_21_Rental
                                     If Me.txt_AllCode.Visible Then
                                         txt_AllCode.Focus()
                                     Else
+                                        txt_GuestCode.Focus()
                                         txt_GuestCode.SelectAll()
                                     End If
 
