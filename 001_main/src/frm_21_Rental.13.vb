@@ -48,6 +48,7 @@ Partial Public Class frm_21_Rental
                 lbl_Gakunen.Text = dr("学年")
                 lbl_Class.Text = dr("クラス")
                 If IsNull(CType(dr("学科"), String).ToString) Then
+                    Label3.Text = ""
                 Else
                     Label3.Text = CType(dr("学科"), String).ToString
                 End If
@@ -300,6 +301,11 @@ Partial Public Class frm_21_Rental
             End If
 
         Catch ex As Exception
+            txt_KojinKasidasi.Text = 0
+            Dim str_msg As String = vbCrLf & vbCrLf & Now & ":" & ex.ToString & " :Class_Count"
+            Dim sw As New StreamWriter(Application.StartupPath & "\" & "SPJr_ERR.txt", True, System.Text.Encoding.Default)
+            sw.Write(str_msg)
+            sw.Close()
             If Not dr Is Nothing Then
                 dr.Close()
             End If
@@ -529,7 +535,7 @@ Partial Public Class frm_21_Rental
         SQLText = SQLText & "AND Ｔ＿貸出.クラス=@Class "
         '貸出処理状況表示オプション対応
         If m_gBaseInfo.RentalResultsIndication = 0 Or m_gBaseInfo.RentalResultsIndication = 1 Then
-            SQLText = SQLText & "AND Ｔ＿貸出.貸出中フラグ=1 AND Ｔ＿貸出.返却予定日 > '" & Format(Now, "yyyy/MM/dd") & "' "
+            SQLText = SQLText & "AND Ｔ＿貸出.貸出中フラグ=1 AND Ｔ＿貸出.返却予定日 >= '" & Format(Now, "yyyy/MM/dd") & "' "
         End If
 
         Dim Ll As String = ""
