@@ -455,13 +455,14 @@ Partial Public Class frm_21_Rental
 
             '読込
             If dr.HasRows = False Then
+                Exit Sub
             End If
 
             '最初のレコードを読む
             dr.Read()
 
-            ' Only the first row, the earliest reservation, is examined. With no rows this read
-            ' throws and the Catch only logs it, so no message appears.
+            ' Only the first row, the earliest reservation, is examined. With no rows the Sub
+            ' returns before this read, so no message appears.
             If dr("貸出中フラグ") = 0 Then
                 '予約一覧　　()
                 If m_gBaseInfo.ReserveIndication = -1 Then
@@ -469,7 +470,7 @@ Partial Public Class frm_21_Rental
                     '予約[連動]
                     If jyunban = True Then
                         '予約一覧[連動]
-                        If m_gBaseInfo.ReserveIndication = 1 Then
+                        If m_gBaseInfo.ReserveIndication = -1 Then
                             '予約[(一覧)] フラグなし
                             If m_gBaseInfo.ReserveIndicationFlag = False Then
                                 Mssage.Text = ""
