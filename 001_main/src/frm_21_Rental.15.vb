@@ -148,8 +148,8 @@ Partial Public Class frm_21_Rental
             End If
 
             dr.Read()
-            ' The ID is stored in BOOKID, not returned; the return value is -1 only when no row
-            ' matches.
+            ' The ID is stored in BOOKID, not returned; the return value is -1 when no row
+            ' matches or the lookup fails.
             BOOKID = CDbl(CInt(dr("ID")).ToString())
 
         Catch oExcept As Exception
@@ -159,7 +159,7 @@ Partial Public Class frm_21_Rental
             w.Close()
             If dr IsNot Nothing Then dr.Close()
             If Cn.State = ConnectionState.Open Then Cn.Close()
-            Exit Function
+            Return -1
         Finally
 
             If dr IsNot Nothing Then dr.Close()
@@ -454,11 +454,6 @@ Partial Public Class frm_21_Rental
                 SQL = SQL & "AND Ｔ＿貸出.貸出年月日="
                 SQL = SQL & "@処理日"
 
-                '削除した貸出に予約が掛かっていれば戻す
-                If DateTime.Compare(Yoyaku_Before.Yoyaku_Date, DateValue("1900/01/01")) <> 0 Then
-                    RestorYoyakuData()
-                End If
-
             Case "返却", "本をかえす" '返却前に戻す
                 ' Undoing a return marks the book as on loan again and clears the return date,
                 ' matching the row by return date, book and student.
@@ -488,6 +483,10 @@ Partial Public Class frm_21_Rental
 
             Cm.ExecuteNonQuery()
             If m_strBeforeSyori = "貸出" Or m_strBeforeSyori = "本をかりる" Then
+                '削除した貸出に予約が掛かっていれば戻す
+                If DateTime.Compare(Yoyaku_Before.Yoyaku_Date, DateValue("1900/01/01")) <> 0 Then
+                    RestorYoyakuData()
+                End If
                 Mssage.Text = m_strBeforeSimei & "さんの貸出を取り消しました。"
             Else
                 Mssage.Text = m_strBeforeSimei & "さんの返却を取り消しました。"
@@ -500,6 +499,7 @@ Partial Public Class frm_21_Rental
             Dim w As New System.IO.StreamWriter(Application.StartupPath & "\SPJr_ERR.txt", True, System.Text.Encoding.Default)
             w.Write(strErr)
             w.Close()
+            Mssage.Text = m_strBeforeSimei & "さんの取り消しができませんでした。"
             If Cn.State = ConnectionState.Open Then Cn.Close()
 
         Finally
