@@ -157,6 +157,7 @@ Partial Public Class frm_21_Rental
         objFrmGuestSearch.OwnerFormName = Me.Name
         ' ShowDialog blocks until the search dialog closes, so the focus steps run afterwards.
         objFrmGuestSearch.ShowDialog()
+        objFrmGuestSearch.Dispose()
 
         ' Each Focus call moves focus and raises that control's focus events. Keep this order if
         ' those events matter; focus ends on txt_AllCode.
