@@ -596,9 +596,10 @@ Partial Public Class frm_21_Rental
 
             Call Chenge_Color(1, 0)
 
-            ' Only this branch refreshes T_LibraryMessage, and it does so after Mssage has already
-            ' shown the earlier value.
+            ' Only this branch refreshes T_LibraryMessage, and Mssage is set again to show the
+            ' refreshed value.
             T_LibraryMessage = GetLibraryMessage()
+            Mssage.Text = T_LibraryMessage
         End If
 
 
@@ -688,6 +689,7 @@ Partial Public Class frm_21_Rental
             Dim xr As XmlTextReader = New XmlTextReader(School)
             xr.XmlResolver = Nothing
 
+            Try
             Do While (xr.Read())
 
                 Select Case xr.LocalName
@@ -716,6 +718,9 @@ Partial Public Class frm_21_Rental
                     Flg_Yayakumei = xr.ReadString()
                 End If
             Loop
+            Finally
+                xr.Close()
+            End Try
         End If
 
         ' Both connection strings are set whether or not the settings file exists. The past-year
