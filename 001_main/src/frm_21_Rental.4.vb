@@ -65,6 +65,16 @@ Partial Public Class frm_21_Rental
                 End If
 
             Case 3
+                If YY <= 1979 Then
+                    gHensyu = CInt(Int(20.8357 + 0.242194 * (YY - 1980) - Int((YY - 1983) / 4)))
+                Else
+                    gHensyu = CInt(Int(20.8431 + 0.242194 * (YY - 1980) - Int((YY - 1980) / 4)))
+                End If
+                If DD = gHensyu Then                                            '//春分の日
+                    CreateSyukujitu = True
+                Else
+                    CreateSyukujitu = False
+                End If
 
             Case 4
                 If DD = 29 Then
@@ -135,6 +145,11 @@ Partial Public Class frm_21_Rental
                     CreateSyukujitu = False
                 End If
             Case 9
+                If YY <= 1979 Then
+                    gHensyu = CInt(Int(23.2588 + 0.242194 * (YY - 1980) - Int((YY - 1983) / 4)))
+                Else
+                    gHensyu = CInt(Int(23.2488 + 0.242194 * (YY - 1980) - Int((YY - 1980) / 4)))
+                End If
                 If DD = gHensyu Then                                            '//秋分の日
                     CreateSyukujitu = True
                 ElseIf YY >= 2003 Then
