@@ -381,6 +381,9 @@ Partial Public Class frm_21_Rental
         Catch ex As Exception
             'エラーの内容
             Dim strErr As String = vbNewLine & vbNewLine & Now & ":" & ex.ToString() & " :CreateRental_WK1_Kanendo"
+            Dim sw As New System.IO.StreamWriter(System.String.Concat(Application.StartupPath, "\", "SPJr_ERR.txt"), True, System.Text.Encoding.Default)
+            sw.Write(strErr)
+            sw.Close()
 
             If dr Is Nothing = False Then dr.Close()
             If Cn2.State = ConnectionState.Open Then Cn2.Close()
@@ -470,7 +473,7 @@ Partial Public Class frm_21_Rental
             Case 2
                 'update
                 '貸出テーブルの貸出中フラグを"TRUE"にする
-                Sqlstr = "UPDATE Ｔ＿貸出 SET 貸出中フラグ=Yes,返却年月日=Null "
+                Sqlstr = "UPDATE Ｔ＿貸出 SET 貸出中フラグ=1,返却年月日=Null "
                 Sqlstr = Sqlstr & "WHERE 返却予定日="
                 Sqlstr = Sqlstr & "'" & Format(IN_HenkyakuYotei, "yyyy/MM/dd") & "'"
                 Sqlstr = Sqlstr & " AND 生徒番号="
