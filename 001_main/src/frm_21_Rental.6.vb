@@ -846,6 +846,13 @@ Partial Public Class frm_21_Rental
                         dgHistory.CurrentCell = New DataGridCell(dgHistory.CurrentCell.RowNumber, 0)
                     End If
                 Else
+                    If TWK_YOTAKU_CODE = 0 Then
+                        If txt_GuestCode.Text <> "" Then
+                            TWK_YOTAKU_CODE = CDbl(txt_GuestCode.Text)
+                        ElseIf m_strBeforeGuest <> "" Then
+                            TWK_YOTAKU_CODE = CDbl(m_strBeforeGuest)
+                        End If
+                    End If
                     CreateRentalHistory(TWK_YOTAKU_CODE)
                     txt_GuestCode.Focus()
                     If m_tblRental.Rows.Count > 0 Then
