@@ -63,7 +63,7 @@ Partial Public Class frm_21_Rental
         ' Only these message texts, built from m_LOCAL_MSG 27 to 29, are cleared. Any other
         ' message is kept.
         If Mssage.Text = m_LOCAL_MSG(28) OrElse Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) OrElse _
-            Mssage.Text = m_LOCAL_MSG(28) OrElse Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then
+            Mssage.Text = m_LOCAL_MSG(29) OrElse Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then
             Mssage.Text = ""
         End If
 
