@@ -519,7 +519,9 @@ Partial Public Class frm_21_Rental
                 If strMessage.Trim.Length <> 0 Then
                     strMessage = strMessage & ""
                 End If
-                strMessage &= CStr(dr.Item("メッセージ")).ToString()
+                If Not dr.Item("メッセージ") Is DBNull.Value Then
+                    strMessage &= CStr(dr.Item("メッセージ")).ToString()
+                End If
             End While
 
         Catch e As Exception
