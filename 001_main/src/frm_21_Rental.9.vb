@@ -147,13 +147,6 @@ Partial Public Class frm_21_Rental
             If CD_FLG = True Then
                 txt_GuestCode.Text = Mid(txt_GuestCode.Text, 1, 10)
             End If
-            '入館管理　CD_FLG2・・カット処理　TRUE:最後の1桁をカット
-            If Len(txt_GuestCode.Text) > 0 Then
-                If CD_FLG2 = True Then
-                    Cute_Len = Len(txt_GuestCode.Text)
-                    txt_GuestCode.Text = Mid(txt_GuestCode.Text, 1, Cute_Len - 1)
-                End If
-            End If
 
             '２００３．０３　４行変更
             Try
@@ -321,6 +314,7 @@ Partial Public Class frm_21_Rental
                 Debug.WriteLine("処理時間 6：" & (Environment.TickCount - StartTime).ToString & "ミリ秒")
                 Debug.WriteLine("GuestCode_Validated：" & (Environment.TickCount - Entai_Value).ToString & "ミリ秒")
             Catch oExcept As Exception
+                MessageBox.Show(oExcept.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 'コネクションがオープンであればクローズ
                 If Cn.State = ConnectionState.Open Then
                     Cn.Close()
@@ -385,7 +379,7 @@ Partial Public Class frm_21_Rental
             End If
         End If
         ' Only a half-width numeric code resets the reservation counters and converts the code. A
-        ' non-numeric code falls through to the message at 459.
+        ' non-numeric code falls through to the message below, which ends the handler.
         If Len(txt_BooksCode.Text) > 0 Then
             If (IsHalf(txt_BooksCode.Text) = False) Then
                 txt_BooksCode.Text = StrConv(txt_BooksCode.Text, VbStrConv.Narrow)
@@ -434,13 +428,15 @@ Partial Public Class frm_21_Rental
             Mssage.Text = strMessage1
             Chenge_Color(2, 0)
             '資料は数値
-            If strMessage1.Length > 0 Then
+            If strMessage1.Length = 0 Then
                 strMessage1 = "資料では数値を入力してください。"
+                Mssage.Text = strMessage1
                 Chenge_Color(2, 0)
             Else
                 lbl_BookName.Text = ""
             End If
             txt_BooksCode.Focus()
+            Exit Sub
         End If
 
 
