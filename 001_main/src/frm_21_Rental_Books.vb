@@ -262,7 +262,7 @@ Partial Public Class frm_21_Rental
         Dim strKikan As String
 
         '貸し出し時間の作成 Add Start 2018.12.19
-        m_strBeforeTime = System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & ":" & System.DateTime.Now.Millisecond
+        m_strBeforeTime = System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & ":" & System.DateTime.Now.Second
         '貸し出し時間の作成 Add End 2018.12.19
 
         '予約状況を表すオブジェクトを初期化（クリア）する
