@@ -195,6 +195,7 @@ Public Class frm_22_Rireki
         If e.KeyCode = System.Windows.Forms.Keys.Enter Then
             ' Like the KeyPress handler, this sees Enter only while KeyPreview is on.
             System.Windows.Forms.SendKeys.Send("{TAB}")
+            e.SuppressKeyPress = True
         End If
 
     End Sub
@@ -704,11 +705,11 @@ Public Class frm_22_Rireki
         strWhere = GetWhereKojin()
 
         '貸出中テーブル・図書第１詳細を作成する
-        Call CreateKasidasi_WK1(Book_No, IN_Connection, strWhere)
+        CreateRireki = CreateKasidasi_WK1(Book_No, IN_Connection, strWhere)
         '貸出中テーブル・図書第2詳細を作成する
-        Call CreateKasidasi_WK2(Book_No, IN_Connection, strWhere)
+        CreateRireki = CreateKasidasi_WK2(Book_No, IN_Connection, strWhere) And CreateRireki
         '貸出中テーブル・図書第3詳細を作成する
-        Call CreateKasidasi_WK3(Book_No, IN_Connection, strWhere)
+        CreateRireki = CreateKasidasi_WK3(Book_No, IN_Connection, strWhere) And CreateRireki
 
         Dim I As Long
 
@@ -1349,7 +1350,14 @@ Public Class frm_22_Rireki
             ' CreateRireki only appends to DataTable_WK, so the table is emptied first. Without
             ' this, rows from the last search would be listed again.
             DataTable_WK.Rows.Clear()
-            Call CreateRireki(MC.Str.GetServerConnection())
+            If CreateRireki(MC.Str.GetServerConnection()) = False Then
+                DataTable_WK.Rows.Clear()
+                If Mode = 0 Then
+                    MessageBox.Show("りれきをよみこめませんでした。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Else
+                    MessageBox.Show("貸出履歴を取得できませんでした。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
+            End If
             If DataTable_WK.Rows.Count = 0 Then
             End If
 
@@ -1498,7 +1506,7 @@ Public Class frm_22_Rireki
             ' Leaving the box with a number looks up the book and fills in the title and call
             ' number, but lists no loans. The list is built on Enter, or when the end date is
             ' validated.
-            If GetBookInfo(txt_TourokuNo.Text) = False Then
+            If IsNumeric(txt_TourokuNo.Text) = False OrElse GetBookInfo(CDbl(txt_TourokuNo.Text)) = False Then
 
                 txt_Syomei.Text = "資料が存在しません"
                 txt_TourokuNo.Text = ""
@@ -1563,7 +1571,7 @@ Public Class frm_22_Rireki
         End If
 
         If Len(txt_TourokuNo.Text) > 0 Then
-            If GetBookInfo(txt_TourokuNo.Text) = False Then
+            If IsNumeric(txt_TourokuNo.Text) = False OrElse GetBookInfo(CDbl(txt_TourokuNo.Text)) = False Then
                 txt_Syomei.Text = ""
                 txt_TourokuNo.Text = ""
                 txt_Seikyu.Text = ""
@@ -1644,7 +1652,7 @@ Public Class frm_22_Rireki
             ' Book_No is taken from the box text, not from IN_BOOK_NO, so the box must still hold
             ' the number at this point. It is cleared a few lines further down.
             Book_No = CDbl(txt_TourokuNo.Text)
-            txt_Syomei.Text = CStr(oDataReader.Item("書名"))
+            txt_Syomei.Text = oDataReader.Item("書名").ToString
             '請求記号
             If IsDBNull(oDataReader.Item("請求番号")) = True Then
                 txt_Seikyu.Text = ""
@@ -1655,6 +1663,7 @@ Public Class frm_22_Rireki
             ' Book_No, which Jisseki and the count label read.
             txt_TourokuNo.Clear()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GetBookInfo = False
             Exit Function
         Finally
@@ -1723,7 +1732,8 @@ Public Class frm_22_Rireki
     End Function
     ''' <summary>
     ''' This runs only while KeyPreview is on, that is, while the number box does not have focus.
-    ''' Enter moves focus on and is marked handled.
+    ''' Enter does not reach it: the form's KeyDown has already sent a Tab and suppressed the key
+    ''' press.
     ''' </summary>
     Private Sub frm_22_Rireki_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         If e.KeyChar = Chr(Keys.Enter) Then
@@ -1849,6 +1859,7 @@ Public Class frm_22_Rireki
                     m_Strubg = xmlIn.ReadString()
                 End If
             Loop
+            xmlIn.Close()
         End If
     End Sub
 
