@@ -167,6 +167,7 @@ Public Class frm_25_Kojinn
         If e.KeyCode = Keys.Enter Then
             ' For keys typed in child controls, this runs only while KeyPreview is on.
             SendKeys.Send("{TAB}")
+            e.SuppressKeyPress = True
         End If
     End Sub
 
@@ -566,6 +567,10 @@ Public Class frm_25_Kojinn
                         txt_SeitoNo.Focus()
                         Exit Sub
                     End If
+                Else
+                    MsgBox("入力方式が違います", MsgBoxStyle.OkOnly, "入力エラー")
+                    txt_SeitoNo.Focus()
+                    Exit Sub
                 End If
                 ' Seito_NoK must run first. It sets Seito_No, which Jisseki uses as the student
                 ' key, and leaves it at 0 when the number is not found.
@@ -686,7 +691,7 @@ Public Class frm_25_Kojinn
 
         Dim cn As New SqlConnection
         Dim cmd As New SqlCommand
-        Dim sdr_Mei As SqlDataReader
+        Dim sdr_Mei As SqlDataReader = Nothing
 
         cmd_sql = "SELECT 学科, 学年, クラス, 出席番号, 生徒氏名, ふりがな "
         cmd_sql &= "FROM Ｔ＿生徒 "
@@ -698,6 +703,7 @@ Public Class frm_25_Kojinn
         cmd.CommandText = cmd_sql
         cmd.Parameters.AddWithValue("@Seito", Seito)
 
+        Try
         cn.Open()
 
         sdr_Mei = cmd.ExecuteReader()
@@ -758,6 +764,7 @@ Public Class frm_25_Kojinn
             txt_SeitoNo.Focus()
         End If
 
+        Finally
         If sdr_Mei IsNot Nothing Then
             sdr_Mei.Close()
         End If
@@ -765,6 +772,7 @@ Public Class frm_25_Kojinn
         If cn IsNot Nothing Then
             cn.Close()
         End If
+        End Try
 
     End Sub
 
@@ -811,9 +819,19 @@ Public Class frm_25_Kojinn
 
         txt_Where = GetWhereTannin()
 
-        Call CreateKasidasi_WK1(Seito_No, IN_Connection, txt_Where)             '延滞中の貸出作成処理
-        Call CreateKasidasi_WK2(Seito_No, IN_Connection, txt_Where)             '貸出中の貸出作成処理
-        Call CreateKasidasi_WK3(Seito_No, IN_Connection, txt_Where)             '返却済の貸出作成処理
+        Dim bOk As Boolean = CreateKasidasi_WK1(Seito_No, IN_Connection, txt_Where)             '延滞中の貸出作成処理
+        bOk = CreateKasidasi_WK2(Seito_No, IN_Connection, txt_Where) And bOk             '貸出中の貸出作成処理
+        bOk = CreateKasidasi_WK3(Seito_No, IN_Connection, txt_Where) And bOk             '返却済の貸出作成処理
+        If Not bOk Then
+            Select Case Mode
+                Case 0
+                    System.Windows.Forms.MessageBox.Show("かりたきろくを、よみこめませんでした。", "エラー", _
+                                                         MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Case Else
+                    System.Windows.Forms.MessageBox.Show("貸出履歴を読込めませんでした。", "エラー", _
+                                                         MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Select
+        End If
 
         For i = 0 To tblKasidasi_WK1.Rows.Count - 1
 
@@ -1327,7 +1345,8 @@ Public Class frm_25_Kojinn
 
     Private Sub frm_25_Kojinn_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
         If e.KeyChar = Chr(13) Then        'Enterキーコード
-            ' Enter is marked handled so the focused control does not receive it as well.
+            ' Enter does not reach here: the form's KeyDown has already sent a Tab and suppressed
+            ' the key press.
             Me.SelectNextControl(Me.ActiveControl, True, True, False, True)
             e.Handled = True
 
@@ -1383,8 +1402,8 @@ Public Class frm_25_Kojinn
     End Sub
 
     Private Sub txt_SeitoNo_LostFocus(sender As Object, e As EventArgs) Handles txt_SeitoNo.LostFocus
-        ' With KeyPreview on, the form's KeyDown and KeyPress handlers see Enter and move to the
-        ' next control, which is how Enter behaves in the date boxes.
+        ' With KeyPreview on, the form's KeyDown sees Enter and moves to the next control, which
+        ' is how Enter behaves in the date boxes.
         Me.KeyPreview = True
     End Sub
 
