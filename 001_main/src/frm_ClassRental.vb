@@ -54,6 +54,7 @@ Public Class frm_ClassRental
                 End Select
 
             End While
+            Xwd.Close()
         End If
 
         Cn.ConnectionString = MC.Str.GetServerConnection()
@@ -105,6 +106,8 @@ Public Class frm_ClassRental
 
             End If
         Loop
+        Dr.Close()
+        Cn.Close()
 
         Me.cmb_Class.SelectedIndex = 0
 
@@ -239,6 +242,7 @@ Public Class frm_ClassRental
 
                 e.Handled = True
             End If
+            txt_BarCode.Text = ""
         Else
 
             txt_BarCode.Text = txt_BarCode.Text & e.KeyChar
