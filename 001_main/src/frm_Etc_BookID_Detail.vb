@@ -197,6 +197,8 @@ Public Class frm_Etc_BookID_Detail
         Dim BOOK_COUNT As Integer = 0
         Dim TOTAL_COUNT As Integer = 0
 
+        Dim HTML_LEN As Integer = HTML_WK.Length
+
         '正常:True 異常:False
         GetBookInfo1 = True
 
@@ -223,7 +225,8 @@ Public Class frm_Etc_BookID_Detail
         SQL_STR += "ISNULL(Ｔ＿図書詳細.本体価格,'　') AS 本体価格, "
         SQL_STR += "ISNULL(Ｔ＿図書詳細.ISBN,'　') AS ISBN, "
         SQL_STR += "ISNULL(Ｔ＿図書詳細.内容紹介,'　') AS 内容紹介, "
-        SQL_STR += "ISNULL(Ｔ＿図書詳細.件名,'　') AS 件名 "
+        SQL_STR += "ISNULL(Ｔ＿図書詳細.件名,'　') AS 件名, "
+        SQL_STR += "ISNULL(Ｔ＿図書詳細.判型,'　') AS 判型 "
         SQL_STR += "FROM Ｔ＿図書詳細 "
         SQL_STR += "WHERE Ｔ＿図書詳細.ID=@ID "
 
@@ -297,6 +300,8 @@ Public Class frm_Etc_BookID_Detail
                 Cn.Close()
             End If
             GetBookInfo1 = False
+            HTML_WK = HTML_WK.Substring(0, HTML_LEN)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             Exit Function
         Finally
             If drs IsNot Nothing Then
@@ -322,6 +327,8 @@ Public Class frm_Etc_BookID_Detail
         Dim TOTAL_COUNT As Integer = 0
 
         Dim RentalFlg As Long       '1:返却処理可 0:不可
+
+        Dim HTML_LEN As Integer = HTML_WK.Length
 
         '正常:True 異常:False
         GetBookInfo2 = True
@@ -446,6 +453,8 @@ Public Class frm_Etc_BookID_Detail
                 Cn.Close()
             End If
             GetBookInfo2 = False
+            HTML_WK = HTML_WK.Substring(0, HTML_LEN)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             Exit Function
         Finally
             If drs IsNot Nothing Then
@@ -554,7 +563,7 @@ Public Class frm_Etc_BookID_Detail
             drs = SQL.ExecuteReader()
 
             While drs.Read()
-                RENTAL_DATE = CStr(drs("返却予定日"))
+                RENTAL_DATE = CStr(drs("返却年月日"))
             End While
 
             '件数取得
