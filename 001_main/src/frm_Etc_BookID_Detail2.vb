@@ -58,8 +58,6 @@ Public Class frm_Etc_BookID_Detail2
 
             IN_BOOK_ID = value
 
-            Call Local_Msg_Set()
-
             If System.IO.File.Exists(School) Then
 
                 Dim reader As New XmlTextReader(School)
@@ -83,6 +81,8 @@ Public Class frm_Etc_BookID_Detail2
                 reader.Close()
 
             End If
+
+            Call Local_Msg_Set()
 
             ' UseMstDir is joined to the file name with no separator, so it must end in a
             ' backslash. Without the file or the element, Strubg stays Nothing and only the file
@@ -328,6 +328,10 @@ Public Class frm_Etc_BookID_Detail2
     '****************************************************************
     Private Function GetRentalCount(ByVal IN_BOOK_NO As Double) As Long
         Dim SQL As String = ""
+        ' The caller's reader is still open on the shared connection, so this lookup uses its own.
+        Dim oConn As New SqlConnection
+        Dim oCommand As New SqlCommand
+        Dim oDataReader As SqlDataReader = Nothing
 
         '****************************************
         'SQL文の作成
@@ -373,9 +377,8 @@ Public Class frm_Etc_BookID_Detail2
                 oConn.Close()
             End If
 
-            ' A failed loan lookup returns 0, so the book then reads as not on loan.
-            GetRentalCount = 0
-            Exit Function
+            ' A failed loan lookup is passed on to the caller, so the book is not shown as available.
+            Throw
 
         Finally
             If Not oDataReader Is Nothing Then
