@@ -105,13 +105,13 @@ Public Class frm_Etc_SoundPlay
             For iLoop = 0 To elem.ChildNodes.Count - 1
                 Select Case iLoop
                     Case 0
-                        Me.ComboBox1.Text = xmlnodeMes.ChildNodes(0).Value
+                        Me.ComboBox1.Text = xmlnodeMes.InnerText
 
                     Case 1
-                        Me.ComboBox2.Text = xmlnodeMes.ChildNodes(0).Value
+                        Me.ComboBox2.Text = xmlnodeMes.InnerText
 
                     Case 2
-                        Me.ComboBox3.Text = xmlnodeMes.ChildNodes(0).Value
+                        Me.ComboBox3.Text = xmlnodeMes.InnerText
                 End Select
                 xmlnodeMes = CType(xmlnodeMes.NextSibling, System.Xml.XmlElement)
             Next
@@ -129,7 +129,7 @@ Public Class frm_Etc_SoundPlay
     ''' treating nulls as empty.
     ''' </summary>
     Private Sub CreateComboBox()
-        Dim dr As SqlDataReader
+        Dim dr As SqlDataReader = Nothing
         '学部、学年、クラスを取得するコマンドを作成する
         Dim ConnectionStr1 As String
         Dim cn As New SqlConnection
@@ -149,6 +149,7 @@ Public Class frm_Etc_SoundPlay
         cm.CommandText = ConnectionStr1
 
         ' データリーダーの設定をする
+        Try
         cn.Open()
         dr = cm.ExecuteReader
 
@@ -190,10 +191,15 @@ Public Class frm_Etc_SoundPlay
         '名簿関係のコンボボックスに初期値を設定する
         Me.cmb_ClassMeibo.SelectedIndex = 0
 
-
-        If cn.State = ConnectionState.Open Then
-            cn.Close()
-        End If
+        Finally
+            If Not dr Is Nothing Then
+                dr.Close()
+            End If
+            If cn.State = ConnectionState.Open Then
+                cn.Close()
+            End If
+            cn.Dispose()
+        End Try
     End Sub
 #End Region
 
@@ -441,7 +447,7 @@ Public Class frm_Etc_SoundPlay
             Else
                 'データベースの要素が「文字列」
                 PSMeibo = "(学科='" & Replace(ClassMeibo(0), "'", "''") _
-                    & "' AND 学年=" & ClassMeibo(1) & " AND クラス='" & Replace(ClassMeibo(2), "'", "''") & "') "
+                    & "' AND 学年='" & Replace(ClassMeibo(1), "'", "''") & "' AND クラス='" & Replace(ClassMeibo(2), "'", "''") & "') "
             End If
             ClassWhere = PSMeibo
         End If
@@ -596,7 +602,8 @@ Public Class frm_Etc_SoundPlay
             If Not oConn Is Nothing Then
                 oConn.Close()
             End If
-            Return oError.Message
+            MessageBox.Show(oError.Message)
+            Exit Function
         Finally
             ' This also runs after the Catch, so the shared reader and connection are closed on
             ' every path and can be opened again by the next search.
