@@ -338,10 +338,14 @@ Public Class frm_Etc_UserSearch
 
             ' "-"で区切って配列に代入
             workClass = Split(str_Clsid, " - ")
+            If UBound(workClass) < 2 Then ReDim Preserve workClass(2)
 
             ' SQLステートメントに該当する文字列を入れる。
             workClass(0) = Replace(workClass(0), "学科指定なし", "")
             workClass(1) = Replace(workClass(1), "クラス指定なし", "")
+            workClass(0) = Replace(workClass(0), "'", "''")
+            workClass(1) = Replace(workClass(1), "'", "''")
+            workClass(2) = Replace(workClass(2), "'", "''")
             If IsNumeric(workClass(0)) Then
                 If workClass(0) = 0 Then
                     workbuf = "( 学科 = '' AND (学年=" + workClass(0) + " or 学年 is null) AND クラス='" + workClass(1) + "') "
@@ -496,6 +500,7 @@ Public Class frm_Etc_UserSearch
 			End If
 
 		Catch ex As Exception
+			MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
 			If Not oDataReader Is Nothing Then
 				oDataReader.Close()
 			End If
