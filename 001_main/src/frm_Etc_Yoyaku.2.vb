@@ -578,6 +578,7 @@ Partial Public Class frm_Etc_Yoyaku
         oCommand.CommandText = strSQL
 
         oConn.Open()
+        Try
         oDataReader = oCommand.ExecuteReader()
 
         ' Every row of the settings table is read, and the last row's school name and hold period
@@ -595,8 +596,10 @@ Partial Public Class frm_Etc_Yoyaku
             End If
 
         End While
+        Finally
         If Not oDataReader Is Nothing Then oDataReader.Close()
         If Not oConn Is Nothing Then oConn.Close()
+        End Try
 
     End Sub
 End Class
