@@ -352,9 +352,8 @@ Partial Public Class frm_Etc_Yoyaku
 
                 Me.txt_Name.Text = strFuriName
                 Me.txt_Code.Text = CStr(IN_U_CODE)
-                ' CStr throws on a null 学科, while Convert.ToString below turns a null into an
-                ' empty string.
-                Me.txt_Gakka.Text = CStr(oDataReader.Item("学科"))
+                ' Convert.ToString turns a null into an empty string.
+                Me.txt_Gakka.Text = Convert.ToString(oDataReader.Item("学科"))
                 Me.txt_Gakunen.Text = Convert.ToString(oDataReader.Item("学年"))
                 Me.txt_Class.Text = Convert.ToString(oDataReader.Item("クラス"))
                 Me.txt_Bangou.Text = Convert.ToString(oDataReader.Item("出席番号"))
@@ -454,8 +453,9 @@ Partial Public Class frm_Etc_Yoyaku
         Catch ex As Exception
             If Not oDataReader Is Nothing Then oDataReader.Close()
             If Not oConn Is Nothing Then oConn.Close()
-            ' Return inside Catch still runs Finally. The error is not shown; only False is
+            ' Return inside Catch still runs Finally. The error text is shown before False is
             ' returned.
+            MessageBox.Show(ex.ToString)
             Return False
         Finally
             If Not oDataReader Is Nothing Then oDataReader.Close()
@@ -609,7 +609,7 @@ Partial Public Class frm_Etc_Yoyaku
                 oCommand.CommandText = StrSQL
                 oCommand.Parameters.Clear()
                 ' A blank or non-numeric label makes CDbl throw here. The Catch then leaves the
-                ' table empty and shows no message.
+                ' table empty and shows the exception text.
                 oCommand.Parameters.AddWithValue("@BookCode", CDbl(Me.lbl_BookCode1.Text))
                 oConn.Open()
 
@@ -617,14 +617,14 @@ Partial Public Class frm_Etc_Yoyaku
 
                 Do While oDataReader.Read()
                     ' Only 13 values: no furigana or gender, and an empty image path. The student
-                    ' number goes in as Double here, but as String in YoyakuSearch.
+                    ' number goes in as String, as in YoyakuSearch.
                     Me.tblYoyaku.Rows.Add(New Object() {
                                                         False,
                                                         CDate(oDataReader.Item("予約日")),
                                                         CInt(oDataReader.Item("ID")),
                                                         CStr(oDataReader.Item("書名")),
                                                         CStr(oDataReader.Item("請求番号")),
-                                                        CDbl(oDataReader.Item("生徒番号")),
+                                                        CStr(oDataReader.Item("生徒番号")),
                                                         CStr(oDataReader.Item("生徒氏名")),
                                                         CStr(oDataReader.Item("学科")),
                                                         CStr(oDataReader.Item("学年")),
@@ -638,6 +638,7 @@ Partial Public Class frm_Etc_Yoyaku
             Catch ex As Exception
                 ' Finally still closes the reader and connection, but the focus move at the end of
                 ' the method is skipped.
+                MessageBox.Show(ex.ToString)
                 Exit Sub
             Finally
                 If Not oDataReader Is Nothing Then oDataReader.Close()
