@@ -46,7 +46,11 @@ Partial Public Class frm_Etc_Yoyaku
         If OwnerFormName = "frm_14_Search" Then
             sqlCommand += Id & ","
         Else
-            sqlCommand += CInt(BookCODE_ID()) & ","
+            Dim BookId As Integer = CInt(BookCODE_ID())
+            If BookId = 0 Then
+                Exit Sub
+            End If
+            sqlCommand += BookId & ","
         End If
         sqlCommand += SeitoNo & ")"
         oConn.ConnectionString = Connection
@@ -57,6 +61,8 @@ Partial Public Class frm_Etc_Yoyaku
             oCommand.ExecuteNonQuery()
             oCommand.Parameters.Clear()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         Finally
             If oConn IsNot Nothing Then
                 oConn.Close()
@@ -123,7 +129,8 @@ Partial Public Class frm_Etc_Yoyaku
             If oCn IsNot Nothing Then
                 oCn.Close()
             End If
-            Return CDbl(ex.Message)
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return 0
         Finally
             If aoBook IsNot Nothing Then
                 aoBook.Close()
@@ -156,6 +163,8 @@ Partial Public Class frm_Etc_Yoyaku
             oCommand.ExecuteNonQuery()
             oCommand.Parameters.Clear()
         Catch ex As Exception
+            oCommand.Parameters.Clear()
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             If oConn IsNot Nothing Then
                 oConn.Close()
