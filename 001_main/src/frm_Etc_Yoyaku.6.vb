@@ -18,12 +18,14 @@ Partial Public Class frm_Etc_Yoyaku
         SQL = "SELECT Ｔ＿予約.ID, T_貸出.貸出中フラグ, T_貸出.返却年月日 "
         SQL += "FROM (T_貸出 INNER JOIN Ｔ＿図書 ON T_貸出.登録番号 = Ｔ＿図書.登録番号) INNER JOIN (Ｔ＿予約 INNER JOIN Ｔ＿図書詳細 ON Ｔ＿予約.ID = Ｔ＿図書詳細.ID) ON Ｔ＿図書.ID = Ｔ＿図書詳細.ID "
         SQL += "WHERE T_貸出.貸出中フラグ= 0 "
-        SQL += "AND T_貸出.返却年月日 = #" & Today & "#"
+        SQL += "AND T_貸出.返却年月日 = @Today"
 
         Try
             oConn.ConnectionString = Connection
             oCommand.Connection = oConn
             oCommand.CommandText = SQL
+            oCommand.Parameters.Clear()
+            oCommand.Parameters.AddWithValue("@Today", Today)
             oConn.Open()
             oDataReader = oCommand.ExecuteReader()
             If oDataReader.HasRows = True Then
@@ -40,6 +42,9 @@ Partial Public Class frm_Etc_Yoyaku
             End If
             If Not oConn Is Nothing Then
                 oConn.Close()
+            End If
+            If Not oCommand Is Nothing Then
+                oCommand.Parameters.Clear()
             End If
         End Try
 
@@ -278,6 +283,7 @@ Partial Public Class frm_Etc_Yoyaku
                 If Not oConn Is Nothing Then
                     oConn.Close()               ' クローズ
                 End If
+                Exit Try
             End If
 
             Dim KakudoushaName As String
@@ -324,6 +330,7 @@ Partial Public Class frm_Etc_Yoyaku
 
 
         Catch ex As Exception
+            MsgBox(ex.Message)
             Exit Sub
         Finally
             If Not oDataReader Is Nothing Then
