@@ -33,7 +33,7 @@ Public Class frm_Ex_Msgbox
 
         End Set
         Get
-            SetMsg = SetMsg
+            SetMsg = StrMsg
         End Get
 
     End Property
@@ -47,7 +47,7 @@ Public Class frm_Ex_Msgbox
             SetImg()
         End Set
         Get
-            SetMsgType = SetMsgType
+            SetMsgType = MsgType
         End Get
 
     End Property
