@@ -71,8 +71,7 @@ Partial Public Class frm_13_Search
                 If sjis.GetByteCount(txt_start3.Text) > 254 Then
                     'バイト数が254を超えている場合は、
                     '254バイト目までを取り出す
-                    txt_start3.Text = New String(sjis.GetChars(
-                            sjis.GetBytes(txt_start3.Text), 0, 254))
+                    txt_start3.Text = CutByBytes(txt_start3.Text, 254)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 

@@ -163,7 +163,7 @@ Partial Public Class frm_13_Search
                 ' This cap keeps 499 bytes rather than one more than the threshold, so a 600-byte
                 ' entry is cut to 499.
                 If 499 < myEncoding_内容.GetByteCount(txt_start3.Text) Then
-                    txt_start3.Text = New String(myEncoding_内容.GetChars(myEncoding_内容.GetBytes(txt_start3.Text), 0, 499))
+                    txt_start3.Text = CutByBytes(txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"

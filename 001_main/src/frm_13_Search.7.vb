@@ -247,7 +247,7 @@ Partial Public Class frm_13_Search
                               System.Text.Encoding.GetEncoding("Shift_Jis")
                 '文字バイト数制限
                 If 499 < sjisEnc.GetByteCount(txt_start1.Text) Then
-                    txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 499))
+                    txt_start1.Text = CutByBytes(txt_start1.Text, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
 

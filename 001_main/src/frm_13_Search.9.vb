@@ -131,7 +131,7 @@ Partial Public Class frm_13_Search
                 Dim SJIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
 
                 If SJIS.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = New String(SJIS.GetChars(SJIS.GetBytes(txt_start2.Text), 0, 499))
+                    txt_start2.Text = CutByBytes(txt_start2.Text, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "備考", "付記"

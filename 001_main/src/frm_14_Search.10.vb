@@ -168,7 +168,7 @@ Partial Public Class frm_14_Search
                 ' This item trims to the number it compares against: 500 bytes or more become 499.
                 ' The other items keep one byte more than the number in their check.
                 If enc.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = New String(enc.GetChars(enc.GetBytes(txt_start3.Text), 0, 499))
+                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 

@@ -152,7 +152,7 @@ Partial Public Class frm_14_Search
 					' This field keeps 499 bytes, matching its test, instead of one byte more than
 					' the test like the others.
 					If .GetByteCount(txt_start2.Text) > 499 Then
-						txt_start2.Text = New String(.GetChars(.GetBytes(txt_start2.Text), 0, 499))
+						txt_start2.Text = CutShiftJis(txt_start2.Text, 499)
 						txt_start2.SelectionStart = Len(txt_start2.Text)
 					End If
 				End With
