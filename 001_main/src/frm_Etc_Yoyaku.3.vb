@@ -216,7 +216,7 @@ Partial Public Class frm_Etc_Yoyaku
                                                              ImagePath & "Delete.jpg",
                                                              False,
                                                              CStr(oDataReader.Item("ふりがな")),
-                                                             CStr(oDataReader.Item("性別"))}
+                                                             oDataReader.Item("性別").ToString()}
                                                     )
                         Me.tblYoyaku.AcceptChanges()
                     End If
@@ -544,7 +544,7 @@ Partial Public Class frm_Etc_Yoyaku
                 StrSQL = StrSQL & "ISNULL(Ｔ＿図書詳細.書名,'') AS 書名, "
                 StrSQL = StrSQL & "ISNULL(Ｔ＿図書.請求番号,'') AS 請求番号, "
                 StrSQL = StrSQL & "('******')AS 生徒氏名, "
-                StrSQL = StrSQL & "('******')AS 生徒番号, "
+                StrSQL = StrSQL & "Ｔ＿生徒.生徒番号, "
                 StrSQL = StrSQL & "('******')AS 学科, "
                 StrSQL = StrSQL & "('')AS 学年, "
                 StrSQL = StrSQL & "('****')AS クラス, "

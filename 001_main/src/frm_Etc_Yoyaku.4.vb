@@ -204,12 +204,13 @@ Partial Public Class frm_Etc_Yoyaku
         Else
             ' The list is rebuilt from scratch on every lookup.
             tblYoyaku.Rows.Clear()
-            ' In masked mode every student column is replaced by a literal. The WHERE clause still
-            ' filters on the real 生徒番号, so the list stays limited to one student.
+            ' In masked mode every student column but the number, which no grid column shows and the
+            ' cancel needs, is replaced by a literal. The WHERE clause filters on the real 生徒番号,
+            ' so the list stays limited to one student.
             If Flg_Yayakumei = "1" Then
                 sqlCommand = "SELECT Ｔ＿予約.予約日, "
                 sqlCommand += "Ｔ＿予約.ID, "
-                sqlCommand += "('******')AS 生徒番号, "
+                sqlCommand += "Ｔ＿生徒.生徒番号, "
                 sqlCommand += "('******')AS 生徒氏名, "
                 sqlCommand += "('******')AS 学科, "
                 sqlCommand += "('')AS 学年, "
@@ -323,7 +324,7 @@ Partial Public Class frm_Etc_Yoyaku
                             tblYoyaku.Rows.Add(False, CDate(oDataReader("予約日")), CInt(oDataReader("ID")), CStr(oDataReader("書名")), CStr(oDataReader("請求番号")), CStr(oDataReader("生徒番号")), furiId, CStr(oDataReader("学科")), CStr(oDataReader("学年")), CStr(oDataReader("クラス")), CStr(oDataReader("出席番号")), ImagePath & "Delete.jpg", False, "", CStr(oDataReader("性別")))
                             tblYoyaku.AcceptChanges()
                         Else
-                            tblYoyaku.Rows.Add(False, CDate(oDataReader("予約日")), CInt(oDataReader("ID")), CStr(oDataReader("書名")), CStr(oDataReader("請求番号")), CStr(oDataReader("生徒番号")), furiId, CStr(oDataReader("学科")), CStr(oDataReader("学年")), CStr(oDataReader("クラス")), CStr(oDataReader("出席番号")), ImagePath & "Delete.jpg", False, furiId, CStr(oDataReader("性別")))
+                            tblYoyaku.Rows.Add(False, CDate(oDataReader("予約日")), CInt(oDataReader("ID")), CStr(oDataReader("書名")), CStr(oDataReader("請求番号")), CStr(oDataReader("生徒番号")), furiId, CStr(oDataReader("学科")), CStr(oDataReader("学年")), CStr(oDataReader("クラス")), CStr(oDataReader("出席番号")), ImagePath & "Delete.jpg", False, furiId, oDataReader("性別").ToString())
                             tblYoyaku.AcceptChanges()
                         End If
                     End If
