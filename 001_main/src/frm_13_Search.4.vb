@@ -23,7 +23,6 @@ Partial Public Class frm_13_Search
                 Me.txt_start1.Visible = False
                 Me.lbl_start.Visible = False
                 Me.txt_start1.ImeMode = ImeMode.Off
-                Me.txt_start2.ImeMode = ImeMode.Off
             ' Numeric fields use the narrow 144-wide box with lbl_3 shown; lbl_3 is shown only
             ' here and in the date case.
             Case "登録番号", "出版年", "頁数", "大きさ", "本体価格", _
@@ -36,7 +35,6 @@ Partial Public Class frm_13_Search
                 Me.txt_start1.Width = 144
                 Me.lbl_start.Visible = True
                 Me.txt_start1.ImeMode = ImeMode.Off
-                Me.txt_start2.ImeMode = ImeMode.Off
             ' Date fields use the masked box in place of the text box, with the IME off for typing
             ' digits.
             Case "受入日", "除籍日", "不明日"
@@ -73,7 +71,6 @@ Partial Public Class frm_13_Search
                 Me.cob_start1.Width = 200
                 Me.lbl_start.Visible = True
                 Me.txt_start1.ImeMode() = ImeMode.KatakanaHalf
-                Me.txt_start2.ImeMode() = ImeMode.KatakanaHalf
             ' An ISBN is digits with an optional X check character, so the IME is off.
             Case "ISBN"
                 Me.txt_Date1.Visible = False
@@ -85,7 +82,6 @@ Partial Public Class frm_13_Search
                 Me.cob_start1.Width = 200
                 Me.lbl_start.Visible = True
                 Me.txt_start1.ImeMode() = ImeMode.Off
-                Me.txt_start2.ImeMode() = ImeMode.Off
             ' Any other field is free Japanese text in the wider 234 box, entered in hiragana
             ' mode.
             Case Else

@@ -21,10 +21,7 @@ Partial Public Class frm_14_Search
                     Me.lbl_3.Visible = False
                     txt_start1.Visible = False
                     Me.lbl_start.Visible = False
-                    ' This also sets row 2's text box. A later change in row 2 sets its own mode
-                    ' over this one.
                     txt_start1.ImeMode = System.Windows.Forms.ImeMode.Off
-                    txt_start2.ImeMode = System.Windows.Forms.ImeMode.Off
                     'テキストフォーム入力が数字のみの場合
                 Case "登録番号", "出版年", "頁数", "大きさ", "本体価格", "受入金額", "除籍番号", "未点検回数"
                     ' Case labels are compared with the item text exactly. A field renamed in
@@ -42,7 +39,6 @@ Partial Public Class frm_14_Search
                     Me.lbl_start.Visible = True
                     'IME固定
                     txt_start1.ImeMode = System.Windows.Forms.ImeMode.Off
-                    txt_start2.ImeMode = System.Windows.Forms.ImeMode.Off
                     '日付のみ
                 Case "受入日", "除籍日", "不明日"
                     ' Date fields swap the text box for the masked date box. The width of the
@@ -83,7 +79,6 @@ Partial Public Class frm_14_Search
                     Me.lbl_start.Visible = True
                     'IME固定
                     txt_start1.ImeMode = System.Windows.Forms.ImeMode.KatakanaHalf
-                    txt_start2.ImeMode = System.Windows.Forms.ImeMode.KatakanaHalf
                     'ISBNのみ
                 Case "ISBN"
                     txt_Date1.Visible = False
@@ -96,7 +91,6 @@ Partial Public Class frm_14_Search
                     Me.lbl_start.Visible = True
                     'IME固定
                     txt_start1.ImeMode = System.Windows.Forms.ImeMode.Off
-                    txt_start2.ImeMode = System.Windows.Forms.ImeMode.Off
                 ' Any field not listed above, including ones added to cob_item1 later, becomes a
                 ' free-text search with Hiragana input.
                 Case Else
