@@ -474,7 +474,6 @@ Partial Public Class frm_13_Search
         ' Jet requires every non-aggregated select expression in GROUP BY, so this must match the
         ' 詳細 expression above character for character. Edit both together.
         strSQL &= "(IIF(Ｑ＿貸出可能冊数.貸出可能冊数>0,'" & sqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数.貸出可能冊数=0 AND Ｑ＿貸出可能冊数.帯出禁止カウント>0,'" & sqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数.蔵書数>1 AND Ｑ＿貸出可能冊数.貸出冊数>0,'" & sqlImagePath & "Zoom_4.bmp',IIF(Ｔ＿図書.除籍フラグ= 1 AND Ｔ＿図書.不明図書フラグ= 0,'" & sqlImagePath & "Zoom_2.bmp',IIF(Ｔ＿図書.除籍フラグ= 0 AND Ｔ＿図書.不明図書フラグ= 1,'" & sqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数.貸出可能冊数>0,'" & sqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数.帯出禁止カウント>0 ,'" & sqlImagePath & "Zoom.bmp','" & sqlImagePath & "Zoom_4.bmp')))))))), " & vbCrLf
-        strSQL &= "('" & sqlImagePath & "Zoom.jpg'), " & vbCrLf
         strSQL &= "Ｔ＿図書詳細.ID, " & vbCrLf
         strSQL &= "Ｑ＿貸出可能冊数.帯出禁止カウント, "
         ' These two kana columns are grouped but not selected so that ORDER BY can use them. Jet

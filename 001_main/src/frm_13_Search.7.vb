@@ -59,9 +59,6 @@ Partial Public Class frm_13_Search
         strSQL = strSQL & "Ｔ＿図書詳細.書名, " & vbNewLine
         strSQL = strSQL & "Ｔ＿図書詳細.著者名, " & vbNewLine
         strSQL = strSQL & "Ｔ＿図書詳細.出版社, " & vbNewLine
-        If Flg_Yoyaku = 1 Then
-            strSQL = strSQL & "('" & ImagePath & "Zoom.jpg'), " & vbNewLine
-        End If
         strSQL = strSQL & "Ｔ＿図書詳細.ID, " & vbNewLine
         strSQL = strSQL & "Ｑ＿貸出可能冊数.帯出禁止カウント, "
         strSQL = strSQL & "Ｑ＿貸出可能冊数.貸出可能冊数, " & vbNewLine

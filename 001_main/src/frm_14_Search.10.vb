@@ -397,7 +397,7 @@ Partial Public Class frm_14_Search
         SQL = "SELECT ID, "
         SQL = SQL & "帯出禁止フラグ "
         SQL = SQL & "FROM Ｔ＿図書詳細 "
-        SQL = SQL & "WHERE 帯出禁止フラグ = TRUE AND "
+        SQL = SQL & "WHERE 帯出禁止フラグ = 1 AND "
         ' The ID is joined into the SQL text as a number. The method answers True only when that
         ' book has its no-loan flag set, and False when no such row exists.
         SQL = SQL & "ID = " & IN_BOOK_ID
