@@ -656,10 +656,9 @@ Partial Public Class frm_21_Rental
                             S_baitai = ""
 
                             ' This clears the message when it equals m_LOCAL_MSG(28),
-                            ' m_LOCAL_MSG(29) followed by m_LOCAL_MSG(27), or m_LOCAL_MSG(28)
-                            ' followed by m_LOCAL_MSG(27). The repeated (28) test adds nothing, so
-                            ' keep all three cases if this is rewritten.
-                            If Not (Mssage.Text <> m_LOCAL_MSG(28) AndAlso Mssage.Text <> m_LOCAL_MSG(29) & m_LOCAL_MSG(27) AndAlso Mssage.Text <> m_LOCAL_MSG(28)) OrElse Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then
+                            ' m_LOCAL_MSG(29) followed by m_LOCAL_MSG(27), m_LOCAL_MSG(29), or
+                            ' m_LOCAL_MSG(28) followed by m_LOCAL_MSG(27).
+                            If Not (Mssage.Text <> m_LOCAL_MSG(28) AndAlso Mssage.Text <> m_LOCAL_MSG(29) & m_LOCAL_MSG(27) AndAlso Mssage.Text <> m_LOCAL_MSG(29)) OrElse Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then
                                 Mssage.Text = ""
                             End If
 

@@ -426,7 +426,7 @@ Partial Public Class frm_21_Rental
         ' these stock message combinations.
         If Mssage.Text = m_LOCAL_MSG(28) OrElse _
            Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) OrElse _
-           Mssage.Text = m_LOCAL_MSG(28) OrElse _
+           Mssage.Text = m_LOCAL_MSG(29) OrElse _
            Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then  '2014/08/29 ADD
             Mssage.Text = ""
         End If

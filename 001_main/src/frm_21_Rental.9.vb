@@ -239,7 +239,7 @@ Partial Public Class frm_21_Rental
                     S_baitai = ""
                     ' If the reader message matches one of these stock texts, it is blanked so
                     ' that the empty check at 330 lets CreateMessage write the line instead.
-                    If Mssage.Text = Me.m_LOCAL_MSG(28) OrElse Mssage.Text = Me.m_LOCAL_MSG(29) & Me.m_LOCAL_MSG(27) OrElse Mssage.Text = Me.m_LOCAL_MSG(28) OrElse Mssage.Text = Me.m_LOCAL_MSG(28) & Me.m_LOCAL_MSG(27) Then
+                    If Mssage.Text = Me.m_LOCAL_MSG(28) OrElse Mssage.Text = Me.m_LOCAL_MSG(29) & Me.m_LOCAL_MSG(27) OrElse Mssage.Text = Me.m_LOCAL_MSG(29) OrElse Mssage.Text = Me.m_LOCAL_MSG(28) & Me.m_LOCAL_MSG(27) Then
                         Mssage.Text = ""
                     End If
 

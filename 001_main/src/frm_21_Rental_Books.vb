@@ -163,7 +163,7 @@ Partial Public Class frm_21_Rental
 
                     'すでに貸し出している資料があし貸し出し可能の場合は以下を実行する
                     '2009.02.20追加
-                    If Mssage.Text = m_LOCAL_MSG(28) OrElse Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) OrElse Mssage.Text = m_LOCAL_MSG(28) Then
+                    If Mssage.Text = m_LOCAL_MSG(28) OrElse Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) OrElse Mssage.Text = m_LOCAL_MSG(29) Then
                         Mssage.Text = ""
                     ElseIf Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then
                         Mssage.Text = ""
