@@ -46,6 +46,7 @@ Partial Public Class frm_21_Rental
         Dim frm As New frm_ClassRental()
         frm.OwnerFormName = Me.Name
         frm.ShowDialog()
+        frm.Dispose()
 
         If Group_Code.Visible = True Then
             If txt_Simei.Text = "*クラス貸出*" Then
@@ -661,6 +662,7 @@ Partial Public Class frm_21_Rental
         Dim frm As New frm_Etc_UserSearch()
         frm.OwnerFormName = Me.Name
         frm.ShowDialog()
+        frm.Dispose()
 
         ' Focusing the guest field and then the book field ends on book entry. Leaving the guest
         ' field can raise its Validating handler for a code the search put there.

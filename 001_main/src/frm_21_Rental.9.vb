@@ -345,7 +345,7 @@ Partial Public Class frm_21_Rental
         Dim Time_Start As Integer = Environment.TickCount
 
         Yoyaku_f = 0
-        txt_BooksCode.Text.Trim()
+        txt_BooksCode.Text = txt_BooksCode.Text.Trim()
         If txt_BooksCode.Text = "" Then
             lbl_BookName.Text = ""
             lbl_Seikyu.Text = ""
