@@ -431,7 +431,9 @@ Public Class frm_01_Main
                 If strMsg.Trim.Length <> 0 Then
                     strMsg &= ""
                 End If
-                strMsg &= CStr(oDataReader("メッセージ")).ToString
+                If Not oDataReader("メッセージ") Is DBNull.Value Then
+                    strMsg &= CStr(oDataReader("メッセージ")).ToString
+                End If
             Loop
         Catch ex As Exception
             Return ""
