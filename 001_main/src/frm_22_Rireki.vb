@@ -104,6 +104,9 @@ Public Class frm_22_Rireki
 
     Private Cute_Len As Integer
 
+    ' Number text left in txt_TourokuNo after Enter has already cut it.
+    Private m_sEnterCutCode As String = Nothing
+
     ''' <summary>
     ''' 初期処理を行う
     ''' </summary>
@@ -1458,6 +1461,7 @@ Public Class frm_22_Rireki
                     ' entry becomes an empty string rather than failing.
                     txt_TourokuNo.Text = Mid(txt_TourokuNo.Text, 1, Cute_Len - 1)
                 End If
+                m_sEnterCutCode = txt_TourokuNo.Text
 
                 Book_Name()
                 Call Jisseki()
@@ -1490,13 +1494,13 @@ Public Class frm_22_Rireki
         Dim oEnc As Encoding = Encoding.GetEncoding("Shift_Jis")
 
         ' The number is trimmed the same way as on Enter, so a number that leaves the box by Tab
-        ' is shortened too.
+        ' is shortened too; a number that Enter has already cut is not cut again.
         If CD_FLG Then '2010/06/28
             txt_TourokuNo.Text = Mid(txt_TourokuNo.Text, 1, 10)
         End If
 
         If Len(txt_TourokuNo.Text) > 0 Then
-            If CD_FLG2 Then
+            If CD_FLG2 AndAlso txt_TourokuNo.Text <> m_sEnterCutCode Then
                 Cute_Len = Len(txt_TourokuNo.Text)
                 txt_TourokuNo.Text = Mid(txt_TourokuNo.Text, 1, Cute_Len - 1)
             End If

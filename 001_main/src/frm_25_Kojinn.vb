@@ -12,6 +12,8 @@ Public Class frm_25_Kojinn
     ''' </summary>
     Dim CD_FLG2 As Boolean              '<----Cute_CD_FLG有無
     Dim Cute_Len As Integer
+    ' Number text left in txt_SeitoNo after Enter has already cut it.
+    Dim m_sEnterCutCode As String = Nothing
 
     ''' <summary>
     ''' tblKojinRireki is the grid's source. The WK tables and DataTable_WK are staging tables with
@@ -531,6 +533,7 @@ Public Class frm_25_Kojinn
                     ' giving Mid a negative length.
                     Me.txt_SeitoNo.Text = Mid(Me.txt_SeitoNo.Text, 1, Cute_Len - 1)
                 End If
+                m_sEnterCutCode = Me.txt_SeitoNo.Text
 
                 Dim sNum As String = ""
 
@@ -1434,7 +1437,7 @@ Public Class frm_25_Kojinn
 
         '-- Cute対応 02/08 ---ST---
         If Len(txt_SeitoNo.Text) > 0 Then
-            If CD_FLG2 = True Then
+            If CD_FLG2 = True AndAlso txt_SeitoNo.Text <> m_sEnterCutCode Then
                 Cute_Len = Len(Me.txt_SeitoNo.Text)
                 Me.txt_SeitoNo.Text = Mid(Me.txt_SeitoNo.Text, 1, Cute_Len - 1)
             End If
