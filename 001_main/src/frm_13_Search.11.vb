@@ -27,7 +27,7 @@ Partial Public Class frm_13_Search
                 ' kanji are 10. Unlike most fields here, this one also cancels the pressed key
                 ' once the limit is passed.
                 If sjis.GetByteCount(txt_start3.Text) > 9 Then
-                    e.Handled = True 'イベントをキャンセル
+                    If e.KeyChar <> vbBack Then e.Handled = True 'イベントをキャンセル
                     'バイト数が9を超えている場合は、
                     '10バイト目までを取り出す
                     txt_start3.Text = New String(sjis.GetChars(

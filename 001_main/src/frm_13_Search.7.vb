@@ -125,7 +125,7 @@ Partial Public Class frm_13_Search
                 Dim sjisEnc As System.Text.Encoding = _
                               System.Text.Encoding.GetEncoding("Shift_Jis")
                 If 9 < sjisEnc.GetByteCount(txt_start1.Text) Then
-                    e.Handled = True
+                    If e.KeyChar <> vbBack Then e.Handled = True
                     txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 10))
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If

@@ -225,7 +225,7 @@ Partial Public Class frm_14_Search
 				End If
 				Dim sjisEnc As Encoding = Encoding.GetEncoding("Shift_Jis")
 				If sjisEnc.GetByteCount(txt_start1.Text) > 9 Then
-					e.Handled = True
+					If e.KeyChar <> vbBack Then e.Handled = True
 					txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 10))
 					txt_start1.SelectionStart = Len(txt_start1.Text)
 				End If

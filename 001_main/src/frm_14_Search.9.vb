@@ -32,7 +32,7 @@ Partial Public Class frm_14_Search
                 Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
                 ' Shift_JIS counts ASCII digits as 1 byte each, so 10 bytes here means 10 digits.
                 If sjis.GetByteCount(txt_start3.Text) > 9 Then
-                    e.Handled = True
+                    If e.KeyChar <> vbBack Then e.Handled = True
                     ' GetChars is only reached when the byte count exceeds the length taken, so
                     ' the range 0 to 10 always lies inside the byte array.
                     txt_start3.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start3.Text), 0, 10))
