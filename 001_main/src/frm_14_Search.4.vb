@@ -374,7 +374,7 @@ Partial Public Class frm_14_Search
                     Case "著者名", "著者名かな"
                         W1J = "(" & objSerach.SqlReplace("Ｔ＿図書詳細.著者名") & MC.Str.ConvWhereCondition(S_serch(0)) & ") "
                         W1J &= "OR (" & objSerach.SqlReplace("著者名かな") & MC.Str.ConvWhereCondition(StrConv(StrConv(S_serch(0), VbStrConv.Katakana), VbStrConv.Narrow)) & ") "
-                    Case "Ｔ＿図書詳細.内容紹介", "Ｔ＿図書.付記事項", "件名", "任意項目", "出版社", "受入先", "保管場所", "備考", "注記"
+                    Case "Ｔ＿図書詳細.内容紹介", "Ｔ＿図書.付記事項", "件名", "任意項目", "出版社", "Ｔ＿図書詳細.出版社", "受入先", "保管場所", "備考", "注記"
                         SearchKey(0).SearchItemName = Replace(SearchKey(0).SearchItemName, "資料名", "書名")
                         SearchKey(0).SearchItemName = Replace(SearchKey(0).SearchItemName, "叢書名", "叢書名等")
                         SearchKey(0).SearchItemName = Replace(SearchKey(0).SearchItemName, "カナ", "かな")
@@ -409,7 +409,7 @@ Partial Public Class frm_14_Search
                     Case "著者名", "著者名かな"
                         W2J = "(" & objSerach.SqlReplace("Ｔ＿図書詳細.著者名") & MC.Str.ConvWhereCondition(S_serch(1)) & ") "
                         W2J &= "OR (" & objSerach.SqlReplace("著者名かな") & MC.Str.ConvWhereCondition(StrConv(StrConv(S_serch(1), VbStrConv.Katakana), VbStrConv.Narrow)) & ") "
-                    Case "Ｔ＿図書詳細.内容紹介", "Ｔ＿図書.付記事項", "件名", "任意項目", "出版社", "受入先", "保管場所", "備考", "注記"
+                    Case "Ｔ＿図書詳細.内容紹介", "Ｔ＿図書.付記事項", "件名", "任意項目", "出版社", "Ｔ＿図書詳細.出版社", "受入先", "保管場所", "備考", "注記"
                         SearchKey(1).SearchItemName = Replace(SearchKey(1).SearchItemName, "資料名", "書名")
                         SearchKey(1).SearchItemName = Replace(SearchKey(1).SearchItemName, "叢書名", "叢書名等")
                         SearchKey(1).SearchItemName = Replace(SearchKey(1).SearchItemName, "カナ", "かな")
@@ -444,7 +444,7 @@ Partial Public Class frm_14_Search
                     Case "著者名", "著者名かな"
                         W3J = "(" & objSerach.SqlReplace("Ｔ＿図書詳細.著者名") & MC.Str.ConvWhereCondition(S_serch(2)) & ") "
                         W3J &= "OR (" & objSerach.SqlReplace("著者名かな") & MC.Str.ConvWhereCondition(StrConv(StrConv(S_serch(2), VbStrConv.Katakana), VbStrConv.Narrow)) & ") "
-                    Case "Ｔ＿図書詳細.内容紹介", "Ｔ＿図書.付記事項", "件名", "任意項目", "出版社", "受入先", "保管場所", "備考", "注記"
+                    Case "Ｔ＿図書詳細.内容紹介", "Ｔ＿図書.付記事項", "件名", "任意項目", "出版社", "Ｔ＿図書詳細.出版社", "受入先", "保管場所", "備考", "注記"
                         SearchKey(2).SearchItemName = Replace(SearchKey(2).SearchItemName, "資料名", "書名")
                         SearchKey(2).SearchItemName = Replace(SearchKey(2).SearchItemName, "叢書名", "叢書名等")
                         SearchKey(2).SearchItemName = Replace(SearchKey(2).SearchItemName, "カナ", "かな")
