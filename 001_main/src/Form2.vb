@@ -162,7 +162,7 @@ Public Class Form2
                         ' Takes characters 6 to 10 of the date's string form. With a yyyy/MM/dd
                         ' form this is MM/dd; other culture date formats give a different slice.
                         HTML_WK &= "            <TD>" & Mid(MyDataReader("予約日"), 6, 5) & "</TD>"
-                        HTML_WK &= "            <TD>" & MyDataReader("書名") & "</TD>"
+                        HTML_WK &= "            <TD>" & MC.Str.HtmlText(MyDataReader("書名").ToString()) & "</TD>"
 
                         ' CheckYoyakuFirstData opens its own SqlConnection. This outer reader
                         ' keeps m_oConn busy until the loop ends, so the check cannot share that
@@ -199,7 +199,7 @@ Public Class Form2
                         HTML_WK &= "        <TR>" & vbCrLf
                         HTML_WK &= "            <TD>" & Format(MyDataReader("登録番号"), "0000000000") & "</TD>"
                         HTML_WK &= "            <TD>" & Mid(MyDataReader("予約日"), 6, 5) & "</TD>"
-                        HTML_WK &= "            <TD>" & MyDataReader("書名") & "</TD>"
+                        HTML_WK &= "            <TD>" & MC.Str.HtmlText(MyDataReader("書名").ToString()) & "</TD>"
 
                         If CheckYoyakuFirstData(SeitoNo, MyDataReader("ID")) = True Then
                             HTML_WK &= "            <TD>取り置きあり</TD>"
@@ -303,10 +303,10 @@ Public Class Form2
                 HTML_WK &= "        <TR>" & vbCrLf
                 HTML_WK &= "            <TD>" & Format(MyDataReader("登録番号"), "0000000000") & "</TD>"
                 HTML_WK &= "            <TD>" & MyDataReader("受入日") & "</TD>"
-                HTML_WK &= "            <TD>" & MyDataReader("請求番号") & "</TD>"
-                HTML_WK &= "            <TD>" & MyDataReader("保管場所") & "</TD>"
-                HTML_WK &= "            <TD>" & MyDataReader("媒体種別") & "</TD>"
-                HTML_WK &= "            <TD>" & MyDataReader("別置記号") & "</TD>"
+                HTML_WK &= "            <TD>" & MC.Str.HtmlText(MyDataReader("請求番号").ToString()) & "</TD>"
+                HTML_WK &= "            <TD>" & MC.Str.HtmlText(MyDataReader("保管場所").ToString()) & "</TD>"
+                HTML_WK &= "            <TD>" & MC.Str.HtmlText(MyDataReader("媒体種別").ToString()) & "</TD>"
+                HTML_WK &= "            <TD>" & MC.Str.HtmlText(MyDataReader("別置記号").ToString()) & "</TD>"
 
                 Dim MyVal1 As Boolean : MyVal1 = True
                 ' Comparing against True picks the first flag that is set, in this precedence:

@@ -116,6 +116,11 @@ Namespace MC
             Return value.ToString("ggy年M月d日", ci)
         End Function
 
+        ''' <summary>Text for an HTML page: &amp;, &lt;, &gt; and both quotes as entities, every other character as it is.</summary>
+        Public Shared Function HtmlText(ByVal s As String) As String
+            Return s.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;").Replace("'", "&#39;")
+        End Function
+
     End Class
 
     ''' <summary>How scanned codes are read, from the settings of Ｔ＿基本情報.</summary>

@@ -222,7 +222,7 @@ Public Class frm_Etc_BookID_Detail
         SQL_STR += "ISNULL(Ｔ＿図書詳細.出版社,'　') AS 出版社, "
         SQL_STR += "ISNULL(Ｔ＿図書詳細.版年,0) AS 出版年, "
         SQL_STR += "ISNULL(Ｔ＿図書詳細.頁数,'　') AS 頁数, "
-        SQL_STR += "ISNULL(Ｔ＿図書詳細.本体価格,'　') AS 本体価格, "
+        SQL_STR += "ISNULL(Ｔ＿図書詳細.本体価格,'0') AS 本体価格, "
         SQL_STR += "ISNULL(Ｔ＿図書詳細.ISBN,'　') AS ISBN, "
         SQL_STR += "ISNULL(Ｔ＿図書詳細.内容紹介,'　') AS 内容紹介, "
         SQL_STR += "ISNULL(Ｔ＿図書詳細.件名,'　') AS 件名, "
@@ -252,19 +252,19 @@ Public Class frm_Etc_BookID_Detail
             HTML_WK += "<TABLE border='0' width='100%'>" & vbNewLine
             HTML_WK += "    <TBODY>" & vbNewLine
             While (drs.Read())
-                HTML_WK += "        <TR><TD width='100'>書名</TD><TD>：</TD><TD>" & CStr(drs("書名")) & "</TD></TR>" & vbNewLine
-                HTML_WK += "        <TR><TD width='100'></TD><TD>　</TD><TD>" & CStr(drs("書名かな")) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>書名</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("書名"))) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'></TD><TD>　</TD><TD>" & MC.Str.HtmlText(CStr(drs("書名かな"))) & "</TD></TR>" & vbNewLine
 
-                HTML_WK += "        <TR><TD width='100'>副書名</TD><TD>：</TD><TD>" & CStr(drs("副書名")) & "</TD></TR>" & vbNewLine
-                HTML_WK += "        <TR><TD width='100'></TD><TD>　</TD><TD>" & CStr(drs("副書名かな")) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>副書名</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("副書名"))) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'></TD><TD>　</TD><TD>" & MC.Str.HtmlText(CStr(drs("副書名かな"))) & "</TD></TR>" & vbNewLine
 
-                HTML_WK += "        <TR><TD width='100'>叢書名等</TD><TD>：</TD><TD>" & CStr(drs("叢書名等")) & "</TD></TR>" & vbNewLine
-                HTML_WK += "        <TR><TD width='100'></TD><TD>　</TD><TD>" & CStr(drs("叢書名等かな")) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>叢書名等</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("叢書名等"))) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'></TD><TD>　</TD><TD>" & MC.Str.HtmlText(CStr(drs("叢書名等かな"))) & "</TD></TR>" & vbNewLine
 
-                HTML_WK += "        <TR><TD width='100'>著者名</TD><TD>：</TD><TD>" & CStr(drs("著者名")) & "</TD></TR>" & vbNewLine
-                HTML_WK += "        <TR><TD width='100'></TD><TD>　</TD><TD>" & CStr(drs("著者名かな")) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>著者名</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("著者名"))) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'></TD><TD>　</TD><TD>" & MC.Str.HtmlText(CStr(drs("著者名かな"))) & "</TD></TR>" & vbNewLine
 
-                HTML_WK += "        <TR><TD width='100'>出版社</TD><TD>：</TD><TD>" & CStr(drs("出版社")) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>出版社</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("出版社"))) & "</TD></TR>" & vbNewLine
 
                 ' A missing year comes back as 0 from ISNULL and is shown as an empty cell instead
                 ' of "0".
@@ -274,7 +274,7 @@ Public Class frm_Etc_BookID_Detail
                     HTML_WK += "        <TR><TD width='100'>出版年</TD><TD>：</TD><TD>" & CStr(drs("出版年")) & "</TD></TR>" & vbNewLine
                 End If
 
-                HTML_WK += "        <TR><TD width='100'>頁数</TD><TD>：</TD><TD>" & CStr(drs("頁数")) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>頁数</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("頁数"))) & "</TD></TR>" & vbNewLine
 
                 ' A zero price is shown as a blank cell. Otherwise it is written as an integer,
                 ' for example "1500".
@@ -283,10 +283,10 @@ Public Class frm_Etc_BookID_Detail
                 Else
                     HTML_WK += "        <TR><TD width='100'>本体価格</TD><TD>：</TD><TD>" & CInt(CStr(drs("本体価格"))) & "</TD></TR>" & vbNewLine
                 End If
-                HTML_WK += "        <TR><TD width='100'>ISBN</TD><TD>：</TD><TD>" & CStr(drs("ISBN")) & "</TD></TR>" & vbNewLine
-                HTML_WK += "        <TR><TD width='100'>内容紹介</TD><TD>：</TD><TD>" & CStr(drs("内容紹介")) & "</TD></TR>" & vbNewLine
-                HTML_WK += "        <TR><TD width='100'>件名</TD><TD>：</TD><TD>" & CStr(drs("件名")) & "</TD></TR>" & vbNewLine
-                HTML_WK += "        <TR><TD width='100'>大きさ</TD><TD>：</TD><TD>" & CStr(drs("判型")) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>ISBN</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("ISBN"))) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>内容紹介</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("内容紹介"))) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>件名</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("件名"))) & "</TD></TR>" & vbNewLine
+                HTML_WK += "        <TR><TD width='100'>大きさ</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(drs("判型"))) & "</TD></TR>" & vbNewLine
 
             End While
             HTML_WK += "    </TBODY>" & vbNewLine
@@ -403,10 +403,10 @@ Public Class frm_Etc_BookID_Detail
                 ' Pads the registration number to ten digits, for example 123 becomes 0000000123.
                 HTML_WK += "            <TD>" & Format(drs("登録番号"), "0000000000") & "</TD>"
                 HTML_WK += "            <TD>" & CStr(drs("受入日")) & "</TD>"
-                HTML_WK += "            <TD>" & CStr(drs("請求番号")) & "</TD>"
-                HTML_WK += "            <TD>" & CStr(drs("保管場所")) & "</TD>"
-                HTML_WK += "            <TD>" & CStr(drs("媒体種別")) & "</TD>"
-                HTML_WK += "            <TD>" & CStr(drs("別置記号")) & "</TD>"
+                HTML_WK += "            <TD>" & MC.Str.HtmlText(CStr(drs("請求番号"))) & "</TD>"
+                HTML_WK += "            <TD>" & MC.Str.HtmlText(CStr(drs("保管場所"))) & "</TD>"
+                HTML_WK += "            <TD>" & MC.Str.HtmlText(CStr(drs("媒体種別"))) & "</TD>"
+                HTML_WK += "            <TD>" & MC.Str.HtmlText(CStr(drs("別置記号"))) & "</TD>"
 
                 Dim FLG_F As Boolean = True
 

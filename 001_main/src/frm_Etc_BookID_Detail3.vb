@@ -209,22 +209,22 @@ Public Class frm_Etc_BookID_Detail3
                 HTML_WK &= "    <TBODY>" & ControlChars.CrLf
                 Do Until DR.Read() = False
                     '本のなまえ
-                    HTML_WK &= "        <TR><TD width='100'>" & "本のなまえ" & "</TD><TD>：</TD><TD>" & HtmlText(CStr(DR("書名"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'></TD><TD></TD><TD>" & HtmlText(CStr(DR("副書名"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'></TD><TD>　</TD><TD>" & HtmlText(CStr(DR("書名かな"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'></TD><TD>　</TD><TD>" & HtmlText(CStr(DR("副書名かな"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'>シリーズ</TD><TD>：</TD><TD>" & HtmlText(CStr(DR("叢書名等"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'></TD><TD>　</TD><TD>" & HtmlText(CStr(DR("叢書名等かな"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'>かいたひと</TD><TD>：</TD><TD>" & HtmlText(CStr(DR("著者名"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'></TD><TD>　</TD><TD>" & HtmlText(CStr(DR("著者名かな"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'>しゅっぱんしゃ</TD><TD>：</TD><TD>" & HtmlText(CStr(DR("出版社"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'>" & "本のなまえ" & "</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(DR("書名"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'></TD><TD></TD><TD>" & MC.Str.HtmlText(CStr(DR("副書名"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'></TD><TD>　</TD><TD>" & MC.Str.HtmlText(CStr(DR("書名かな"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'></TD><TD>　</TD><TD>" & MC.Str.HtmlText(CStr(DR("副書名かな"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'>シリーズ</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(DR("叢書名等"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'></TD><TD>　</TD><TD>" & MC.Str.HtmlText(CStr(DR("叢書名等かな"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'>かいたひと</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(DR("著者名"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'></TD><TD>　</TD><TD>" & MC.Str.HtmlText(CStr(DR("著者名かな"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'>しゅっぱんしゃ</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(DR("出版社"))) & "</TD></TR>" & ControlChars.CrLf
                     ' Year 0 means no year is known, and the cell is left empty.
                     If CDbl(CStr(DR("出版年"))) = 0 Then
                         HTML_WK &= "        <TR><TD width='100'>しゅっぱん年</TD><TD>：</TD><TD>" & "</TD></TR>" & ControlChars.CrLf
                     Else
                         HTML_WK &= "        <TR><TD width='100'>しゅっぱん年</TD><TD>：</TD><TD>" & CStr(DR("出版年")) & "</TD></TR>" & ControlChars.CrLf
                     End If
-                    HTML_WK &= "        <TR><TD width='100'>ページすう</TD><TD>：</TD><TD>" & HtmlText(CStr(DR("頁数"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'>ページすう</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(DR("頁数"))) & "</TD></TR>" & ControlChars.CrLf
                     If CInt(CStr(DR("本体価格"))) = 0 Then
                         HTML_WK &= "        <TR><TD width='100'>本のかかく</TD><TD>：</TD><TD>" & " " & "</TD></TR>" & ControlChars.CrLf
                     Else
@@ -232,9 +232,9 @@ Public Class frm_Etc_BookID_Detail3
                         ' as "1200". A price of 0 shows a blank.
                         HTML_WK &= "        <TR><TD width='100'>本のかかく</TD><TD>：</TD><TD>" & CStr(CInt(CStr(DR("本体価格")))) & "</TD></TR>" & ControlChars.CrLf
                     End If
-                    HTML_WK &= "        <TR><TD width='100'>ISBN</TD><TD>：</TD><TD>" & HtmlText(CStr(DR("ISBN"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'>ないよう</TD><TD>：</TD><TD>" & HtmlText(CStr(DR("内容紹介"))) & "</TD></TR>" & ControlChars.CrLf
-                    HTML_WK &= "        <TR><TD width='100'>けんめい</TD><TD>：</TD><TD>" & HtmlText(CStr(DR("件名"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'>ISBN</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(DR("ISBN"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'>ないよう</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(DR("内容紹介"))) & "</TD></TR>" & ControlChars.CrLf
+                    HTML_WK &= "        <TR><TD width='100'>けんめい</TD><TD>：</TD><TD>" & MC.Str.HtmlText(CStr(DR("件名"))) & "</TD></TR>" & ControlChars.CrLf
                 Loop
                 HTML_WK &= "    </TBODY>" & ControlChars.CrLf
                 HTML_WK &= "</TABLE>" & ControlChars.CrLf
@@ -344,10 +344,10 @@ Public Class frm_Etc_BookID_Detail3
                     HTML_WK &= "            <TD>" & Format(DR("登録番号"), "0000000000") & "</TD>"
 
                     ' 請求項目 
-                    HTML_WK &= "            <TD>" & CStr(DR("請求番号")) & "</TD>"
+                    HTML_WK &= "            <TD>" & MC.Str.HtmlText(CStr(DR("請求番号"))) & "</TD>"
 
                     ' 保管場所
-                    HTML_WK &= "            <TD>" & CStr(DR("保管場所")) & "</TD>"
+                    HTML_WK &= "            <TD>" & MC.Str.HtmlText(CStr(DR("保管場所"))) & "</TD>"
 
                     Dim TorF As Boolean
                     TorF = True
@@ -546,10 +546,6 @@ Public Class frm_Etc_BookID_Detail3
         sw.Write(HTML_WK)
         sw.Close()
     End Sub
-
-    Private Function HtmlText(ByVal s As String) As String
-        Return s.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;").Replace("'", "&#39;")
-    End Function
 
     '***************************************************************************
     '可変長メッセージ設定
