@@ -506,8 +506,8 @@ Public Class frm_Etc_BookID_Detail
 
             '件数取得
             If (Not drs.HasRows()) Then
-                ' Returns 1 if at least one active loan row exists and 0 otherwise. Any error also
-                ' gives 0, which reads as not on loan.
+                ' Returns 1 if at least one active loan row exists and 0 otherwise. An error is
+                ' passed on to the caller, so the book is not shown as available.
                 GetRentalCount = 0
             Else
                 GetRentalCount = 1
@@ -520,8 +520,7 @@ Public Class frm_Etc_BookID_Detail
             If Cn IsNot Nothing Then
                 Cn.Close()
             End If
-            GetRentalCount = 0
-            Exit Function
+            Throw
         Finally
             If drs IsNot Nothing Then
                 drs.Close()

@@ -156,6 +156,7 @@ Public Class frm_Etc_BookID_Detail3
         Dim Cn As New SqlClient.SqlConnection
         Dim Cmd As New SqlClient.SqlCommand
         Dim DR As SqlClient.SqlDataReader = Nothing
+        Dim HTML_LEN As Integer = HTML_WK.Length
         ' An empty ID returns False before anything is added to the page.
         GetBookInfo1 = True
 
@@ -250,6 +251,8 @@ Public Class frm_Etc_BookID_Detail3
                 Cn.Close()
             End If
             GetBookInfo1 = False
+            HTML_WK = HTML_WK.Substring(0, HTML_LEN)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             Exit Function
         Finally
             '保険です。
@@ -272,6 +275,7 @@ Public Class frm_Etc_BookID_Detail3
         Dim Cn As New SqlClient.SqlConnection
         Dim Cmd As New SqlClient.SqlCommand
         Dim DR As SqlClient.SqlDataReader = Nothing
+        Dim HTML_LEN As Integer = HTML_WK.Length
         ' Unlike GetBookInfo1, this returns the text "True" or "False".
         GetBookInfo2 = CStr(True)
 
@@ -391,6 +395,8 @@ Public Class frm_Etc_BookID_Detail3
                 Cn.Close()
             End If
             GetBookInfo2 = CStr(False)
+            HTML_WK = HTML_WK.Substring(0, HTML_LEN)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             Exit Function
         Finally
             '保険です。
@@ -451,8 +457,8 @@ Public Class frm_Etc_BookID_Detail3
             If lc IsNot Nothing Then
                 lc.Close()
             End If
-            ' Any error is reported as 0, the same as not on loan.
-            Return 0
+            ' A failed loan lookup is passed on to the caller, so the book is not shown as available.
+            Throw
 
         Finally
             If dr IsNot Nothing Then
