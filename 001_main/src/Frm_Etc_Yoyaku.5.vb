@@ -254,6 +254,8 @@ Partial Public Class frm_Etc_Yoyaku
             oCommand.Parameters.Clear()
 
         Catch ex As Exception
+            oCommand.Parameters.Clear()
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             If Not oConn Is Nothing Then
                 oConn.Close()
             End If
@@ -296,6 +298,8 @@ Partial Public Class frm_Etc_Yoyaku
             oCommand.Parameters.Clear()
 
         Catch ex As Exception
+            oCommand.Parameters.Clear()
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             If Not oConn Is Nothing Then
                 oConn.Close()
             End If
