@@ -26,6 +26,7 @@ Public Class LendingDeskTests
     Public Sub LendsABookToAPupil()
         Db.Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, 1, 1000001)", Now.AddDays(-1))
         OpenDesk()
+        Assert.Equal(Db.Scalar("SELECT メッセージ FROM Ｔ＿メッセージ WHERE ID = 2"), m_Desk.Mssage.Text)
         Scan("1000001")
         Scan("101")
 
@@ -98,6 +99,14 @@ Public Class LendingDeskTests
         Dim due As Date = CDate(Db.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出 WHERE 生徒番号 = 1000001"))
         Assert.InRange(due, pupilsDue.AddDays(2), pupilsDue.AddDays(5))
         Assert.InRange(CDate(Db.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出 WHERE 生徒番号 = 2000001")), Today.AddDays(14), Today.AddDays(17))
+    End Sub
+
+    <Fact>
+    Public Sub DueDateSkipsTheEquinoxes()
+        OpenDesk()
+
+        Assert.Equal(#3/21/2026#, Ui.Raise(m_Desk, "HenkyakubiEncyou", #3/20/2026#))
+        Assert.Equal(#9/24/2026#, Ui.Raise(m_Desk, "HenkyakubiEncyou", #9/23/2026#))
     End Sub
 
     <Fact>

@@ -51,6 +51,14 @@ Public Class RecordsTests
     End Sub
 
     <Fact>
+    Public Sub TakesLettersInTheBookNumberBoxWithoutFailing()
+        Dim history As frm_22_Rireki = Ui.FromMenu(Of frm_22_Rireki)("Lbl_4")
+        Scan(history, history.txt_TourokuNo, "TextBox4_KeyPress", "ABC")
+
+        Assert.Equal({"", ""}, {history.txt_TourokuNo.Text, history.txt_Syomei.Text})
+    End Sub
+
+    <Fact>
     Public Sub ShowsWhoBorrowedABook()
         Loan(101, 1000001, Today.AddDays(-20), Today.AddDays(-13), Today.AddDays(-15))
         Loan(101, 1000002, Today.AddDays(-2), Today.AddDays(5), Nothing)

@@ -146,8 +146,12 @@ Public Class StaffSearchTests
             Ui.Click(m_Search, "but_search_Click", m_Search.but_search)
             found.Add(Ui.ShownRows(m_Search.Grid_Search) & ":" & String.Join(",", m_Search.tblSearch.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名"))).OrderBy(Function(t) t)))
         Next
+        m_Search.cob_item1.Text = "書名ヨミ"
+        m_Search.txt_start1.Text = "ぐりぐら"
+        Ui.Click(m_Search, "but_search_Click", m_Search.but_search)
+        found.Add(Ui.ShownRows(m_Search.Grid_Search) & ":" & String.Join(",", m_Search.tblSearch.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名")))))
 
-        Assert.Equal({"0:", "2:ぐりとぐら,はらぺこあおむし", "1:ぐりとぐら"}, found)
+        Assert.Equal({"0:", "2:ぐりとぐら,はらぺこあおむし", "1:ぐりとぐら", "1:ぐりとぐら"}, found)
     End Sub
 
     ''' <summary>Searches one title and clicks a cell of the first book of the list.</summary>
@@ -202,6 +206,7 @@ Public Class StaffSearchTests
         Assert.All(pages, Sub(closed) Assert.True(closed.IsDisposed))
         Dim page As String = SearchTests.DetailPage()
         Assert.Contains("ぐりとぐら", page)
+        Assert.Contains("大きさ", page)
         Assert.Contains("貸出中", page)
     End Sub
 
