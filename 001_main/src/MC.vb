@@ -116,6 +116,16 @@ Namespace MC
             Return value.ToString("ggy年M月d日", ci)
         End Function
 
+        ''' <summary>The leading whole characters of the text that fit in maxBytes bytes of Shift_JIS.</summary>
+        Public Shared Function CutByBytes(ByVal text As String, ByVal maxBytes As Integer) As String
+            Dim sjis As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
+            Dim n As Integer = text.Length
+            Do While n > 0 AndAlso sjis.GetByteCount(text.Substring(0, n)) > maxBytes
+                n -= 1
+            Loop
+            Return text.Substring(0, n)
+        End Function
+
         ''' <summary>Text for an HTML page: &amp;, &lt;, &gt; and both quotes as entities, every other character as it is.</summary>
         Public Shared Function HtmlText(ByVal s As String) As String
             Return s.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;").Replace("'", "&#39;")

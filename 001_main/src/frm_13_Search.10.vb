@@ -84,7 +84,7 @@ Partial Public Class frm_13_Search
                   System.Text.Encoding.GetEncoding("Shift_Jis")
 
                 If dEnc1.GetByteCount(Me.txt_start2.Text) > 254 Then
-                    Me.txt_start2.Text = CutByBytes(Me.txt_start2.Text, 254 + 1)
+                    Me.txt_start2.Text = MC.Str.CutByBytes(Me.txt_start2.Text, 254 + 1)
                     Me.txt_start2.SelectionStart = Len(Me.txt_start2.Text)
                     Exit Sub
                 End If
@@ -248,7 +248,7 @@ Partial Public Class frm_13_Search
                 ' This is the longest limit on the screen and applies to both content and subject
                 ' searches.
                 If lEnc1.GetByteCount(Me.txt_start2.Text) > 499 Then
-                    Me.txt_start2.Text = CutByBytes(Me.txt_start2.Text, 499)
+                    Me.txt_start2.Text = MC.Str.CutByBytes(Me.txt_start2.Text, 499)
                     Me.txt_start2.SelectionStart = Len(Me.txt_start2.Text)
                     Exit Sub
                 End If

@@ -71,7 +71,7 @@ Partial Public Class frm_13_Search
                 If sjis.GetByteCount(txt_start3.Text) > 254 Then
                     'バイト数が254を超えている場合は、
                     '254バイト目までを取り出す
-                    txt_start3.Text = CutByBytes(txt_start3.Text, 254)
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 254)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 
@@ -202,11 +202,7 @@ Partial Public Class frm_13_Search
                 If sjis.GetByteCount(txt_start3.Text) > 499 Then
                     'バイト数が499を超えている場合は、
                     '499バイト目までを取り出す
-                    Dim cut As String = txt_start3.Text
-                    Do While sjis.GetByteCount(cut) > 499
-                        cut = cut.Substring(0, cut.Length - 1)
-                    Loop
-                    txt_start3.Text = cut
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 

@@ -62,11 +62,7 @@ Partial Public Class frm_13_Search
                 'テキストボックスのサイズを超える入力があった場合、カットする
                 Dim myEncoding_文字254 As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If 254 < myEncoding_文字254.GetByteCount(txt_start3.Text) Then
-                    Dim cut_文字254 As String = txt_start3.Text
-                    Do While 255 < myEncoding_文字254.GetByteCount(cut_文字254)
-                        cut_文字254 = cut_文字254.Substring(0, cut_文字254.Length - 1)
-                    Loop
-                    txt_start3.Text = cut_文字254
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 255)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -163,7 +159,7 @@ Partial Public Class frm_13_Search
                 ' This cap keeps 499 bytes rather than one more than the threshold, so a 600-byte
                 ' entry is cut to 499.
                 If 499 < myEncoding_内容.GetByteCount(txt_start3.Text) Then
-                    txt_start3.Text = CutByBytes(txt_start3.Text, 499)
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"

@@ -149,11 +149,7 @@ Partial Public Class frm_13_Search
                               System.Text.Encoding.GetEncoding("Shift_Jis")
                 '文字バイト数制限
                 If 254 < sjisEnc.GetByteCount(txt_start1.Text) Then
-                    Dim cutText As String = txt_start1.Text
-                    Do While 254 < sjisEnc.GetByteCount(cutText)
-                        cutText = cutText.Substring(0, cutText.Length - 1)
-                    Loop
-                    txt_start1.Text = cutText
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 254)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
 
@@ -244,7 +240,7 @@ Partial Public Class frm_13_Search
                               System.Text.Encoding.GetEncoding("Shift_Jis")
                 '文字バイト数制限
                 If 499 < sjisEnc.GetByteCount(txt_start1.Text) Then
-                    txt_start1.Text = CutByBytes(txt_start1.Text, 499)
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
 

@@ -54,7 +54,7 @@ Partial Public Class frm_13_Search
 			Case "書名", "副書名", "叢書名", "著者名"
 				Dim sjis As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
 				If sjis.GetByteCount(txt_start1.Text) > 254 Then
-					txt_start1.Text = CutByBytes(txt_start1.Text, 255)
+					txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 255)
 					txt_start1.SelectionStart = Len(txt_start1.Text) '[ｶｰｿﾙを末尾に移動]
 				End If
 			Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -143,7 +143,7 @@ Partial Public Class frm_13_Search
 				Dim sjis As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
 				If sjis.GetByteCount(txt_start1.Text) > 499 Then
 					' This field keeps at most 499 bytes, not threshold plus one as the other fields do.
-					txt_start1.Text = CutByBytes(txt_start1.Text, 499)
+					txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 499)
 					txt_start1.SelectionStart = Len(txt_start1.Text) '[ｶｰｿﾙを末尾に移動]
 				End If
 			Case "備考", "付記"
@@ -190,20 +190,4 @@ Partial Public Class frm_13_Search
 				End If
 		End Select
 	End Sub
-
-	''' <summary>
-	''' Returns the leading whole characters of the text whose Shift_JIS size fits in maxBytes.
-	''' </summary>
-	Private Function CutByBytes(ByVal text As String, ByVal maxBytes As Integer) As String
-		Dim sjis As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
-		Dim count As Integer = 0
-		Dim i As Integer = 0
-		Do While i < text.Length
-			Dim n As Integer = sjis.GetByteCount(text.Substring(i, 1))
-			If count + n > maxBytes Then Exit Do
-			count += n
-			i += 1
-		Loop
-		Return text.Substring(0, i)
-	End Function
 End Class

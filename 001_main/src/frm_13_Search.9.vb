@@ -55,11 +55,7 @@ Partial Public Class frm_13_Search
                 Dim SJIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
 
                 If SJIS.GetByteCount(txt_start2.Text) > 254 Then
-                    Dim s As String = txt_start2.Text
-                    Do While SJIS.GetByteCount(s) > 254
-                        s = s.Substring(0, s.Length - 1)
-                    Loop
-                    txt_start2.Text = s
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, 254)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -131,7 +127,7 @@ Partial Public Class frm_13_Search
                 Dim SJIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
 
                 If SJIS.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = CutByBytes(txt_start2.Text, 499)
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "備考", "付記"

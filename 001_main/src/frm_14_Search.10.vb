@@ -57,11 +57,7 @@ Partial Public Class frm_14_Search
                 '■バイト数の制限は255桁
                 Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If enc.GetByteCount(txt_start3.Text) > 254 Then
-                    Dim cutText As String = txt_start3.Text
-                    Do While enc.GetByteCount(cutText) > 255
-                        cutText = cutText.Substring(0, cutText.Length - 1)
-                    Loop
-                    txt_start3.Text = cutText
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 255)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 
@@ -168,7 +164,7 @@ Partial Public Class frm_14_Search
                 ' This item trims to the number it compares against: 500 bytes or more become 499.
                 ' The other items keep one byte more than the number in their check.
                 If enc.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 499)
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 

@@ -242,7 +242,7 @@ Partial Public Class frm_14_Search
 				txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana
 				Dim sjisEnc As Encoding = Encoding.GetEncoding("Shift_Jis")
 				If sjisEnc.GetByteCount(txt_start1.Text) > 254 Then
-					txt_start1.Text = CutByBytes(sjisEnc, txt_start1.Text, 254)
+					txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 254)
 					txt_start1.SelectionStart = Len(txt_start1.Text)
 				End If
 			Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -301,7 +301,7 @@ Partial Public Class frm_14_Search
 				txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana
 				Dim sjisEnc As Encoding = Encoding.GetEncoding("Shift_Jis")
 				If sjisEnc.GetByteCount(txt_start1.Text) > 499 Then
-					txt_start1.Text = CutByBytes(sjisEnc, txt_start1.Text, 499)
+					txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 499)
 					txt_start1.SelectionStart = Len(txt_start1.Text)
 				End If
 			Case "備考", "付記"

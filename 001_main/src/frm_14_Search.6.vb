@@ -64,7 +64,7 @@ Partial Public Class frm_14_Search
                 'バイト数チェック
                 Dim codeEncoding As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If codeEncoding.GetByteCount(txt_start1.Text) > 254 Then ' =>バイト数を数える
-                    txt_start1.Text = CutByBytes(codeEncoding, txt_start1.Text, 255) ' =>文字列の切り出し
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 255) ' =>文字列の切り出し
                     txt_start1.SelectionStart = Len(txt_start1.Text) '=>カーソルを末尾にする
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -169,7 +169,7 @@ Partial Public Class frm_14_Search
                 Dim codeEncoding As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If codeEncoding.GetByteCount(txt_start1.Text) > 499 Then ' =>バイト数を数える
                     ' This limit is 499 bytes. Text of 500 bytes or more is cut to the whole characters that fit in its first 499.
-                    txt_start1.Text = CutByBytes(codeEncoding, txt_start1.Text, 499) ' =>文字列の切り出し
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 499) ' =>文字列の切り出し
                     txt_start1.SelectionStart = Len(txt_start1.Text) '=>カーソルを末尾にする
                 End If
             Case "備考", "付記"
@@ -225,13 +225,5 @@ Partial Public Class frm_14_Search
                 End If
         End Select
     End Sub
-
-    Private Function CutByBytes(ByVal enc As Encoding, ByVal s As String, ByVal maxBytes As Integer) As String
-        Dim n As Integer = s.Length
-        Do While n > 0 AndAlso enc.GetByteCount(s.Substring(0, n)) > maxBytes
-            n -= 1
-        Loop
-        Return s.Substring(0, n)
-    End Function
 
 End Class

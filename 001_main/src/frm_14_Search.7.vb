@@ -61,7 +61,7 @@ Partial Public Class frm_14_Search
                 Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If enc.GetByteCount(txt_start2.Text) > 254 Then
                     ' 254 bytes hold 127 full-width characters or 254 half-width ones.
-                    txt_start2.Text = CutByBytes(enc, txt_start2.Text, 254)
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, 254)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 
@@ -140,7 +140,7 @@ Partial Public Class frm_14_Search
                 'バイト数
                 Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If enc.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = CutByBytes(enc, txt_start2.Text, 499)
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "備考", "付記"

@@ -56,7 +56,7 @@ Partial Public Class frm_14_Search
 			Case "書名", "副書名", "叢書名", "著者名"
 				With System.Text.Encoding.GetEncoding("Shift_Jis")
 					If .GetByteCount(txt_start2.Text) > 254 Then
-						txt_start2.Text = CutShiftJis(txt_start2.Text, 255)
+						txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, 255)
 						txt_start2.SelectionStart = Len(txt_start2.Text)
 					End If
 				End With
@@ -152,7 +152,7 @@ Partial Public Class frm_14_Search
 					' This field keeps 499 bytes, matching its test, instead of one byte more than
 					' the test like the others.
 					If .GetByteCount(txt_start2.Text) > 499 Then
-						txt_start2.Text = CutShiftJis(txt_start2.Text, 499)
+						txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, 499)
 						txt_start2.SelectionStart = Len(txt_start2.Text)
 					End If
 				End With
@@ -182,7 +182,7 @@ Partial Public Class frm_14_Search
 			Case "除籍理由", "不明理由", "任意項目", "キーワード"
 				With System.Text.Encoding.GetEncoding("Shift_Jis")
 					If .GetByteCount(txt_start2.Text) > 254 Then
-						txt_start2.Text = CutShiftJis(txt_start2.Text, 255)
+						txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, 255)
 						txt_start2.SelectionStart = Len(txt_start2.Text)
 					End If
 				End With
@@ -205,14 +205,5 @@ Partial Public Class frm_14_Search
 		End Select
 
 	End Sub
-
-	' Keeps at most byteCount Shift_JIS bytes without splitting a double-byte character;
-	' a trailing lead byte stays in the decoder and is dropped.
-	Private Function CutShiftJis(ByVal text As String, ByVal byteCount As Integer) As String
-		Dim enc As Encoding = Encoding.GetEncoding("Shift_Jis")
-		Dim chars(byteCount - 1) As Char
-		Dim n As Integer = enc.GetDecoder().GetChars(enc.GetBytes(text), 0, byteCount, chars, 0, False)
-		Return New String(chars, 0, n)
-	End Function
 
 End Class

@@ -64,7 +64,7 @@ Partial Public Class frm_14_Search
                 ' Shift_JIS kanji and hiragana take 2 bytes each, so 254 bytes holds 127 of them
                 ' or 254 ASCII characters.
                 If sjis.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = CutToByteCount(sjis, txt_start3.Text, 254)
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 254)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -147,7 +147,7 @@ Partial Public Class frm_14_Search
                 Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
                 ' 499 bytes holds 249 full-width characters plus one ASCII character.
                 If sjis.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = CutToByteCount(sjis, txt_start3.Text, 499)
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"
@@ -198,14 +198,6 @@ Partial Public Class frm_14_Search
 
 
     End Sub
-
-    Private Function CutToByteCount(ByVal enc As Encoding, ByVal text As String, ByVal maxBytes As Integer) As String
-        Dim n As Integer = text.Length
-        Do While n > 0 AndAlso enc.GetByteCount(text.Substring(0, n)) > maxBytes
-            n -= 1
-        Loop
-        Return text.Substring(0, n)
-    End Function
 
 
 End Class
