@@ -1373,6 +1373,7 @@ Public Class frm_22_Rireki
                 tblRireki.ImportRow(DRV.Row)
             Next
 
+            DG_Rireki.DataSource = Nothing
             DG_Rireki.DataSource = tblRireki
 
         Else

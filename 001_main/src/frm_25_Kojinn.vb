@@ -627,6 +627,7 @@ Public Class frm_25_Kojinn
                 tblKojinRireki.ImportRow(drv.Row)
             Next drv
 
+            DG_KojinnRireki.DataSource = Nothing
             DG_KojinnRireki.DataSource = tblKojinRireki
         Else
             txt_SeitoNo.Focus()
