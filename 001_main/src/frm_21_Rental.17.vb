@@ -5,9 +5,9 @@ Partial Public Class frm_21_Rental
 
     ''' <summary>
     ''' Marks the loan returned through M_H on m_Connection first, then deletes every Ｔ＿貸出 row for
-    ''' BookNo in the database named by m_Connection_Kanendo. M_H logs and swallows its own errors,
-    ''' so the delete runs even if the update failed. Returns True only when the delete and the
-    ''' screen updates finish without an exception.
+    ''' BookNo in the database named by m_Connection_Kanendo. When the update fails nothing is
+    ''' deleted or shown. Returns True only when the delete and the screen updates finish without
+    ''' an exception.
     ''' </summary>
     Private Function Kanendo_Henkyaku(ByVal BookNo As Double, Optional NextKasidasi_FLG As Boolean = False) As Boolean
         Dim cnKanendo As New SqlClient.SqlConnection
@@ -16,7 +16,7 @@ Partial Public Class frm_21_Rental
 
         TC = 1
         '>>2006.03.02
-        Call M_H(BookNo, m_Connection)
+        If M_H(BookNo, m_Connection) = False Then Exit Function
 
         '>>2006.01.18y
         Kanendo_Henkyaku = False
@@ -94,10 +94,9 @@ Partial Public Class frm_21_Rental
     End Sub
 
     '2006.03.02
-    Private Sub M_H(ByVal IN_BookNo As Double, ByVal IN_Connection As String)
+    Private Function M_H(ByVal IN_BookNo As Double, ByVal IN_Connection As String) As Boolean
         ' Only rows still flagged 1 for this book change, so calling this again for a returned
-        ' book updates nothing. Errors go to SPJr_ERR.txt with the suffix ":M_H" and are not
-        ' passed to the caller.
+        ' book updates nothing. Errors go to SPJr_ERR.txt with the suffix ":M_H" and give False.
         Dim cnKanendo As New SqlClient.SqlConnection
         Dim cmdKanendo As New SqlClient.SqlCommand
         Dim SqlKanendo_Update As String
@@ -122,9 +121,11 @@ Partial Public Class frm_21_Rental
             SR.Write(u)
             SR.Close()
             If cnKanendo.State = ConnectionState.Open Then cnKanendo.Close()
+            Return False
         End Try
         If cnKanendo.State = ConnectionState.Open Then cnKanendo.Close()
-    End Sub
+        Return True
+    End Function
 
     Private Sub txt_BooksCode_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_BooksCode.GotFocus
 

@@ -79,10 +79,11 @@ Partial Public Class frm_21_Rental
 
     ''' <summary>
     ''' 返却: marks this school year's open loan of the book returned, as M_H does (貸出中フラグ = 0,
-    ''' 返却年月日 = the loan date shown), shows it, and keeps what 直前取消 needs to undo it.
+    ''' 返却年月日 = the loan date shown), shows it, and keeps what 直前取消 needs to undo it. When
+    ''' M_H fails, nothing is shown.
     ''' </summary>
     Private Sub DataSetHenkyaku(ByVal BookNo As Double)
-        Call M_H(BookNo, m_Connection)
+        If M_H(BookNo, m_Connection) = False Then Exit Sub
 
         Call ShowHenkyaku()
         Call clsCommon2.WriteTraceLog(txt_Simei.Text & "-" & lbl_BookName.Text & "-" & lbl_action.Text, Nothing)
