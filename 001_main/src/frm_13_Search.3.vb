@@ -65,8 +65,8 @@ Partial Public Class frm_13_Search
         End If
 
         ' Strubg is used as a folder prefix, so it must end with a path separator. For example,
-        ' C:\Lib\ gives C:\Lib\Sp_dbv50.mdb.
-        Connection = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & Strubg & "Sp_dbv50.mdb"
+        ' C:\Lib\ gives C:\Lib\NarabikaeKensaku.xml.
+        Connection = MC.Str.GetServerConnection()
         KensakuFILENAME = Strubg & "NarabikaeKensaku.xml"
         ImagePath = Application.StartupPath & "\Images\"
         ImagePath2 = Application.StartupPath & "\Images\"

@@ -84,10 +84,7 @@ Public Class frm_Etc_BookID_Detail2
 
             Call Local_Msg_Set()
 
-            ' UseMstDir is joined to the file name with no separator, so it must end in a
-            ' backslash. Without the file or the element, Strubg stays Nothing and only the file
-            ' name remains.
-            Connection = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & Strubg & "Sp_dbv50.mdb"
+            Connection = MC.Str.GetServerConnection()
             ' Both return values are ignored, so on failure the boxes keep their earlier text.
             Call GetBookInfo1(value)
             Call GetBookInfo2(value)
