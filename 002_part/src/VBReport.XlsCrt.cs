@@ -435,7 +435,7 @@ internal unsafe partial class Module
 		{
 			if (*(int*)a != 0)
 			{
-				*(int*)((nint)p + 12) = (int)ptr;
+				*(int*)((nint)(*(int*)((nint)a + 4)) + 12) = (int)ptr;
 			}
 			else
 			{
