@@ -214,13 +214,10 @@ Partial Public Class frm_13_Search
                 Dim sjis As System.Text.Encoding =
                     System.Text.Encoding.GetEncoding("Shift_Jis")
 
-                ' Notes take Japanese input but only 6 bytes, which is three full-width
-                ' characters.
-                If sjis.GetByteCount(txt_start3.Text) > 6 Then
-                    'バイト数が6を超えている場合は、
-                    '6バイト目までを取り出す
-                    txt_start3.Text = New String(sjis.GetChars(
-                        sjis.GetBytes(txt_start3.Text), 0, 6))
+                If sjis.GetByteCount(txt_start3.Text) > 49 Then
+                    'バイト数が49を超えている場合は、
+                    '49バイト目までを取り出す
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 49)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 

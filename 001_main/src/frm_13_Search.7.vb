@@ -250,8 +250,8 @@ Partial Public Class frm_13_Search
                 Dim sjisEnc As System.Text.Encoding = _
                                System.Text.Encoding.GetEncoding("Shift_Jis")
                 '文字バイト数制限
-                If 6 < sjisEnc.GetByteCount(txt_start1.Text) Then
-                    txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 6))
+                If 49 < sjisEnc.GetByteCount(txt_start1.Text) Then
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 49)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "除籍番号"

@@ -134,8 +134,8 @@ Partial Public Class frm_13_Search
                 txt_start2.ImeMode = ImeMode.Hiragana
                 Dim SJIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
 
-                If SJIS.GetByteCount(txt_start2.Text) > 6 Then
-                    txt_start2.Text = New String(SJIS.GetChars(SJIS.GetBytes(txt_start2.Text), 0, 6))
+                If SJIS.GetByteCount(txt_start2.Text) > 49 Then
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, 49)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "除籍番号"

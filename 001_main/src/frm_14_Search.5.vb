@@ -307,8 +307,8 @@ Partial Public Class frm_14_Search
 			Case "備考", "付記"
 				txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana
 				Dim sjisEnc As Encoding = Encoding.GetEncoding("Shift_Jis")
-				If sjisEnc.GetByteCount(txt_start1.Text) > 6 Then
-					txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 6))
+				If sjisEnc.GetByteCount(txt_start1.Text) > 49 Then
+					txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, 49)
 					txt_start1.SelectionStart = Len(txt_start1.Text)
 				End If
 			Case "除籍番号"

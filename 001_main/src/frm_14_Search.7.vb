@@ -147,8 +147,8 @@ Partial Public Class frm_14_Search
                 Me.txt_start2.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 'バイト数
                 Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
-                If enc.GetByteCount(txt_start2.Text) > 6 Then
-                    txt_start2.Text = New String(enc.GetChars(enc.GetBytes(txt_start2.Text), 0, 6))
+                If enc.GetByteCount(txt_start2.Text) > 49 Then
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, 49)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "除籍番号"

@@ -154,8 +154,8 @@ Partial Public Class frm_14_Search
                 txt_start3.ImeMode = ImeMode.Hiragana
                 'バイト数チェック
                 Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
-                If sjis.GetByteCount(txt_start3.Text) > 6 Then
-                    txt_start3.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start3.Text), 0, 6))
+                If sjis.GetByteCount(txt_start3.Text) > 49 Then
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, 49)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "除籍番号"
